@@ -1,0 +1,52 @@
+''' <summary>
+''' Asks how to open a read-only database. The answer is left in AppHelpers.ServerVersion as
+''' "DialogResult.Yes", "No", "Cancel" or "Ignore".
+''' </summary>
+Public NotInheritable Class MessageDialogForm
+    Private messageText As String = String.Empty
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    ''' <summary>
+    ''' Set this before the form loads, because Load reads it only once.
+    ''' </summary>
+    Public Property Message() As String
+        Get
+            Return messageText
+        End Get
+        Set(ByVal value As String)
+            messageText = value
+        End Set
+    End Property
+
+    Private Sub MessageDialogForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' {0} in MsgReadOnly receives Message. The four options are numbered in fixed order:
+        ' update, read, ignore, cancel.
+        MessageLabel.Text = String.Format(AppHelpers.Resources.GetString("MsgReadOnly"), messageText) & Environment.NewLine & Environment.NewLine & AppHelpers.Resources.GetString("MsgReadOnly2") & Environment.NewLine & Environment.NewLine & "1. " & AppHelpers.Resources.GetString("MsgReadOnlyUpdateText") & Environment.NewLine & "2. " & AppHelpers.Resources.GetString("MsgReadOnlyReadText") & Environment.NewLine & "3. " & AppHelpers.Resources.GetString("MsgReadOnlyIgnoreText") & Environment.NewLine & "4. " & AppHelpers.Resources.GetString("MsgReadOnlyCancelText")
+        ' The default is Ignore, so CloseButton, Esc and the window's close box all leave
+        ' "DialogResult.Ignore".
+        AppHelpers.ServerVersion = "DialogResult.Ignore"
+    End Sub
+
+    Private Sub YesButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles YesButton.Click
+        AppHelpers.ServerVersion = "DialogResult.Yes"
+        Me.Close()
+    End Sub
+
+    Private Sub NoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NoButton.Click
+        AppHelpers.ServerVersion = "DialogResult.No"
+        Me.Close()
+    End Sub
+
+    Private Sub CloseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloseButton.Click
+        Me.Close()
+    End Sub
+
+    Private Sub RetryButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RetryButton.Click
+        AppHelpers.ServerVersion = "DialogResult.Cancel"
+        Me.Close()
+    End Sub
+
+End Class

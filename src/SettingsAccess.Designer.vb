@@ -1,0 +1,10 @@
+<HideModuleName()>
+<Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>
+Friend Module SettingsAccess
+    <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>
+    Friend ReadOnly Property Settings() As My.MySettings
+        Get
+            Return My.MySettings.Default
+        End Get
+    End Property
+End Module
