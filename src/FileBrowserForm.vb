@@ -53,7 +53,7 @@ Partial Public NotInheritable Class FileBrowserForm
 
             ' The results are read back from g_List after the listing, so it is cleared first to
             ' drop entries from an earlier load.
-            AppHelpers.g_List.Clear()
+            AppHelpers.MatchingFiles.Clear()
 
             Dim mainSDFViewer As New DeviceFileManager
 
@@ -64,7 +64,7 @@ Partial Public NotInheritable Class FileBrowserForm
             Me.Cursor = Cursors.Default
 
             ' An empty g_List still yields one empty entry, which is added to the list.
-            Dim csMacro As String() = Split(AppHelpers.g_List.ToString, Environment.NewLine)
+            Dim csMacro As String() = Split(AppHelpers.MatchingFiles.ToString, Environment.NewLine)
             Me.ResultsList.Items.Clear()
 
             For Each sMacro As String In csMacro

@@ -10,15 +10,15 @@ Public NotInheritable Class ItemPairingForm
         Dim rightItems = String.Join(NL, RightListBox.Items.Cast(Of String))
         Dim sb As New StringBuilder(Header.ToString)
         sb.AppendFormat(data_taxon_struct, QuoteIdentifier(RightCategoryComboBox.Text), QuoteIdentifier(LookupTextBox.Text), rightItems, QuoteIdentifier(LeftCategoryComboBox.Text), leftItems, properties(FirstFormatComboBox.SelectedIndex), properties(SecondFormatComboBox.SelectedIndex))
-        Sel = sb.ToString
+        AppHelpers.PendingQuery = sb.ToString
         Me.Close()
     End Sub
     Private Sub CancelButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles CancelButton.Click
-        Sel = String.Empty
+        AppHelpers.PendingQuery = String.Empty
         Me.Close()
     End Sub
     Private Sub Form_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Sel = String.Empty
+        AppHelpers.PendingQuery = String.Empty
         Fill_Category_ComboBoxes()
         LeftCategoryComboBox_SelectedIndexChanged(sender, e)
         SecondFormatComboBox.SelectedIndex = 0

@@ -4,14 +4,14 @@ Public Class ItemSelectionForm
         loadedNames = My.Forms.MainForm.LoadNameList()
         If Not loadedNames Is Nothing Then
             ItemList.Items.AddRange(loadedNames)
-            If AppHelpers.SelectedNames IsNot Nothing Then
-                For Each c As String In AppHelpers.SelectedNames
+            If AppHelpers.SelectedTables IsNot Nothing Then
+                For Each c As String In AppHelpers.SelectedTables
                     ' Names not in the loaded list are skipped; IndexOf is needed because the list
                     ' is sorted.
                     If ItemList.Items.Contains(c) Then ItemList.SetItemCheckState(ItemList.Items.IndexOf(c), CheckState.Checked)
                 Next
                 ' Setting this True fires CheckedChanged, which checks every item again.
-                SelectAllBox.Checked = AppHelpers.SelectedNames.Length = loadedNames.Length
+                SelectAllBox.Checked = AppHelpers.SelectedTables.Length = loadedNames.Length
             End If
             AlignCheckBox(ItemList, SelectAllBox)
         End If
@@ -36,7 +36,7 @@ Public Class ItemSelectionForm
 
     Private Sub OkButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OkButton.Click
         ' Names are stored in the list's sorted order.
-        AppHelpers.SelectedNames = ItemList.CheckedItems.OfType(Of Object).Select(Function(item) item.ToString()).ToArray()
+        AppHelpers.SelectedTables = ItemList.CheckedItems.OfType(Of Object).Select(Function(item) item.ToString()).ToArray()
         Me.Close()
     End Sub
 End Class

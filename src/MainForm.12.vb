@@ -423,9 +423,9 @@ Partial Public NotInheritable Class MainForm
     End Sub
     Private Sub ExportTableToFile(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim i As String = String.Empty
-        If My.Forms.DelimiterForm.ShowDialog = DialogResult.OK Then
-            i = My.Forms.DelimiterForm.SelectedDelimiter
-            My.Forms.DelimiterForm.Close()
+        If My.Forms.OptionForm.ShowDialog = DialogResult.OK Then
+            i = My.Forms.OptionForm.GetSelectedOption()
+            My.Forms.OptionForm.Close()
         End If
         ' An empty choice, whether from a cancelled dialog or no selection, maps to a default
         ' delimiter, so the export still proceeds.

@@ -521,7 +521,7 @@ Partial Public NotInheritable Class MainForm
                 ' actions work on that row. A click outside any row gives index -1, which throws
                 ' and is swallowed, so no menu appears.
                 GetDetailGrid.CurrentCell = GetDetailGrid.Rows(hti.RowIndex).Cells(hti.ColumnIndex)
-                DetailContextMenu.Show(CType(sender, Control), e.Location)
+                ContextMenu3.Show(CType(sender, Control), e.Location)
             Catch
             End Try
         End If

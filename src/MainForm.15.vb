@@ -368,7 +368,7 @@ Partial Public NotInheritable Class MainForm
 
         Dim mycol As String
 
-        mycol = dgProcedures.Rows(dgProcedures.CurrentRow.Index).Cells(CallerValidator.brl(319843815)).Value
+        mycol = SummaryGrid.Rows(dgProcedures.CurrentRow.Index).Cells(CallerValidator.brl(319843815)).Value
 
         Me.ScriptTableObject(Me.CurrentFileName, mycol)
 
@@ -686,16 +686,16 @@ Partial Public NotInheritable Class MainForm
         diag.LookupTextBox.Enabled = False
         diag.ShowDialog()
 
-        ' Same flow as the order dialog, using AppHelpers.PairingScript.
-        If AppHelpers.PairingScript.Trim.Length > 0 Then
+        ' Same flow as the order dialog, using AppHelpers.PendingQuery.
+        If AppHelpers.PendingQuery.Trim.Length > 0 Then
             Dim ary() As String
             Dim i As Integer
-            ary = Split(AppHelpers.PairingScript, ";" & System.Environment.NewLine)
+            ary = Split(AppHelpers.PendingQuery, ";" & System.Environment.NewLine)
             For i = 0 To ary.GetUpperBound(0)
                 If ary(i).Length > 0 Then ExecuteAndCount(ary(i))
                 AppHelpers.Connection.Refresh()
             Next
-            AppHelpers.PairingScript = String.Empty
+            AppHelpers.PendingQuery = String.Empty
             Me.RebuildTree()
             Me.LoadColumnGrids()
         End If

@@ -49,15 +49,15 @@ Partial Public NotInheritable Class MainForm
         pairingForm.LookupTextBox.Enabled = False
 
         pairingForm.ShowDialog()
-        If AppHelpers.ExportFileName.Trim.Length > 0 Then
-            ' Same handling as in EditRowAndRunPending, driven by AppHelpers.ExportFileName
+        If AppHelpers.PendingQuery.Trim.Length > 0 Then
+            ' Same handling as in EditRowAndRunPending, driven by AppHelpers.PendingQuery
             ' instead.
-            Dim itms As String() = Split(AppHelpers.ExportFileName, CallerValidator.Decrypt(319857878) + Environment.NewLine)
+            Dim itms As String() = Split(AppHelpers.PendingQuery, CallerValidator.Decrypt(319857878) + Environment.NewLine)
             For pics As Integer = 0 To itms.GetUpperBound(0)
                 If itms(pics).Length > 0 Then ExecuteAndCount(itms(pics))
                 AppHelpers.Connection.Close()
             Next
-            AppHelpers.ExportFileName = String.Empty
+            AppHelpers.PendingQuery = String.Empty
             RebuildTree()
             LoadColumnGrids()
         End If

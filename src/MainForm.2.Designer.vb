@@ -1,22 +1,22 @@
 Partial Public NotInheritable Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents MenuEntry01 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents RecentFilesMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ClearRecentMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuEntry02 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuEntry03 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RecentFile5Item As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuSeparator01 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents MainMenuStrip As System.Windows.Forms.MenuStrip
+    Friend WithEvents AppMenuStrip As System.Windows.Forms.MenuStrip
     Friend WithEvents MenuEntry04 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuEntry05 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuEntry06 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuEntry07 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuEntry08 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuEntry09 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents FileExitMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuEntry10 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuEntry11 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ZoomInMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuEntry13 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ZoomResetMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RecentFile2Item As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuEntry15 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuEntry16 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuSeparator02 As System.Windows.Forms.ToolStripSeparator
@@ -44,7 +44,7 @@ Partial Public NotInheritable Class MainForm
     Friend WithEvents MenuEntry34 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuEntry35 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuEntry36 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents DiffMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuEntry14 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuEntry38 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuSeparator07 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents MenuEntry39 As System.Windows.Forms.ToolStripMenuItem
@@ -55,4 +55,72 @@ Partial Public NotInheritable Class MainForm
     Friend WithEvents MenuEntry43 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents QueryTextBox As SQLTextBoxNS.SQLTextBox
     Friend WithEvents MenuEntry44 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ApplyButton As System.Windows.Forms.Button
+    Friend WithEvents BrowseButton As System.Windows.Forms.Button
+    Friend Shadows WithEvents CancelButton As System.Windows.Forms.Button
+    Friend WithEvents CopyMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CountLabel As System.Windows.Forms.Label
+    Friend WithEvents DataTab As System.Windows.Forms.TabPage
+    Friend WithEvents DeleteMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DetailGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents DetailSplitter As System.Windows.Forms.SplitContainer
+    Friend WithEvents DetailTab As System.Windows.Forms.TabPage
+    Friend WithEvents EditMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExportDialog As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents ExportMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FilterMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FolderTree As System.Windows.Forms.TreeView
+    Friend WithEvents GridMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GroupMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImportMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LogGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents LogMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LogTab As System.Windows.Forms.TabPage
+    Friend WithEvents MainSplitter As System.Windows.Forms.SplitContainer
+    Friend WithEvents MenuEntry12 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuEntry31 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuEntry37 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSeparatorThree As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuSeparatorTwo As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MessageLabel As System.Windows.Forms.Label
+    Friend WithEvents NotesBox As System.Windows.Forms.RichTextBox
+    Friend WithEvents OpenItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OptionsItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OptionsMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PathLabel As System.Windows.Forms.Label
+    Friend WithEvents PrintItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProgressBar As System.Windows.Forms.ProgressBar
+    Friend WithEvents RecentFile3Item As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RecentFile4Item As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RecordsGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents RecordsTab As System.Windows.Forms.TabPage
+    Friend WithEvents RedoItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RefreshButton As System.Windows.Forms.Button
+    Friend WithEvents RefreshMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RenameMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RowContextMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents RowSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents RowSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents RowSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents RowSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents SaveAsItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveButton As System.Windows.Forms.Button
+    Friend WithEvents SaveItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SortMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatusLabel As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents SummaryDetailGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents SummaryGrid As System.Windows.Forms.DataGridView
+    Friend WithEvents SummaryTab As System.Windows.Forms.TabPage
+    Friend WithEvents TimeLabel As System.Windows.Forms.Label
+    Friend WithEvents TreeContextMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents TreeIcons As System.Windows.Forms.ImageList
+    Friend WithEvents TreeMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UndoItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UpdateMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewTabs As System.Windows.Forms.TabControl
+    Friend WithEvents ZoomOutMenuItem As System.Windows.Forms.ToolStripMenuItem
 End Class

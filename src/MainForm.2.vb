@@ -8,8 +8,6 @@ Partial Public NotInheritable Class MainForm
     ''' Assigning a new instance to one of these fields moves those handlers to the new object and
     ''' unhooks the old one. Setting the field to Nothing unhooks them entirely.
     ''' </summary>
-    Friend WithEvents _optionsMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _mainSplitter As System.Windows.Forms.SplitContainer
     ''' <summary>
     ''' Friend makes each of these fields reachable from any code in the assembly, not only this
     ''' form, so renaming or removing one can affect code outside this class.
@@ -31,24 +29,19 @@ Partial Public NotInheritable Class MainForm
     Friend WithEvents _runButton As System.Windows.Forms.Button
     Friend WithEvents _messageBox As System.Windows.Forms.RichTextBox
     Friend WithEvents _queryProgress As System.Windows.Forms.ProgressBar
-    Friend WithEvents _cancelButton As System.Windows.Forms.Button
     Friend WithEvents _rowCountLabel As System.Windows.Forms.Label
     Friend WithEvents _elapsedLabel As System.Windows.Forms.Label
     Friend WithEvents _exportButton As System.Windows.Forms.Button
     Friend WithEvents _hintLabel As System.Windows.Forms.Label
-    Friend WithEvents _refreshButton As System.Windows.Forms.Button
     Friend WithEvents _connectButton As System.Windows.Forms.Button
     Friend WithEvents _serverLabel As System.Windows.Forms.Label
-    Friend WithEvents _editMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _gridContextMenu As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents _copyCellMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _copyRowMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _copyColumnMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _selectAllMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _findMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _filterMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _gridMenuSeparatorOne As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents _exportDialog As System.Windows.Forms.SaveFileDialog
     Friend WithEvents _saveScriptMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _loadScriptMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _scriptMenuItem As System.Windows.Forms.ToolStripMenuItem

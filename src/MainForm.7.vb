@@ -396,13 +396,13 @@ Partial Public NotInheritable Class MainForm
 
         Try
 
-            AppHelpers.SchemaCommand.Connection = AppHelpers.Connection
-            AppHelpers.SchemaCommand.CommandType = CommandType.Text
-            AppHelpers.SchemaCommand.CommandText = String.Concat("PRAGMA TABLE_INFO(", tableName, ")")
+            AppHelpers.IndexObject.Connection = AppHelpers.Connection
+            AppHelpers.IndexObject.CommandType = CommandType.Text
+            AppHelpers.IndexObject.CommandText = String.Concat("PRAGMA TABLE_INFO(", tableName, ")")
 
             ' AddWithKey also loads primary-key information into the filled table's schema.
             AppHelpers.KeyObject.MissingSchemaAction = MissingSchemaAction.AddWithKey
-            AppHelpers.KeyObject.SelectCommand = AppHelpers.SchemaCommand
+            AppHelpers.KeyObject.SelectCommand = AppHelpers.IndexObject
             RecordData = New DataSet
 
             AppHelpers.ViewObject.DataAdapter = AppHelpers.KeyObject

@@ -98,7 +98,7 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
     Private Sub HandleViewClick(ByVal sender As Object, ByVal e As System.EventArgs)
-        My.Forms.ConfigForm.ShowDialog()
+        My.Forms.ExportForm2.ShowDialog()
     End Sub
 
 #Region "Database import"

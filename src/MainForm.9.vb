@@ -41,9 +41,9 @@ Partial Public NotInheritable Class MainForm
             ' before any lookup so values can be entered.
             If columns.Count > 0 AndAlso Not columns.Contains(":QUERY") Then
                 Dim tableName As String = IO.Path.GetFileName(AppHelpers.DatabasePath)
-                HostModule.Forms.ParameterForm.SetData(columns)
-                HostModule.Forms.ParameterForm.SetData(tableName)
-                HostModule.Forms.ParameterForm.ShowDialog()
+                HostModule.Forms.ParamsForm.SetData(columns)
+                HostModule.Forms.ParamsForm.SetData(tableName)
+                HostModule.Forms.ParamsForm.ShowDialog()
 
                 For Each s As String In columns
                     Dim selectStr As String = "queryid=" & tableName & " AND column='" & s & "'"
@@ -567,7 +567,7 @@ Partial Public NotInheritable Class MainForm
 #Region "Help and options"
     Private Sub ShowHelp(ByVal sender As Object, ByVal e As System.EventArgs)
 
-        Dim frmAbout As New AboutDialog
+        Dim frmAbout As New AboutForm2
         frmAbout.ShowDialog()
 
     End Sub

@@ -31,9 +31,7 @@ Partial Public NotInheritable Class MainForm
     Private _timeStatusLabel As System.Windows.Forms.ToolStripStatusLabel
     Private _statusProgressBar As System.Windows.Forms.ToolStripProgressBar
     Private _connectionStatusLabel As System.Windows.Forms.ToolStripStatusLabel
-    Private _helpMenuItem As System.Windows.Forms.ToolStripMenuItem
     Private _helpMenuSeparator As System.Windows.Forms.ToolStripSeparator
-    Private _aboutMenuItem As System.Windows.Forms.ToolStripMenuItem
     Private _checkUpdatesMenuItem As System.Windows.Forms.ToolStripMenuItem
     Private _updatesMenuSeparator As System.Windows.Forms.ToolStripSeparator
     Private _documentationMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -50,7 +48,6 @@ Partial Public NotInheritable Class MainForm
     Private _resultClearMenuItem As System.Windows.Forms.ToolStripMenuItem
     Private _folderDialog As System.Windows.Forms.FolderBrowserDialog
     Private _browseMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Private _treeContextMenu As System.Windows.Forms.ContextMenuStrip
     Private _treeExpandMenuItem As System.Windows.Forms.ToolStripMenuItem
     Private _treeMenuSeparator As System.Windows.Forms.ToolStripSeparator
     Private _treeCollapseMenuItem As System.Windows.Forms.ToolStripMenuItem
@@ -70,8 +67,6 @@ Partial Public NotInheritable Class MainForm
     Private _fileSaveMenuItem As System.Windows.Forms.ToolStripMenuItem
     Private _fileSaveAsMenuItem As System.Windows.Forms.ToolStripMenuItem
     Private _fileCloseMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Private _viewMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Private _zoomOutMenuItem As System.Windows.Forms.ToolStripMenuItem
     Private _wordWrapMenuItem As System.Windows.Forms.ToolStripMenuItem
     Private _lineNumbersMenuItem As System.Windows.Forms.ToolStripMenuItem
     Private _viewMenuSeparator As System.Windows.Forms.ToolStripSeparator

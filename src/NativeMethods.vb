@@ -123,4 +123,67 @@ Partial Public Module NativeMethods
     <DllImport("kernel32.dll", EntryPoint:="GetProcAddress", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)>
     Private Function GetProcAddress(hModule As IntPtr, procName As String) As IntPtr
     End Function
+
+    ''' <summary>
+    ''' What GetOSName, GetOSVersion and GetServicePack report, read once from the managed runtime,
+    ''' which answers on every platform where the Win32 calls above do not.
+    ''' </summary>
+    Private Class OsState
+        Public Name As String
+        Public Version As String
+        Public ServicePack As String
+    End Class
+
+    Private Function ReadOsState() As OsState
+        If cachedState Is Nothing Then
+            Dim os As OperatingSystem = Environment.OSVersion
+            cachedState = New OsState With {.Name = os.Platform.ToString(), .Version = os.Version.ToString(), .ServicePack = os.ServicePack}
+        End If
+        Return cachedState
+    End Function
+
+    Public Function GetOSName() As String
+        Return ReadOsState().Name
+    End Function
+
+    Public Function GetOSVersion() As String
+        Return ReadOsState().Version
+    End Function
+
+    Public Function GetServicePack() As String
+        Return ReadOsState().ServicePack
+    End Function
+
+    Public Function GetFrameworkVersion() As String
+        Return Environment.Version.ToString()
+    End Function
+
+    ''' <summary>
+    ''' The bitness of the operating system.
+    ''' </summary>
+    Public Function GetProcessorType() As String
+        Return If(Environment.Is64BitOperatingSystem, ProcessorArchitecture.Bit64, ProcessorArchitecture.Bit32).ToString()
+    End Function
+
+    Public Function ccf() As String
+        Return GetProcessorType()
+    End Function
+
+    ''' <summary>
+    ''' The bitness of this process.
+    ''' </summary>
+    Public Function amy() As String
+        Return If(Environment.Is64BitProcess, ProcessorArchitecture.Bit64, ProcessorArchitecture.Bit32).ToString()
+    End Function
+
+    ''' <summary>
+    ''' A copy started from a network deployment reports Network; any other copy runs Standalone.
+    ''' </summary>
+    Public Function GetInstallationMode() As String
+        Return If(AppDomain.CurrentDomain.ActivationContext Is Nothing, "Standalone", "Network")
+    End Function
+
+    Public Function GetDomainName() As String
+        Return Environment.UserDomainName
+    End Function
 End Module

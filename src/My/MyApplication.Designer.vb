@@ -17,7 +17,7 @@ Namespace My
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
         Protected Overrides Sub OnCreateSplashScreen()
-            Me.SplashScreen = My.Forms.SplashForm
+            Me.SplashScreen = My.Forms.AboutForm2
         End Sub
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
