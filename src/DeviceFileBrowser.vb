@@ -1,4 +1,6 @@
 Public NotInheritable Class DeviceFileBrowser
+    Private Delegate Sub NotifyCallback()
+
     Private ce As DeviceFileManager
     Private rootPath As String = AppHelpers.Resources.GetString("/")
 

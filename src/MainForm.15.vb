@@ -368,7 +368,7 @@ Partial Public NotInheritable Class MainForm
 
         Dim mycol As String
 
-        mycol = SummaryGrid.Rows(dgProcedures.CurrentRow.Index).Cells(CallerValidator.brl(319843815)).Value
+        mycol = SummaryGrid.Rows(SummaryGrid.CurrentRow.Index).Cells(CallerValidator.brl(319843815)).Value
 
         Me.ScriptTableObject(Me.CurrentFileName, mycol)
 

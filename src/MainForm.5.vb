@@ -187,7 +187,7 @@ Partial Public NotInheritable Class MainForm
             If Not AppHelpers.IsFixedWidthFont(grfx, currentFont) Then
 
                 currentFont = New Font(System.Drawing.FontFamily.GenericMonospace, 12.0F)
-                SettingsAccess.Settings.Font = QueryTextBox.Font
+                SettingsAccess.Settings.Font = currentFont
                 SettingsAccess.Settings.Save()
             End If
 
@@ -232,7 +232,7 @@ Partial Public NotInheritable Class MainForm
 
             Else
                 Me.Close()
-                Exit While
+                Exit Sub
             End If
 
         End While
@@ -251,7 +251,7 @@ Partial Public NotInheritable Class MainForm
 
             Else
                 Me.Close()
-                Exit While
+                Exit Sub
             End If
 
         End While
@@ -270,7 +270,7 @@ Partial Public NotInheritable Class MainForm
 
             Else
                 Me.Close()
-                Exit While
+                Exit Sub
             End If
 
         End While

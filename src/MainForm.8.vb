@@ -350,7 +350,7 @@ Partial Public NotInheritable Class MainForm
             ' These steps run even if the upgrade failed, so the path shown and remembered is
             ' always the copy.
             Windows.Forms.Application.DoEvents()
-            StatusStrip1.Items("FileNameStatusLabel").Text = AppHelpers.DatabasePath
+            StatusStrip1.Items("StatusLabel2").Text = AppHelpers.DatabasePath
             UpdateFileSizeLabel()
             ' The saved path is what the next session reopens.
             My.Settings.filename = AppHelpers.DatabasePath

@@ -283,6 +283,18 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
+         Global.System.Configuration.DefaultSettingValueAttribute("")>
+        Public Property LastUpdateChk() As Date
+            Get
+                Return CType(Me("LastUpdateChk"), Date)
+            End Get
+            Set
+                Me("LastUpdateChk") = value
+            End Set
+        End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(),
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
          Global.System.Configuration.DefaultSettingValueAttribute("1033")>
         Public Property LCID() As Integer
             Get

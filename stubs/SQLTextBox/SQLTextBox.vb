@@ -19,6 +19,7 @@ Namespace SQLTextBoxNS
             Public Caret As Integer
         End Structure
 
+        Private Const MaxUndo As Integer = 500
         Private ReadOnly _undo As New List(Of Snapshot)
         Private ReadOnly _redo As New List(Of Snapshot)
         Private _last As New Snapshot With {.Text = String.Empty}
@@ -152,6 +153,7 @@ Namespace SQLTextBoxNS
                 Dim merge = _typedWordChar AndAlso _typingRun AndAlso _undo.Count > 0 AndAlso
                             (DateTime.Now - _lastEdit).TotalSeconds < 2
                 If Not merge Then _undo.Add(_last)
+                If _undo.Count > MaxUndo Then _undo.RemoveAt(0)
                 _redo.Clear()
                 _typingRun = _typedWordChar
                 _lastEdit = DateTime.Now
@@ -424,11 +426,10 @@ Namespace SQLTextBoxNS
         End Function
 
         Protected Overrides Sub OnFontChanged(e As EventArgs)
-            For Each f In _fonts.Values
-                f.Dispose()
-            Next
+            ' The old fonts may still be used by coloured spans, so they are left to the collector.
             _fonts.Clear()
             MyBase.OnFontChanged(e)
+            _version += 1
             RestartDelay()
         End Sub
 #End Region

@@ -99,7 +99,114 @@ Friend Module Answers
     ''' <summary>The queries SqlConnection.GetSchema sends (through sp_executesql, one parameter
     ''' per restriction); Nothing when the statement is not one of them.</summary>
     Private Function SchemaQuery(s As Session, flat As String, prms As Dictionary(Of String, Object)) As ResultSet
+        Dim m As Match
+        If flat.StartsWith("select table_catalog, table_schema, table_name, table_type from information_schema.tables where") Then
+            ' GetSchema("Tables"), restrictions @Catalog, @Owner, @Name, @TableType
+            Dim rs = New ResultSet().Add("TABLE_CATALOG", Kind.NVarChar).Add("TABLE_SCHEMA", Kind.NVarChar).Add("TABLE_NAME", Kind.NVarChar).Add("TABLE_TYPE", Kind.NVarChar)
+            If Not (Matches(s.Database, Restriction(prms, "@Catalog")) AndAlso Matches("dbo", Restriction(prms, "@Owner"))) Then Return rs
+            Using cat As New Catalog(s.Database)
+                For Each t In cat.Tables()
+                    If Matches(t(0), Restriction(prms, "@Name")) AndAlso Matches(t(1), Restriction(prms, "@TableType")) Then rs.Row(s.Database, "dbo", t(0), t(1))
+                Next
+            End Using
+            Return rs
+        End If
+        If flat.StartsWith("select constraint_catalog, constraint_schema, constraint_name, table_catalog, table_schema, table_name, constraint_type, is_deferrable, initially_deferred from information_schema.table_constraints where") AndAlso
+           flat.Contains("constraint_type = 'foreign key'") Then
+            ' GetSchema("ForeignKeys"), restrictions @Catalog, @Owner, @Table, @Name
+            Dim rs As New ResultSet()
+            For Each n In {"CONSTRAINT_CATALOG", "CONSTRAINT_SCHEMA", "CONSTRAINT_NAME", "TABLE_CATALOG", "TABLE_SCHEMA", "TABLE_NAME", "CONSTRAINT_TYPE", "IS_DEFERRABLE", "INITIALLY_DEFERRED"}
+                rs.Add(n, Kind.NVarChar)
+            Next
+            If Not (Matches(s.Database, Restriction(prms, "@Catalog")) AndAlso Matches("dbo", Restriction(prms, "@Owner"))) Then Return rs
+            Using cat As New Catalog(s.Database)
+                For Each fk In AllForeignKeys(cat).OrderBy(Function(f) f.Name, StringComparer.OrdinalIgnoreCase)
+                    If Matches(fk.Table, Restriction(prms, "@Table")) AndAlso Matches(fk.Name, Restriction(prms, "@Name")) Then
+                        rs.Row(s.Database, "dbo", fk.Name, s.Database, "dbo", fk.Table, "FOREIGN KEY", "NO", "NO")
+                    End If
+                Next
+            End Using
+            Return rs
+        End If
+        m = Regex.Match(flat, "^exec(?:ute)? sys\.(sp_indexes_managed|sp_indexcolumns_managed) ?(.*)$")
+        If m.Success Then
+            ' GetSchema("Indexes"): catalog, owner, table, index name
+            ' GetSchema("IndexColumns"): catalog, owner, table, index name, column name
+            Dim columns = m.Groups(1).Value = "sp_indexcolumns_managed"
+            Dim args = Arguments(m.Groups(2).Value, prms)
+            Dim arg = Function(i As Integer) If(i < args.Count, args(i), Nothing)
+            Dim rs As New ResultSet()
+            For Each n In {"constraint_catalog", "constraint_schema", "constraint_name", "table_catalog", "table_schema", "table_name"}
+                rs.Add(n, Kind.NVarChar)
+            Next
+            If columns Then
+                rs.Add("column_name", Kind.NVarChar).Add("ordinal_position", Kind.Int).Add("KeyType", Kind.TinyInt).Add("index_name", Kind.NVarChar).
+                    Add("PRIMARY_KEY", Kind.NVarChar).Add("INDEX_TYPE", Kind.TinyInt)
+            Else
+                rs.Add("index_name", Kind.NVarChar).Add("type_desc", Kind.NVarChar).Add("PRIMARY_KEY", Kind.NVarChar)
+            End If
+            If Not (Matches(s.Database, arg(0)) AndAlso Matches("dbo", arg(1))) Then Return rs
+            Using cat As New Catalog(s.Database)
+                For Each t In cat.Tables().Where(Function(x) x(1) = "BASE TABLE" AndAlso Matches(x(0), arg(2)))
+                    Dim cols = cat.Columns(t(0))
+                    For Each ix In cat.Indexes(t(0)).Where(Function(x) Matches(x.Name, arg(3)))
+                        Dim pk = If(ix.IsPrimary, "YES", "NO")
+                        If Not columns Then
+                            rs.Row(s.Database, "dbo", ix.Name, s.Database, "dbo", t(0), ix.Name, If(ix.IsPrimary, "CLUSTERED", "NONCLUSTERED"), pk)
+                            Continue For
+                        End If
+                        For i = 0 To ix.Columns.Count - 1
+                            If Not Matches(ix.Columns(i), arg(4)) Then Continue For
+                            Dim name = ix.Columns(i)
+                            Dim c = cols.FirstOrDefault(Function(x) x.Name.Equals(name, StringComparison.OrdinalIgnoreCase))
+                            Dim typeId = If(c Is Nothing, CObj(DBNull.Value), SystemTypeId(c.SqlType))
+                            rs.Row(s.Database, "dbo", ix.Name, s.Database, "dbo", t(0), ix.Columns(i), i + 1, typeId, ix.Name, pk, typeId)
+                        Next
+                    Next
+                Next
+            End Using
+            Return rs
+        End If
         Return Nothing
+    End Function
+
+    ''' <summary>A restriction value: Nothing when the parameter is absent or NULL.</summary>
+    Private Function Restriction(prms As Dictionary(Of String, Object), name As String) As String
+        Dim v As Object = Nothing
+        If Not prms.TryGetValue(name, v) OrElse v Is Nothing OrElse TypeOf v Is DBNull Then Return Nothing
+        Return Convert.ToString(v, CultureInfo.InvariantCulture)
+    End Function
+
+    ''' <summary>A NULL restriction matches everything, otherwise names compare without case.</summary>
+    Private Function Matches(value As String, restriction As String) As Boolean
+        Return restriction Is Nothing OrElse String.Equals(value, restriction, StringComparison.OrdinalIgnoreCase)
+    End Function
+
+    ''' <summary>The arguments of an EXEC: @variables (from the RPC parameters), N'text' or NULL.</summary>
+    Private Function Arguments(text As String, prms As Dictionary(Of String, Object)) As List(Of String)
+        Dim list As New List(Of String)
+        For Each m As Match In Regex.Matches(text, "(@\w+|n?'(?:[^']|'')*'|null)\s*(?:,|$)", RegexOptions.IgnoreCase)
+            Dim a = m.Groups(1).Value
+            If a.StartsWith("@") Then
+                list.Add(Restriction(prms, a))
+            ElseIf a.Equals("null", StringComparison.OrdinalIgnoreCase) Then
+                list.Add(Nothing)
+            Else
+                list.Add(a.Substring(a.IndexOf("'"c) + 1, a.Length - a.IndexOf("'"c) - 2).Replace("''", "'"))
+            End If
+        Next
+        Return list
+    End Function
+
+    ''' <summary>sys.types system_type_id of a type name (241 would be xml).</summary>
+    Private Function SystemTypeId(sqlType As String) As Object
+        Dim ids As New Dictionary(Of String, Integer) From {
+            {"int", 56}, {"bigint", 127}, {"smallint", 52}, {"tinyint", 48}, {"bit", 104}, {"float", 62}, {"decimal", 106},
+            {"money", 60}, {"smallmoney", 122}, {"datetime", 61}, {"date", 40}, {"time", 41}, {"datetime2", 42},
+            {"smalldatetime", 58}, {"datetimeoffset", 43}, {"char", 175}, {"nchar", 239}, {"varchar", 167}, {"nvarchar", 231},
+            {"binary", 173}, {"varbinary", 165}, {"uniqueidentifier", 36}}
+        Dim id As Integer
+        Return If(ids.TryGetValue(sqlType, id), CObj(id), DBNull.Value)
     End Function
 
     ' ---- the screen's procedures ----

@@ -277,7 +277,7 @@ Friend Class Catalog
                 fk.Name = given
             Else
                 fk.Name = "FK_" & table & "_" & refTable
-                If list.Count(Function(o) o.RefTable.Equals(fk.RefTable, StringComparison.OrdinalIgnoreCase)) > 1 Then fk.Name &= "_" & String.Join("_", fk.FromCols)
+                If list.Where(Function(o) o.RefTable.Equals(fk.RefTable, StringComparison.OrdinalIgnoreCase)).Count() > 1 Then fk.Name &= "_" & String.Join("_", fk.FromCols)
             End If
         Next
         Return list
