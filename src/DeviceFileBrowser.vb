@@ -11,7 +11,11 @@ Public NotInheritable Class DeviceFileBrowser
 #Region " Read the explorer contents "
 
     Private Sub TreeViewInit(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
-        ce = New DeviceFileManager()
+        ' Without a device this fails; the Shown handler then tells the user.
+        Try
+            ce = New DeviceFileManager()
+        Catch
+        End Try
         ' The wait cursor stays until TreeViewFillAsync finishes the fill.
         Me.Cursor = Cursors.WaitCursor
         dbPathTextBox.Text = AppHelpers.DatabasePath

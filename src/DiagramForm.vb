@@ -156,13 +156,13 @@ Public NotInheritable Class DiagramForm
         schemacontrol.SetTitle(TableName)
 
         ' Write Fields
-        fields = HostModule.Forms.MainForm.GetTableFields(TableName)
+        fields = HostModule.Forms.MainForm.GetColumnValues(TableName)
         ' The stored value is the last field index. The drawing loops run 0 To it inclusive, so a
         ' table without fields (-1) draws no rows.
         schemacontrol.SetIndex(fields.Length - 1)
         schemacontrol.SetItems(fields)
         ' Write Field Flags
-        schemacontrol.SetFlags(fields.Select(Function(field) HostModule.Forms.MainForm.IsPrimaryKey(TableName, field)).ToArray())
+        schemacontrol.SetFlags(fields.Select(Function(field) HostModule.Forms.MainForm.HasRecord(TableName, field)).ToArray())
         schemacontrol.Width = GetControlWidth(TableName, fields)
         ' Title row, one row per field, one spare row and 3 px. For example, 4 fields give 20 * 6
         ' + 3 = 123.
@@ -976,11 +976,11 @@ Public NotInheritable Class DiagramForm
                     panelUndoStack.SetTitle(tableRecord(0))
 
                     ' Write Fields
-                    schemaInfo = HostModule.Forms.MainForm.GetTableFields(tableRecord(0))
+                    schemaInfo = If(HostModule.Forms.MainForm.GetColumnValues(tableRecord(0)), New String() {})
                     fieldCount = schemaInfo.Length - 1
                     panelUndoStack.SetIndex(fieldCount)
                     panelUndoStack.SetItems(schemaInfo)
-                    panelUndoStack.SetFlags(schemaInfo.Select(Function(field, index) HostModule.Forms.MainForm.IsPrimaryKey(tableRecord(0), field)).ToArray())
+                    panelUndoStack.SetFlags(schemaInfo.Select(Function(field, index) HostModule.Forms.MainForm.HasRecord(tableRecord(0), field)).ToArray())
 
                     ' Width of the widest field
                     contentTableWidth = If(ArrayUtil.HasItems(schemaInfo), schemaInfo.Max(Function(info) TextRenderer.MeasureText(info, RelationshipFont).Width) + 24, 0)

@@ -245,11 +245,11 @@ Partial Public Class DiffScript
 
         ' Appending "" turns a Nothing result into an empty string, so a missing default location
         ' falls through to the last file name instead of failing the comparison.
-        If (h.eh.DefaultDatabaseLoc() & "") <> "" Then
-            localFilename = h.eh.DefaultDatabaseLoc
+        If (SettingsAccess.Settings.DefaultDatabaseLoc() & "") <> "" Then
+            localFilename = SettingsAccess.Settings.DefaultDatabaseLoc
         Else
             'Display Database open box
-            localFilename = h.eh.filename
+            localFilename = SettingsAccess.Settings.filename
             ' VB string equality treats Nothing as empty, so a null file name also falls back to
             ' the My Documents folder.
             If localFilename = String.Empty Then
@@ -258,12 +258,12 @@ Partial Public Class DiffScript
         End If
 
         With OpenFD
-            .Title = c.dl.GetString("Load_Database")
+            .Title = AppHelpers.Resources.GetString("Load_Database")
             ' Clearing FileName keeps the designer value "OpenFD" or an earlier pick from showing
             ' as a preselected file.
             .FileName = String.Empty
             .InitialDirectory = localFilename
-            .Filter = c.dl.GetString("Load_Database_Files")
+            .Filter = AppHelpers.Resources.GetString("Load_Database_Files")
             .DefaultExt = "sdp"
 
             ' A cancel drops any earlier target and disables script creation, so a target chosen
@@ -284,7 +284,7 @@ Partial Public Class DiffScript
     End Sub
 
     Private Sub DiffScript_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.LabCurrent.Text = c.bg
+        Me.LabCurrent.Text = AppHelpers.DatabasePath
     End Sub
 
     Private Sub CancelDiff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

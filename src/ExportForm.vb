@@ -91,4 +91,150 @@ Partial Class ExportForm
     Public Sub New()
         InitializeComponent()
     End Sub
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(ExportForm))
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.optDBTable = New System.Windows.Forms.RadioButton()
+        Me.optDbDatadict = New System.Windows.Forms.RadioButton()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.btnNext = New System.Windows.Forms.Button()
+        Me.btnCancel = New System.Windows.Forms.Button()
+        Me.dlgRLPfileopen = New System.Windows.Forms.OpenFileDialog()
+        Me.dlgRLPfilesave = New System.Windows.Forms.SaveFileDialog()
+        Me.btnLoadRLP = New System.Windows.Forms.Button()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.chkDataCriteria = New System.Windows.Forms.CheckBox()
+        Me.txtFilter = New System.Windows.Forms.TextBox()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.txtReportName = New System.Windows.Forms.TextBox()
+        Me.pnlInfo = New System.Windows.Forms.Panel()
+        Me.pgbRLP = New System.Windows.Forms.ProgressBar()
+        Me.lblMessage = New System.Windows.Forms.Label()
+        Me.btnStartReport = New System.Windows.Forms.Button()
+        Me.btnClose = New System.Windows.Forms.Button()
+        Me.chkEvalDDFunctions = New System.Windows.Forms.CheckBox()
+        Me.pnlInfo.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'Label1
+        '
+        resources.ApplyResources(Me.Label1, "Label1")
+        Me.Label1.Name = "Label1"
+        '
+        'optDBTable
+        '
+        resources.ApplyResources(Me.optDBTable, "optDBTable")
+        Me.optDBTable.Name = "optDBTable"
+        '
+        'optDbDatadict
+        '
+        resources.ApplyResources(Me.optDbDatadict, "optDbDatadict")
+        Me.optDbDatadict.Name = "optDbDatadict"
+        '
+        'Label2
+        '
+        resources.ApplyResources(Me.Label2, "Label2")
+        Me.Label2.Name = "Label2"
+        '
+        'btnNext
+        '
+        resources.ApplyResources(Me.btnNext, "btnNext")
+        Me.btnNext.Name = "btnNext"
+        '
+        'btnCancel
+        '
+        resources.ApplyResources(Me.btnCancel, "btnCancel")
+        Me.btnCancel.Name = "btnCancel"
+        '
+        'btnLoadRLP
+        '
+        resources.ApplyResources(Me.btnLoadRLP, "btnLoadRLP")
+        Me.btnLoadRLP.Name = "btnLoadRLP"
+        '
+        'Label3
+        '
+        resources.ApplyResources(Me.Label3, "Label3")
+        Me.Label3.Name = "Label3"
+        '
+        'chkDataCriteria
+        '
+        resources.ApplyResources(Me.chkDataCriteria, "chkDataCriteria")
+        Me.chkDataCriteria.Name = "chkDataCriteria"
+        '
+        'txtFilter
+        '
+        resources.ApplyResources(Me.txtFilter, "txtFilter")
+        Me.txtFilter.Name = "txtFilter"
+        '
+        'Label4
+        '
+        resources.ApplyResources(Me.Label4, "Label4")
+        Me.Label4.Name = "Label4"
+        '
+        'txtReportName
+        '
+        resources.ApplyResources(Me.txtReportName, "txtReportName")
+        Me.txtReportName.Name = "txtReportName"
+        '
+        'pnlInfo
+        '
+        resources.ApplyResources(Me.pnlInfo, "pnlInfo")
+        Me.pnlInfo.Controls.Add(Me.pgbRLP)
+        Me.pnlInfo.Controls.Add(Me.lblMessage)
+        Me.pnlInfo.Name = "pnlInfo"
+        '
+        'pgbRLP
+        '
+        resources.ApplyResources(Me.pgbRLP, "pgbRLP")
+        Me.pgbRLP.Name = "pgbRLP"
+        '
+        'lblMessage
+        '
+        resources.ApplyResources(Me.lblMessage, "lblMessage")
+        Me.lblMessage.Name = "lblMessage"
+        '
+        'btnStartReport
+        '
+        resources.ApplyResources(Me.btnStartReport, "btnStartReport")
+        Me.btnStartReport.Name = "btnStartReport"
+        '
+        'btnClose
+        '
+        resources.ApplyResources(Me.btnClose, "btnClose")
+        Me.btnClose.Name = "btnClose"
+        '
+        'chkEvalDDFunctions
+        '
+        resources.ApplyResources(Me.chkEvalDDFunctions, "chkEvalDDFunctions")
+        Me.chkEvalDDFunctions.Name = "chkEvalDDFunctions"
+        '
+        'ExportForm
+        '
+        resources.ApplyResources(Me, "$this")
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.optDBTable)
+        Me.Controls.Add(Me.optDbDatadict)
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.btnNext)
+        Me.Controls.Add(Me.btnCancel)
+        Me.Controls.Add(Me.btnLoadRLP)
+        Me.Controls.Add(Me.Label3)
+        Me.Controls.Add(Me.chkDataCriteria)
+        Me.Controls.Add(Me.txtFilter)
+        Me.Controls.Add(Me.Label4)
+        Me.Controls.Add(Me.txtReportName)
+        Me.Controls.Add(Me.pnlInfo)
+        Me.Controls.Add(Me.btnStartReport)
+        Me.Controls.Add(Me.btnClose)
+        Me.Controls.Add(Me.chkEvalDDFunctions)
+        Me.Name = "ExportForm"
+        Me.pnlInfo.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+
 End Class

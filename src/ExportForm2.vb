@@ -122,7 +122,7 @@ Public NotInheritable Class ExportForm2
         End If
 
         ' The main window is reloaded after the copy so that it reflects the written file.
-        HostModule.Forms.MainForm.ReloadDatabase()
+        HostModule.Forms.MainForm.RebuildTree()
         Me.Close()
 
     End Sub
@@ -211,7 +211,7 @@ Public NotInheritable Class ExportForm2
 
     Private Sub BtnSaveAs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TestButton.Click
 
-        With HostModule.Forms.MainForm.SaveFileDialog
+        With HostModule.Forms.MainForm.ExportDialog
             ' The dialog belongs to the main window, so settings left by earlier callers are reset
             ' first.
             .Reset()
@@ -223,9 +223,9 @@ Public NotInheritable Class ExportForm2
             .OverwritePrompt = True
         End With
 
-        If HostModule.Forms.MainForm.SaveFileDialog.ShowDialog() <> DialogResult.Cancel Then
+        If HostModule.Forms.MainForm.ExportDialog.ShowDialog() <> DialogResult.Cancel Then
 
-            Me.PathLabel.Text = HostModule.Forms.MainForm.SaveFileDialog.FileName
+            Me.PathLabel.Text = HostModule.Forms.MainForm.ExportDialog.FileName
 
         End If
 

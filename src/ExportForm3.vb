@@ -70,9 +70,9 @@ Public Class ExportForm3
             If DetailCheck.Checked Then
                 Dim sc() As String
                 If DetailOptionCheck.Checked Then
-                    sc = My.Forms.MainForm.GetFieldDefinitionChanges(AppHelpers.ColumnNames(IndexValue), MyString.ToString, String.Empty, String.Empty, String.Empty)
+                    sc = My.Forms.MainForm.GenerateInsertScripts(AppHelpers.ColumnNames(IndexValue), MyString.ToString, String.Empty, String.Empty, String.Empty)
                 Else
-                    sc = My.Forms.MainForm.GetFieldDefinitionChangesEx(AppHelpers.ColumnNames(IndexValue), MyString.ToString, String.Empty, String.Empty, String.Empty)
+                    sc = My.Forms.MainForm.BuildDelimitedRows(AppHelpers.ColumnNames(IndexValue), MyString.ToString, String.Empty, String.Empty, String.Empty)
                 End If
 
                 If sc.Length > 0 Then
@@ -80,7 +80,7 @@ Public Class ExportForm3
                 End If
             End If
             If cbGeometries.Checked Then
-                s = My.Forms.MainForm.GetIndexDefinition(AppHelpers.ColumnNames(IndexValue))
+                s = My.Forms.MainForm.FormatRows(AppHelpers.ColumnNames(IndexValue))
                 If s.Length > 0 Then
                     ' The text before the first comma of the first index row is the table name.
                     ' Each row keeps only the text after its first comma, so "T1, idx" becomes
@@ -95,7 +95,7 @@ Public Class ExportForm3
                 End If
             End If
             If SignatureCheck.Checked Then
-                s = My.Forms.MainForm.GetMemosChanges(AppHelpers.ColumnNames(IndexValue), MyString.ToString)
+                s = My.Forms.MainForm.GroupRowsByKey(AppHelpers.ColumnNames(IndexValue), MyString.ToString)
                 If s.Length > 0 Then
                     p.Append(String.Join(String.Empty, s))
                 End If
@@ -104,7 +104,7 @@ Public Class ExportForm3
             My.Computer.FileSystem.WriteAllText(PathTextBox.Text, p.ToString, True)
             p.Length = 0
             If ExtraCheck.Checked Then
-                s = My.Forms.MainForm.GetGeometryChanges(AppHelpers.ColumnNames(IndexValue), MyString.ToString)
+                s = My.Forms.MainForm.BuildGroupedLines(AppHelpers.ColumnNames(IndexValue), MyString.ToString)
                 If s.Length > 0 Then
                     ' Extra sections gather across all tables and go after the group delimiters at
                     ' the end.
@@ -114,7 +114,7 @@ Public Class ExportForm3
         Next
 
         If SummaryCheck.Checked Then
-            s = My.Forms.MainForm.ScriptGroupDelimiters(MyString.ToString)
+            s = My.Forms.MainForm.BuildObjectScripts(MyString.ToString)
             If Not s Is Nothing AndAlso s.Length > 0 Then
                 p.Append(String.Join(String.Empty, s))
             End If

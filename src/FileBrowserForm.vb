@@ -57,10 +57,10 @@ Partial Public NotInheritable Class FileBrowserForm
 
             Dim mainSDFViewer As New DeviceFileManager
 
-            mainSDFViewer.Filter(Me.SourceTextBox.Text.Trim)
+            mainSDFViewer.Filter = Me.SourceTextBox.Text.Trim
 
             Me.Cursor = Cursors.WaitCursor
-            mainSDFViewer.ListDeviceFiles("ONEVBWS32_FOUND")
+            mainSDFViewer.ListDeviceFiles(AppHelpers.Resources.GetString("ONEVBWS32_FOUND"))
             Me.Cursor = Cursors.Default
 
             ' An empty g_List still yields one empty entry, which is added to the list.
@@ -114,10 +114,10 @@ Partial Public NotInheritable Class FileBrowserForm
             dialog.Title = AppHelpers.Resources.GetString("SAVE_ONEVBWS32")
             dialog.InitialDirectory = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "SDF_FLDEXPORT")
 
-            dialog.DefaultExt = "EXTSDF"
+            dialog.DefaultExt = AppHelpers.Resources.GetString("EXTSDF")
             dialog.AddExtension = True
             dialog.FileName = IO.Path.GetFileName(macroPath)
-            dialog.Filter = "TYPEEXPORT_XML"
+            dialog.Filter = AppHelpers.Resources.GetString("TYPEEXPORT_XML")
 
 
             ' ------------------------------------------------------------------------------

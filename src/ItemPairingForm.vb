@@ -45,7 +45,7 @@ Public NotInheritable Class ItemPairingForm
     Private Sub Fill_ComboBox(cb As ComboBox, field As String)
         cb.BeginUpdate()
         cb.Items.Clear()
-        cb.Items.AddRange(HostModule.DatabaseAccess.Db.Select_Column_DISTINCT(field).ToArray)
+        cb.Items.AddRange(HostModule.DatabaseAccess.Current.GetColumnValues(field).ToArray)
         cb.Sorted = True
         cb.EndUpdate()
     End Sub
@@ -281,7 +281,7 @@ Public NotInheritable Class ItemPairingForm
         If LookupTextBox.Enabled Then Exit Sub
         Try
             Dim cmd = String.Concat(sql9, LookupTextBox.Text, sql_where_name, sqlEnd)
-            HostModule.DatabaseAccess.Db.Fill_DataSet(cmd, pairDataSet)
+            HostModule.DatabaseAccess.Current.FillDataSet(cmd, pairDataSet)
             Dim data_row = pairDataSet.Tables(0).Rows(0)
             RightCategoryComboBox.Text = data_row(taxon).ToString
             Header.AppendLine(String.Format(data_taxon_struct_name, QuoteIdentifier(data_row(taxon).ToString), QuoteIdentifier(LookupTextBox.Text)))
@@ -294,7 +294,7 @@ Public NotInheritable Class ItemPairingForm
             Next
             pairDataSet.Reset()
             cmd = String.Concat(sql10, LookupTextBox.Text, sql_where_name, sqlEnd)
-            HostModule.DatabaseAccess.Db.Fill_DataSet(cmd, pairDataSet)
+            HostModule.DatabaseAccess.Current.FillDataSet(cmd, pairDataSet)
             LeftCategoryComboBox.Text = pairDataSet.Tables(0).Rows(0)(type).ToString
             For Each component As DataRow In pairDataSet.Tables(0).Rows
                 LeftListBox.Items.Add(QuoteIdentifier(component([structure]).ToString))

@@ -189,7 +189,7 @@ Partial Public NotInheritable Class ListEditorForm
     End Sub
 
     Private Sub AddBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddButton.Click
-        Dim digfff As New ExportOptionsForm
+        Dim digfff As New ReportOptionsForm
         digfff.GetSourceLabel().Visible = False
         digfff.GetModeCombo().Visible = False
         digfff.GetSourceBox().Text = EditTextBox.Text

@@ -5,7 +5,7 @@ Public NotInheritable Class ListOrderForm
 
     Private Sub IOOrderDatabasesDialog_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.listKey = Me.KeyLabel.Text.Trim
-        Dim adbl As String() = My.Forms.MainForm.GetItemNames(Me.listKey)
+        Dim adbl As String() = My.Forms.MainForm.GetColumnValues(Me.listKey)
         Me.ItemsListBox.Items.AddRange(adbl)
         Me.MoveUpButton.Enabled = (Me.ItemsListBox.Items.Count > 1)
         Me.MoveDownButton.Enabled = (Me.ItemsListBox.Items.Count > 1)
@@ -55,16 +55,16 @@ Public NotInheritable Class ListOrderForm
             Me.CancelButton.Enabled = False
             Me.MoveUpButton.Enabled = False
             Me.MoveDownButton.Enabled = False
-            If My.Forms.MainForm.HasPendingChanges Then
+            If My.Forms.MainForm.IsModified Then
                 If System.Windows.Forms.MessageBox.Show(AppHelpers.Resources.GetString(CallerValidator.GetText(319861520)),
                                                         AppHelpers.Resources.GetString(CallerValidator.GetText(319861739)),
                                                         MessageBoxButtons.YesNo,
                                                         MessageBoxIcon.Question) = DialogResult.Yes Then
-                    My.Forms.MainForm.SaveChanges()
+                    My.Forms.MainForm.SaveData()
                 End If
-                My.Forms.MainForm.HasPendingChanges = False
-                My.Forms.MainForm.SaveButton.Enabled = False
-                My.Forms.MainForm.SaveMenuItem.Enabled = False
+                My.Forms.MainForm.IsModified = False
+                My.Forms.MainForm.GetApplyButton().Enabled = False
+                My.Forms.MainForm.GetDiscardButton().Enabled = False
             End If
             Me.Cursor = Windows.Forms.Cursors.WaitCursor
             AppHelpers.SyncTableSchema(Me.newOrder, Me.listKey)

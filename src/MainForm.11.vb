@@ -58,7 +58,7 @@ Partial Public NotInheritable Class MainForm
                 ' object.
                 SaveChangesIfModified()
                 CurrentFileName = GetFolderTree().SelectedNode.Text
-                Dim f As New ExportOptionsForm
+                Dim f As New ReportOptionsForm
                 f.GetNameTextBox().Text = CurrentFileName
                 f.GetOptionCheckA().Checked = True
                 f.ShowDialog()
@@ -150,7 +150,7 @@ Partial Public NotInheritable Class MainForm
     Private Sub AddEntry(ByVal sender As Object, ByVal e As EventArgs)
         SaveChangesIfModified()
 
-        Dim aInsertLayoutForm As New ExportOptionsForm
+        Dim aInsertLayoutForm As New ReportOptionsForm
 
         aInsertLayoutForm.GetNameTextBox().Text = CurrentFileName
         aInsertLayoutForm.GetOptionCheckA().Checked = True

@@ -522,7 +522,7 @@ Partial Public NotInheritable Class MainForm
     Private Sub ShowReplaceDialog2()
         SaveChangesIfModified()
 
-        Dim frm As New ExportOptionsForm
+        Dim frm As New ReportOptionsForm
         Try
             frm.GetTableLabel().Text = CurrentFileName
             frm.GetOptionCheckA().Checked = True

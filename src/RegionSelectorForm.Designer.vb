@@ -31,7 +31,6 @@ Partial Class RegionSelectorForm
         '
         'LanguageCombo
         '
-        Me.LanguageCombo.Items.AddRange(New Object() {resources.GetString("cbLngName.Items"), resources.GetString("cbLngName.Items1"), resources.GetString("cbLngName.Items2"), resources.GetString("cbLngName.Items3"), resources.GetString("cbLngName.Items4"), resources.GetString("cbLngName.Items5"), resources.GetString("cbLngName.Items6"), resources.GetString("cbLngName.Items7"), resources.GetString("cbLngName.Items8")})
         resources.ApplyResources(Me.LanguageCombo, "cbLngName")
         Me.LanguageCombo.Name = "cbLngName"
         '

@@ -216,27 +216,27 @@ Public NotInheritable Class ReportOptionsForm
         For dropConstraintLine = 0 To statements.GetUpperBound(0)
             statement = statements(dropConstraintLine).Trim
             If statement.Length > 0 Then
-                HostModule.DatabaseAccess.Current.ExecuteNonQuery(statement)
+                HostModule.DatabaseAccess.Current.ExecuteAndCount(statement)
             End If
         Next
         statements = Split(dropGroupBuilder.ToString, CallerValidator.GetString(319857878) & Environment.NewLine)
         For dropGroupLine = 0 To statements.GetUpperBound(0)
             statement = statements(dropGroupLine).Trim
             If statement.Length > 0 Then
-                HostModule.DatabaseAccess.Current.ExecuteNonQuery(statement)
+                HostModule.DatabaseAccess.Current.ExecuteAndCount(statement)
             End If
         Next
         statements = Split(dropIndexBuilder.ToString, CallerValidator.GetString(319857878) & Environment.NewLine)
         For dropIndexLine = 0 To statements.GetUpperBound(0)
             statement = statements(dropIndexLine).Trim
             If statement.Length > 0 Then
-                HostModule.DatabaseAccess.Current.ExecuteNonQuery(statement)
+                HostModule.DatabaseAccess.Current.ExecuteAndCount(statement)
             End If
         Next
 
         If primaryKeyName.Length > 0 Then
             statement = CallerValidator.GetString(319859739) & quotedTable & CallerValidator.GetString(319860204) & AppHelpers.QuoteIdentifier(primaryKeyName)
-            HostModule.DatabaseAccess.Current.ExecuteNonQuery(statement)
+            HostModule.DatabaseAccess.Current.ExecuteAndCount(statement)
         End If
 
         alterBuilder = New System.Text.StringBuilder
@@ -273,7 +273,7 @@ Public NotInheritable Class ReportOptionsForm
                     alterBuilder.Append(CallerValidator.GetString(319861340) & PathTextBox.Text.Trim())
                 End If
             End If
-            HostModule.DatabaseAccess.Current.ExecuteNonQuery(alterBuilder.ToString())
+            HostModule.DatabaseAccess.Current.ExecuteAndCount(alterBuilder.ToString())
 
             CallByName(AppHelpers.Connection, CallerValidator.GetString(319861280), CallType.Method)
         End If
@@ -284,7 +284,7 @@ Public NotInheritable Class ReportOptionsForm
                 alterBuilder.Clear()
                 alterBuilder.Append(CallerValidator.GetString(319859739) & quotedTable & CallerValidator.GetString(319860212) & quotedColumn)
                 alterBuilder.Append(CallerValidator.GetString(319861308) & CStr(Val(WidthTextBox.Text)) & CallerValidator.GetString(319857703) & CStr(Val(HeightTextBox.Text)) & CallerValidator.GetString(319858239))
-                HostModule.DatabaseAccess.Current.ExecuteNonQuery(alterBuilder.ToString())
+                HostModule.DatabaseAccess.Current.ExecuteAndCount(alterBuilder.ToString())
 
                 CallByName(AppHelpers.Connection, CallerValidator.GetString(319861280), CallType.Method)
             End If
@@ -293,18 +293,18 @@ Public NotInheritable Class ReportOptionsForm
         End If
 
         If AppHelpers.TempFolder.Length > 0 Then
-            HostModule.DatabaseAccess.Current.ExecuteNonQuery(AppHelpers.TempFolder)
+            HostModule.DatabaseAccess.Current.ExecuteAndCount(AppHelpers.TempFolder)
         End If
 
         If primaryKeyBuilder.Length > 0 Then
-            HostModule.DatabaseAccess.Current.ExecuteNonQuery(primaryKeyBuilder.ToString())
+            HostModule.DatabaseAccess.Current.ExecuteAndCount(primaryKeyBuilder.ToString())
         End If
 
         statements = Split(createGroupBuilder.ToString(), CallerValidator.GetString(319857878) & Environment.NewLine)
         For createGroupLine = 0 To statements.GetUpperBound(0)
             statement = statements(createGroupLine).Trim
             If statement.Length > 0 Then
-                HostModule.DatabaseAccess.Current.ExecuteNonQuery(statement)
+                HostModule.DatabaseAccess.Current.ExecuteAndCount(statement)
             End If
         Next
 
@@ -312,7 +312,7 @@ Public NotInheritable Class ReportOptionsForm
         For addConstraintLine = 0 To statements.GetUpperBound(0)
             statement = statements(addConstraintLine).Trim
             If statement.Length > 0 Then
-                HostModule.DatabaseAccess.Current.ExecuteNonQuery(statement)
+                HostModule.DatabaseAccess.Current.ExecuteAndCount(statement)
             End If
         Next
 
@@ -320,7 +320,7 @@ Public NotInheritable Class ReportOptionsForm
         For createIndexLine = 0 To statements.GetUpperBound(0)
             statement = statements(createIndexLine).Trim
             If statement.Length > 0 Then
-                HostModule.DatabaseAccess.Current.ExecuteNonQuery(statement)
+                HostModule.DatabaseAccess.Current.ExecuteAndCount(statement)
             End If
         Next
 
@@ -360,6 +360,52 @@ Public NotInheritable Class ReportOptionsForm
 
         End If
 
+    End Sub
+
+    ' The add-column and new-table callers reach the controls through these. The table goes into
+    ' TargetComboBox, the column name into NameTextBox; the check box is the null option.
+    Friend Function GetNameTextBox() As ComboBox
+        Return TargetComboBox
+    End Function
+
+    Friend Function GetTableLabel() As ComboBox
+        Return TargetComboBox
+    End Function
+
+    Friend Function GetModeCombo() As ComboBox
+        Return TargetComboBox
+    End Function
+
+    Friend Function GetSourceLabel() As Label
+        Return TitleLabel
+    End Function
+
+    Friend Function GetSourceBox() As TextBox
+        Return NameTextBox
+    End Function
+
+    Friend Function GetOptionCheckA() As CheckBox
+        Return IncludeDataCheckBox
+    End Function
+
+    ' The new-table caller also passes these options; this dialog has no control or statement
+    ' part for them, so they change nothing.
+    Friend Sub SetUseRawFormat(ByVal value As Boolean)
+    End Sub
+
+    Friend Sub SetIsExclusive(ByVal value As Boolean)
+    End Sub
+
+    Friend Sub SetIsOverride(ByVal value As Boolean)
+    End Sub
+
+    Friend Sub SetIsFixed(ByVal value As Boolean)
+    End Sub
+
+    Friend Sub SetIsLocked(ByVal value As Boolean)
+    End Sub
+
+    Friend Sub SetIsReadOnly(ByVal value As Boolean)
     End Sub
 
 End Class

@@ -39,6 +39,10 @@ Friend NotInheritable Class ResourceStrings
     resourceCulture = value
   End Sub
 
+  Friend Shared Function GetString(ByVal name As String) As String
+    Return GetResourceManager().GetString(name, resourceCulture)
+  End Function
+
   Friend Shared Function LocalizedText001() As String
     Return GetResourceManager().GetString(CallerValidator.DecryptString(319861520), resourceCulture)
   End Function

@@ -22,9 +22,9 @@ Partial Public NotInheritable Class SettingsForm
             .Save()
         End With
 
-        My.Forms.Edit1.SQLEdit.Font = Me.FontLabel.Font
+        My.Forms.MainForm.QueryTextBox.Font = Me.FontLabel.Font
 
-        My.Forms.Edit1.RTB.Font = Me.FontLabel.Font
+        My.Forms.MainForm.NotesBox.Font = Me.FontLabel.Font
 
         Close()
     End Sub

@@ -36,7 +36,7 @@ Public NotInheritable Class SystemReportForm
     ' password
     ReportTextBox.AppendText(AppHelpers.Resources.GetString("strPassword") & ": " & (AppHelpers.Message <> String.Empty).ToString & Environment.NewLine)
     ' balance threshold
-    ReportTextBox.AppendText(AppHelpers.Resources.GetString("strBalanceThreshold") & ": " & MainForm.MainStatusStrip.Items("BalanceThresholdStatusLabel").Text & Environment.NewLine)
+    ReportTextBox.AppendText(AppHelpers.Resources.GetString("strBalanceThreshold") & ": " & MainForm.StatusStrip1.Items("StatusLabel1").Text & Environment.NewLine)
 
     ' connection parameters of synchronized databases
     If syncTypeString = "MERGE_REPLICATION" _
@@ -63,7 +63,7 @@ Public NotInheritable Class SystemReportForm
     AppendSection(New Font("Arial", 12, FontStyle.Underline Or FontStyle.Bold, GraphicsUnit.Point), _
                   AppHelpers.Resources.GetString("strStructureOfDatabaseTables") & Environment.NewLine, _
                   HorizontalAlignment.Left, 0)
-    Dim tableNames As String() = MainForm.GetTableNames()
+    Dim tableNames As String() = MainForm.LoadNameList()
     Dim tabCount As Integer = tableNames.Length
     AppendSection(New Font("Arial", 10, FontStyle.Regular, GraphicsUnit.Point), _
                   Environment.NewLine & AppHelpers.Resources.GetString("strNumberOfTables") & (tabCount + 1) & Environment.NewLine & Environment.NewLine, _
@@ -72,12 +72,12 @@ Public NotInheritable Class SystemReportForm
       AppendSection(New Font("Arial", 12, FontStyle.Regular, GraphicsUnit.Point), _
                     AppHelpers.Resources.GetString("strTableName") & tableName & Environment.NewLine & Environment.NewLine, _
                     HorizontalAlignment.Left, 0)
-      Dim columns() As String = MainForm.GetColumnNames(tableName)
-      Dim columnDetails() As String = MainForm.GetColumnDetails(tableName)
+      Dim columns() As String = MainForm.GetColumnValues(tableName)
+      Dim columnDetails() As String = MainForm.BuildRowLines(tableName)
       ' Columns and details are paired by index, so GetColumnDetails must return at least as many
       ' entries as GetColumnNames, in the same order.
       For index = 0 To columns.GetUpperBound(0)
-        Dim pkString As String = If(MainForm.isPrimaryKeyField(tableName, columns(index)), AppHelpers.Resources.GetString("strYes"), AppHelpers.Resources.GetString("strNo"))
+        Dim pkString As String = If(MainForm.HasRecord(tableName, columns(index)), AppHelpers.Resources.GetString("strYes"), AppHelpers.Resources.GetString("strNo"))
         ReportTextBox.AppendText(pkString & ": " & columnDetails(index) & Environment.NewLine)
       Next
       AppendSection(New Font("Arial", 10, FontStyle.Regular, GraphicsUnit.Point), _
@@ -89,7 +89,7 @@ Public NotInheritable Class SystemReportForm
     AppendSection(New Font("Arial", 12, FontStyle.Underline Or FontStyle.Bold, GraphicsUnit.Point), _
                   Environment.NewLine & AppHelpers.Resources.GetString("strRelationshipsBetweenTables") & Environment.NewLine & Environment.NewLine, _
                   HorizontalAlignment.Left, 0)
-    Dim relationNamesArray As String() = MainForm.GetAllPrimaryForeignKeysNames()
+    Dim relationNamesArray As String() = MainForm.GetEntryLabels()
     For Each relationname As String In relationNamesArray
       ' Each entry must hold a comma, or tmp(1) throws; the second field "FOREIGN KEY" marks the
       ' child side and any other value the parent side.
@@ -106,7 +106,7 @@ Public NotInheritable Class SystemReportForm
     AppendSection(New Font("Arial", 12, FontStyle.Underline Or FontStyle.Bold, GraphicsUnit.Point), _
                   Environment.NewLine & AppHelpers.Resources.GetString("strTriggers") & Environment.NewLine & Environment.NewLine, _
                   HorizontalAlignment.Left, 0)
-    Dim triggers As String() = MainForm.GetAllTriggerNames()
+    Dim triggers As String() = MainForm.LoadFormattedItems()
     For Each name As String In triggers
       ' Only the first comma-separated field is printed.
       Dim tmp = name.Split(","c)

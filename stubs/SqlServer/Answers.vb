@@ -9,8 +9,11 @@
 '   SELECT name AS <alias> FROM master.dbo.sysdatabases WHERE dbid > <n> ORDER BY name
 '       (master, tempdb, model, msdb are ids 1 to 4; the .db files follow in name order)
 '   the queries of SqlConnection.GetSchema("Tables" / "Indexes" / "IndexColumns" / "ForeignKeys"),
-'       with their restrictions; Indexes and IndexColumns rows also carry PRIMARY_KEY ("YES"/"NO")
-'       and INDEX_TYPE (1 clustered, 2 nonclustered), which the screen reads
+'       with their restrictions (Mono's SqlClient sends INFORMATION_SCHEMA.TABLES,
+'       sys.sp_indexes_managed, sys.sp_indexcolumns_managed and INFORMATION_SCHEMA.TABLE_CONSTRAINTS).
+'       Beyond SQL Server's columns, Indexes and IndexColumns rows carry PRIMARY_KEY ("YES"/"NO"),
+'       and IndexColumns rows INDEX_TYPE (the key column's system type id, as KeyType; 241 would be
+'       xml): the screen reads these two names, which a real server does not return
 '   [EXEC] dbo.sj_FieldList1 '<table>'   one row per column: COLUMN_NAME, DATA_TYPE, IS_NULLABLE,
 '       COLUMN_DEFAULT, CHARACTER_MAXIMUM_LENGTH (-1 for max), NUMERIC_PRECISION, NUMERIC_SCALE,
 '       ORDINAL_POSITION, IS_IDENTITY (0/1), IDENTITY_SEED, IDENTITY_INCREMENT

@@ -94,6 +94,7 @@ Friend Class Session
                             ' connection reset requested by the pool: back to the login database
                             Database = loginDatabase
                             w.EnvChangeBytes(18, New Byte() {}, New Byte() {})
+                            Program.Log("[{0}] connection reset", spid)
                         End If
                         If type = &H1 Then Batch(msg, w) Else Rpc(msg, w)
                         Send(w.ToArray())
@@ -279,7 +280,9 @@ Friend Class Session
         Dim sql = Encoding.Unicode.GetString(msg, start, msg.Length - start)
         Program.Log("[{0}] {1} BATCH {2}", spid, Database, sql)
         Try
+            Dim before = Database
             Dim results = Answers.Execute(Me, sql, New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase))
+            If Database <> before Then w.EnvChange(1, Database, before)
             For i = 0 To results.Count - 1
                 w.Result(results(i))
                 w.Done(&HFD, TdsWriter.DONE_COUNT Or If(i < results.Count - 1, TdsWriter.DONE_MORE, 0), TdsWriter.CMD_SELECT, results(i).Rows.Count)
@@ -324,7 +327,9 @@ Friend Class Session
             End If
             Program.Log("[{0}] {1} RPC {2}: {3} | {4}", spid, Database, name, sql,
                         String.Join(", ", prms.Where(Function(p) p.Key <> "@stmt" AndAlso p.Key <> "@params").Select(Function(p) p.Key & "=" & If(TypeOf p.Value Is DBNull, "NULL", "'" & Convert.ToString(p.Value) & "'"))))
+            Dim before = Database
             Dim results = Answers.Execute(Me, sql, prms)
+            If Database <> before Then w.EnvChange(1, Database, before)
             For Each rs In results
                 w.Result(rs)
                 w.Done(&HFF, TdsWriter.DONE_COUNT Or TdsWriter.DONE_MORE, TdsWriter.CMD_SELECT, rs.Rows.Count)

@@ -1,0 +1,102 @@
+Imports System.Collections.Concurrent
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+' What the tests share: one UI thread for every form (My.Forms keeps one main form per thread, and
+' the program's code reaches it through HostModule.Forms), and a way to answer the modal dialogs
+' and message boxes the code under test opens.
+Public Module TestSupport
+    Private ReadOnly Work As New BlockingCollection(Of Action)
+    Private ReadOnly UiThread As Thread = StartUiThread()
+
+    Private Function StartUiThread() As Thread
+        Dim t As New Thread(Sub()
+                                For Each item As Action In Work.GetConsumingEnumerable()
+                                    item()
+                                Next
+                            End Sub) With {.IsBackground = True}
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        Return t
+    End Function
+
+    ''' <summary>
+    ''' Runs action on the UI thread and waits for it (two minutes at most); an exception it throws
+    ''' is thrown here.
+    ''' </summary>
+    Public Sub OnUi(ByVal action As Action)
+        Dim failure As Exception = Nothing
+        Dim done As New ManualResetEventSlim()
+        Work.Add(Sub()
+                     Try
+                         action()
+                     Catch ex As Exception
+                         failure = ex
+                     Finally
+                         done.Set()
+                     End Try
+                 End Sub)
+        If Not done.Wait(TimeSpan.FromMinutes(2)) Then Throw New TimeoutException("The UI thread did not finish.")
+        If failure IsNot Nothing Then Throw New TargetInvocationException(failure.Message, failure)
+    End Sub
+
+    ''' <summary>
+    ''' Runs action (on the UI thread, inside OnUi). Each modal form or message box that opens
+    ''' meanwhile is handed to answer, which fills it and closes it; without answer it is closed.
+    ''' Returns what each one said: a message box's message, any other form's caption.
+    ''' </summary>
+    Public Function Answering(ByVal action As Action, Optional ByVal answer As Action(Of Form) = Nothing) As List(Of String)
+        Dim seen As New List(Of String)
+        Dim handled As New HashSet(Of Form)
+        Dim ticker As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler ticker.Tick, Sub()
+                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                        If f.Modal AndAlso f.Visible AndAlso handled.Add(f) Then
+                                            seen.Add(MessageOf(f))
+                                            If answer Is Nothing Then f.Close() Else answer(f)
+                                        End If
+                                    Next
+                                End Sub
+        ticker.Start()
+        Try
+            action()
+        Finally
+            ticker.Stop()
+            ticker.Dispose()
+        End Try
+        Return seen
+    End Function
+
+    ''' <summary>
+    ''' The message of a message box (Mono keeps it in a private field), or a form's caption.
+    ''' </summary>
+    Public Function MessageOf(ByVal f As Form) As String
+        Dim field As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Return If(field IsNot Nothing, CStr(field.GetValue(f)), f.Text)
+    End Function
+
+    ''' <summary>
+    ''' The main window as My.Application creates it, shown and loaded (call inside OnUi). The
+    ''' settings start from their defaults, as on a fresh machine; the engine stand-in is found
+    ''' next to the tests.
+    ''' </summary>
+    Public Function ShowMainForm(Optional ByVal answer As Action(Of Form) = Nothing) As Global.SDFviewer.MainForm
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Dim main As Global.SDFviewer.MainForm = Global.SDFviewer.My.MyProject.Forms.MainForm
+        Answering(Sub()
+                      main.Show()
+                      Application.DoEvents()
+                  End Sub, answer)
+        Return main
+    End Function
+
+    ''' <summary>
+    ''' Closes the main window so the next ShowMainForm makes a new one.
+    ''' </summary>
+    Public Sub CloseMainForm()
+        Answering(Sub() Global.SDFviewer.My.MyProject.Forms.MainForm.Close())
+        Global.SDFviewer.My.MyProject.Forms.MainForm = Nothing
+    End Sub
+End Module
