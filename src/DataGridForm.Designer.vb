@@ -42,7 +42,7 @@ Partial Class DataGridForm
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.Controls.Add(Me.DataGrid)
         Me.MinimizeBox = False
-        Me.Name = "DataGridForm"
+        Me.Name = "ResultView"
         CType(Me.DataGrid, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 

@@ -850,6 +850,38 @@ Public NotInheritable Class DiagramForm
 
     End Function
 
+    ' Write the tables and their relations to an image file, drawn as on a printed page
+    Private Sub PanelImage(ByVal canvas As Panel, ByVal fileName As String, ByVal format As Imaging.ImageFormat)
+
+        ' Locations are relative to the scroll position, so it is added back, as when saving.
+        Dim shiftX As Integer = -canvas.AutoScrollPosition.X
+        Dim shiftY As Integer = -canvas.AutoScrollPosition.Y
+        Dim imageWidth As Integer = canvas.ClientSize.Width
+        Dim imageHeight As Integer = canvas.ClientSize.Height
+        For Each schemaControl As ItemPanel In canvas.Controls.OfType(Of ItemPanel)()
+            imageWidth = Math.Max(imageWidth, schemaControl.Right + shiftX + 50)
+            imageHeight = Math.Max(imageHeight, schemaControl.Bottom + shiftY + 50)
+        Next
+
+        Using picture As New Bitmap(imageWidth, imageHeight)
+            Using drawing As Graphics = Graphics.FromImage(picture)
+                drawing.Clear(Color.White)
+                Dim BorderPen As New Pen(Color.Black, 1)
+                Dim BorderOthersPen As New Pen(Color.Gray, 1)
+                If Relationships IsNot Nothing Then
+                    For Each relationshipEntries As Relation In Me.Relationships
+                        DrawRelationships(drawing, relationshipEntries, shiftX, shiftY, BorderPen)
+                    Next
+                End If
+                For Each schemaControl As ItemPanel In canvas.Controls.OfType(Of ItemPanel)()
+                    Draw(drawing, schemaControl, shiftX, shiftY, New SolidBrush(SchemaHighligthColor), New SolidBrush(Color.BlanchedAlmond), BorderPen, BorderOthersPen, New SolidBrush(Color.Black))
+                Next
+            End Using
+            picture.Save(fileName, format)
+        End Using
+
+    End Sub
+
     Private Sub SaveItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveItem.Click
 
         ' Show the save dialog box and then save the current layout or an image of it
@@ -1309,3 +1341,11 @@ Public NotInheritable Class DiagramForm
     End Structure
 
 End Class
+
+Friend Module ArrayUtil
+
+    Function HasItems(Of T)(ByVal items As T()) As Boolean
+        Return items IsNot Nothing AndAlso items.Length > 0
+    End Function
+
+End Module

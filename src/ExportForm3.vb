@@ -65,6 +65,8 @@ Public Class ExportForm3
             ExportProgress.Value += 1
             p.Append("<dbdef name = " & AppHelpers.QuoteIdentifier(PageList.Items(IndexValue).ToString) & ">")
             s = AppHelpers.BuildRowStrings(AppHelpers.ColumnNames(IndexValue), String.Empty, String.Empty)
+            ' Nothing after BuildRowStrings' own message (no open database): what was built is written.
+            If s Is Nothing Then Exit For
             p.Append(String.Join(", ", s))
             p.Append(")").Append(MyString.ToString)
             If DetailCheck.Checked Then

@@ -5,6 +5,17 @@ Public NotInheritable Class ItemPairingForm
     Private ReadOnly properties(3) As String
     Private Header As New StringBuilder
     Private ReadOnly pairDataSet As New DataSet
+    ' Names the code reads that nothing declared. The two menu tokens only have to differ. The
+    ' statement parts, column names and the four rule values stand nowhere in the code: they are
+    ' hidden strings and left blank.
+    Private Shared ReadOnly NL As String = Environment.NewLine
+    Private NotInheritable Class s
+        Friend Const left As String = "left", right As String = "right", warning As String = "Warning"
+    End Class
+    Private Const sql9 As String = "", sql10 As String = "", sql_where_name As String = "", sqlEnd As String = ""
+    Private Const data_taxon_struct As String = "", data_taxon_struct_name As String = ""
+    Private Const taxon As String = "", [structure] As String = "", source_structure As String = "", structure_calced As String = "", [type] As String = ""
+    Private Const original_structure As String = "", p2d_structure As String = "", zero_h_structure As String = "", all_h_structure As String = ""
     Private Sub OkButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OkButton.Click
         Dim leftItems = String.Join(NL, LeftListBox.Items.Cast(Of String))
         Dim rightItems = String.Join(NL, RightListBox.Items.Cast(Of String))

@@ -41,7 +41,7 @@ Partial Public NotInheritable Class MainForm
 
                     ' Runs on success and failure alike, showing the path that was kept or
                     ' cleared.
-                    StatusStrip1.Items("StatusLabel2").Text = AppHelpers.DatabasePath
+                    StatusStrip1.Items(CallerValidator.brl(319821103)).Text = AppHelpers.DatabasePath
                 End Try
             End If
         End If

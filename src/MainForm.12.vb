@@ -214,7 +214,7 @@ Partial Public NotInheritable Class MainForm
             Return Nothing
         End Try
     End Function
-    Private Sub ClearEditors(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ClearEditors(ByVal sender As Object, ByVal e As EventArgs) Handles RefreshButton.Click, MenuItem26.Click
         QueryTextBox.Text = String.Empty
         GetStatusLabel().Text = String.Empty
     End Sub
@@ -236,7 +236,7 @@ Partial Public NotInheritable Class MainForm
 
         t.ShowDialog()
     End Sub
-    Private Sub SaveScriptFile(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub SaveScriptFile(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem16.Click
         ' save sql text to file
         Try
             Dim savescript As SaveFileDialog = GetExportDialog()
@@ -269,7 +269,7 @@ Partial Public NotInheritable Class MainForm
             MessageBox.Show(ex.Message)
         End Try
     End Sub
-    Private Sub OpenScriptFile(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OpenScriptFile(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem17.Click
         Try
             Dim loadscript As OpenFileDialog = OpenFileDialog1
             loadscript.FileName = String.Empty

@@ -54,7 +54,7 @@ Partial Public NotInheritable Class MainForm
         frm.ShowDialog()
     End Sub
 
-    Private Sub OnCutClick(sender As Object, e As EventArgs)
+    Private Sub OnCutClick(sender As Object, e As EventArgs) Handles MenuItem30.Click
         ' Clipboard calls can throw when another process holds the clipboard, and such failures
         ' are ignored.
         Try
@@ -72,7 +72,7 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
 
-    Private Sub OnCopyClick(sender As Object, e As EventArgs)
+    Private Sub OnCopyClick(sender As Object, e As EventArgs) Handles MenuItem32.Click
         Try
             If AppHelpers.IsEnabledFlag Then
                 CopySelectionQuoted()
@@ -83,7 +83,7 @@ Partial Public NotInheritable Class MainForm
         End Try
     End Sub
 
-    Private Sub OnPasteClick(sender As Object, e As EventArgs)
+    Private Sub OnPasteClick(sender As Object, e As EventArgs) Handles MenuItem29.Click
         Try
             ' Only text is pasted, and any other clipboard format is ignored.
             If System.Windows.Forms.Clipboard.ContainsText() Then
@@ -93,7 +93,7 @@ Partial Public NotInheritable Class MainForm
         End Try
     End Sub
 
-    Private Sub OnEditMenuOpening(sender As Object, e As CancelEventArgs)
+    Private Sub OnEditMenuOpening(sender As Object, e As CancelEventArgs) Handles ContextMenu5.Opening
         ' Items are found by key, and their state is refreshed each time the menu opens.
         ContextMenu5.Items(My.Resources.strRes319817267).Enabled = QueryTextBox.UndoEnabled
         ContextMenu5.Items(My.Resources.strRes319831926).Enabled = QueryTextBox.RedoEnabled
@@ -101,11 +101,11 @@ Partial Public NotInheritable Class MainForm
         ContextMenu5.Items(My.Resources.strRes319831862).Enabled = System.Windows.Forms.Clipboard.ContainsText()
     End Sub
 
-    Private Sub OnUndoClick(sender As Object, e As EventArgs)
+    Private Sub OnUndoClick(sender As Object, e As EventArgs) Handles MenuItem33.Click
         QueryTextBox.Undo()
     End Sub
 
-    Private Sub OnRedoClick(sender As Object, e As EventArgs)
+    Private Sub OnRedoClick(sender As Object, e As EventArgs) Handles MenuItem31.Click
         QueryTextBox.Redo()
     End Sub
 
@@ -463,15 +463,15 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub OnSelectAllClick(sender As Object, e As EventArgs)
+    Private Sub OnSelectAllClick(sender As Object, e As EventArgs) Handles MenuItem28.Click
         QueryTextBox.SelectAll()
     End Sub
 
-    Private Sub OnFindClick(sender As Object, e As EventArgs)
+    Private Sub OnFindClick(sender As Object, e As EventArgs) Handles MenuItem18.Click
         QueryTextBox.ShowFindDialog()
     End Sub
 
-    Private Sub OnReplaceClick2(sender As Object, e As EventArgs)
+    Private Sub OnReplaceClick2(sender As Object, e As EventArgs) Handles MenuItem21.Click
         QueryTextBox.ShowReplaceDialog()
     End Sub
 

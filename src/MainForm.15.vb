@@ -474,7 +474,7 @@ Partial Public NotInheritable Class MainForm
         diag.ShowDialog()
     End Sub
 
-    Private Sub OnContextMenuMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub OnContextMenuMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles QueryTextBox.MouseUp
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Try
                 ContextMenu5.Show(CType(sender, Control), e.Location)
@@ -484,7 +484,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub OnEditorVisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnEditorVisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles QueryTextBox.VisibleRangeChangedDelayed
         Me.HighlightVisibleLines()
     End Sub
 
@@ -524,7 +524,7 @@ Partial Public NotInheritable Class MainForm
 
     End Sub
 
-    Private Sub OnEditorDragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub OnEditorDragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles QueryTextBox.DragEnter
         If e.Data.GetDataPresent(DataFormats.Text) Then
             ' Only plain text drops are accepted.
             e.Effect = DragDropEffects.Copy
@@ -534,7 +534,7 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
 
-    Private Sub UpdateButtonStates(ByVal sender As Object, ByVal e As TextChangedEventArgs)
+    Private Sub UpdateButtonStates(ByVal sender As Object, ByVal e As TextChangedEventArgs) Handles QueryTextBox.TextChanged
 
         ' More than 5 characters enables both buttons, and 5 or fewer disables them.
         If QueryTextBox.Text.Length > 5 Then
@@ -547,11 +547,11 @@ Partial Public NotInheritable Class MainForm
 
     End Sub
 
-    Private Sub OnEditorTextChangedHighlight(ByVal sender As Object, ByVal e As TextChangedEventArgs)
+    Private Sub OnEditorTextChangedHighlight(ByVal sender As Object, ByVal e As TextChangedEventArgs) Handles QueryTextBox.TextChanged
         Me.HighlightVisibleLines()
     End Sub
 
-    Private Sub OnExecuteScriptClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnExecuteScriptClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles RecentFile4Item.Click
 
 
         Try

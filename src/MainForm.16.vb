@@ -120,7 +120,7 @@ Partial Public NotInheritable Class MainForm
             End If
         End If
     End Sub
-    Private Sub PasteIntoEditor(sender As Object, e As EventArgs)
+    Private Sub PasteIntoEditor(sender As Object, e As EventArgs) Handles MenuItem20.Click
         ' With nothing selected the whole text is taken. The quoted copy then replaces the
         ' selection through the clipboard, overwriting what the clipboard held.
         If QueryTextBox.SelectedText.Length = 0 Then
@@ -175,7 +175,7 @@ Partial Public NotInheritable Class MainForm
         Return notEqual.ToArray()
     End Function
 
-    Private Sub HandleCtrlShortcuts(sender As Object, e As KeyEventArgs)
+    Private Sub HandleCtrlShortcuts(sender As Object, e As KeyEventArgs) Handles QueryTextBox.KeyDown
         If e.Control Then
             If (e.KeyCode.ToString = CallerValidator.Decrypt(319833534)) Then
                 ' Handled stops the text box from also processing the key.

@@ -261,9 +261,9 @@ Partial Public NotInheritable Class MainForm
                                 ";Max Database Size=" + AppHelpers.LastVersion + ";"
             If sFilePath = String.Empty Then
                 ' Icon 9 marks a database without a password and icon 10 one with a password.
-                StatusStrip1.Items("PasswordStatusLabel").Image = GetTreeIcons().Images(9)
+                StatusStrip1.Items(CallerValidator.brl(319821292)).Image = GetTreeIcons().Images(9)
             Else
-                StatusStrip1.Items("PasswordStatusLabel").Image = GetTreeIcons().Images(10)
+                StatusStrip1.Items(CallerValidator.brl(319821292)).Image = GetTreeIcons().Images(10)
             End If
         Catch
         End Try
@@ -350,7 +350,7 @@ Partial Public NotInheritable Class MainForm
             ' These steps run even if the upgrade failed, so the path shown and remembered is
             ' always the copy.
             Windows.Forms.Application.DoEvents()
-            StatusStrip1.Items("StatusLabel2").Text = AppHelpers.DatabasePath
+            StatusStrip1.Items(CallerValidator.brl(319821103)).Text = AppHelpers.DatabasePath
             UpdateFileSizeLabel()
             ' The saved path is what the next session reopens.
             My.Settings.filename = AppHelpers.DatabasePath

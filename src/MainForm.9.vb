@@ -6,7 +6,7 @@ Partial Public NotInheritable Class MainForm
 
 #Region "SQL command"
 
-    Private Sub RunQuery(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub RunQuery(ByVal sender As Object, ByVal e As System.EventArgs) Handles CancelButton.Click
 
         ' With license state 1 and fewer than 5 days left, the modal notice must be closed before
         ' the query runs.
@@ -41,12 +41,12 @@ Partial Public NotInheritable Class MainForm
             ' before any lookup so values can be entered.
             If columns.Count > 0 AndAlso Not columns.Contains(":QUERY") Then
                 Dim tableName As String = IO.Path.GetFileName(AppHelpers.DatabasePath)
-                HostModule.Forms.ParamsForm.SetData(columns)
-                HostModule.Forms.ParamsForm.SetData(tableName)
+                HostModule.Forms.ParamsForm.SetValues(columns)
+                HostModule.Forms.ParamsForm.SetFilter(tableName)
                 HostModule.Forms.ParamsForm.ShowDialog()
 
                 For Each s As String In columns
-                    Dim selectStr As String = "queryid=" & tableName & " AND column='" & s & "'"
+                    Dim selectStr As String = "param='" & tableName & "' AND paramkey='" & s & "'"
                     ' Select(...)(0) throws when no row matches a token. The outer Catch then
                     ' shows the message and no statement runs.
                     Dim name As String = CStr(AppHelpers.SchemaSet.Tables(CallerValidator.DecodeString(319867660)).Select(selectStr)(0)(CallerValidator.DecodeString(319843552)))

@@ -806,7 +806,7 @@ Partial Class MainForm
             Or System.Windows.Forms.ToolStripStatusLabelBorderSides.Right) _
             Or System.Windows.Forms.ToolStripStatusLabelBorderSides.Bottom), System.Windows.Forms.ToolStripStatusLabelBorderSides)
         Me.StatusLabel1.BorderStyle = System.Windows.Forms.Border3DStyle.SunkenInner
-        Me.StatusLabel1.Name = "StatusLabel1"
+        Me.StatusLabel1.Name = CallerValidator.brl(319821136)
         '
         'StatusLabel2
         '
@@ -817,13 +817,13 @@ Partial Class MainForm
         Me.StatusLabel2.BorderStyle = System.Windows.Forms.Border3DStyle.SunkenInner
         Me.StatusLabel2.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
         Me.StatusLabel2.MergeIndex = 2
-        Me.StatusLabel2.Name = "StatusLabel2"
+        Me.StatusLabel2.Name = CallerValidator.brl(319821103)
         Me.StatusLabel2.Spring = True
         '
         'StatusLabel3
         '
         resources.ApplyResources(Me.StatusLabel3, "StatusLabel3")
-        Me.StatusLabel3.Name = "StatusLabel3"
+        Me.StatusLabel3.Name = CallerValidator.brl(319821292)
         '
         'ProgressBar1
         '
@@ -833,7 +833,7 @@ Partial Class MainForm
         'StatusLabel4
         '
         resources.ApplyResources(Me.StatusLabel4, "StatusLabel4")
-        Me.StatusLabel4.Name = "StatusLabel4"
+        Me.StatusLabel4.Name = CallerValidator.brl(319825250)
         '
         'MenuItem16
         '
@@ -941,7 +941,7 @@ Partial Class MainForm
         'MenuItem29
         '
         resources.ApplyResources(Me.MenuItem29, "MenuItem29")
-        Me.MenuItem29.Name = "MenuItem29"
+        Me.MenuItem29.Name = My.Resources.strRes319831862
         '
         'Separator10
         '
@@ -956,7 +956,7 @@ Partial Class MainForm
         'MenuItem31
         '
         resources.ApplyResources(Me.MenuItem31, "MenuItem31")
-        Me.MenuItem31.Name = "MenuItem31"
+        Me.MenuItem31.Name = My.Resources.strRes319831926
         '
         'MenuItem32
         '
@@ -966,7 +966,7 @@ Partial Class MainForm
         'MenuItem33
         '
         resources.ApplyResources(Me.MenuItem33, "MenuItem33")
-        Me.MenuItem33.Name = "MenuItem33"
+        Me.MenuItem33.Name = My.Resources.strRes319817267
         '
         'StatusStrip1
         '

@@ -28,7 +28,7 @@ Public Class ParamsForm
 
             Dim bs As New BindingSource()
             Dim dt = AppHelpers.SchemaSet.Tables("sdfparam")
-            Dim keys = From row As DataRow In dt.Rows Where row("param").ToString = GetFilter() Select row("paramkey").ToString
+            Dim keys = From row As DataRow In dt.Rows Where row("param").ToString = GetFilter() Select key = row("paramkey").ToString
             Dim existingKeys = New HashSet(Of String)(keys)
             ' Duplicate requested names collapse here, so each missing name adds one row with an
             ' empty value and existing values are kept.

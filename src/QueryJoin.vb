@@ -11,41 +11,41 @@ Public Class QueryJoin
         Else
             ' A new join is appended one slot past the current upper bound. With joins 0 to 2
             ' present, it goes in at index 3.
-            IndexToUse = myData.myJoins.GetUpperBound(0) + 1
-            ReDim Preserve myData.myJoins(IndexToUse)
+            IndexToUse = AppHelpers.TableInfos.GetUpperBound(0) + 1
+            ReDim Preserve AppHelpers.TableInfos(IndexToUse)
         End If
 
         ' Readonly False is the live state, so saving a join that was marked deleted brings it
         ' back.
-        myData.myJoins(IndexToUse).Readonly = False
-        myData.myJoins(IndexToUse).Connector = CBoperator.Text
+        AppHelpers.TableInfos(IndexToUse).IsNullable = False
+        AppHelpers.TableInfos(IndexToUse).DataType = CBoperator.Text
 
         ' Each checkbox means that table keeps its unmatched rows. The four combinations map to
         ' the four join types.
         If ChkTable1.Checked = False And ChkTable2.Checked = False Then
-            myData.myJoins(IndexToUse).JoinType = "INNER JOIN"
+            AppHelpers.TableInfos(IndexToUse).DefaultValue = "INNER"
         End If
         If ChkTable1.Checked = True And ChkTable2.Checked = False Then
-            myData.myJoins(IndexToUse).JoinType = "LEFT JOIN"
+            AppHelpers.TableInfos(IndexToUse).DefaultValue = "LEFT"
         End If
         If ChkTable1.Checked = False And ChkTable2.Checked = True Then
-            myData.myJoins(IndexToUse).JoinType = "RIGHT OUTER JOIN"
+            AppHelpers.TableInfos(IndexToUse).DefaultValue = "RIGHT"
         End If
         If ChkTable1.Checked = True And ChkTable2.Checked = True Then
-            myData.myJoins(IndexToUse).JoinType = "FULL OUTER JOIN"
+            AppHelpers.TableInfos(IndexToUse).DefaultValue = "FULL"
         End If
-        myData.myJoins(IndexToUse).Table1 = CBtable1.Text
-        myData.myJoins(IndexToUse).Table2 = CBtable2.Text
+        AppHelpers.TableInfos(IndexToUse).Description = CBtable1.Text
+        AppHelpers.TableInfos(IndexToUse).Expression = CBtable2.Text
         Dim x As Integer
         ' Columns are copied in list order, so entry x of Table1cols pairs with entry x of
         ' Table2cols.
-        ReDim myData.myJoins(IndexToUse).Table1cols(LeftCols.Items.Count - 1)
+        ReDim AppHelpers.TableInfos(IndexToUse).KeyColumns(LeftCols.Items.Count - 1)
         For x = 0 To LeftCols.Items.Count - 1
-            myData.myJoins(IndexToUse).Table1cols(x) = CStr(LeftCols.Items(x))
+            AppHelpers.TableInfos(IndexToUse).KeyColumns(x) = CStr(LeftCols.Items(x))
         Next
-        ReDim myData.myJoins(IndexToUse).Table2cols(RightCols.Items.Count - 1)
+        ReDim AppHelpers.TableInfos(IndexToUse).ForeignColumns(RightCols.Items.Count - 1)
         For x = 0 To RightCols.Items.Count - 1
-            myData.myJoins(IndexToUse).Table2cols(x) = CStr(RightCols.Items(x))
+            AppHelpers.TableInfos(IndexToUse).ForeignColumns(x) = CStr(RightCols.Items(x))
         Next
         Me.Close()
     End Sub
@@ -53,8 +53,8 @@ Public Class QueryJoin
         CBtable1.Items.Clear()
         CBtable2.Items.Clear()
         ' Both combos get the same list, so a table can be joined to itself.
-        If myData.TableNames Is Nothing = False Then
-            For Each t As String In myData.TableNames
+        If AppHelpers.SelectedTables Is Nothing = False Then
+            For Each t As String In AppHelpers.SelectedTables
                 CBtable1.Items.Add(t)
                 CBtable2.Items.Add(t)
             Next
@@ -62,7 +62,7 @@ Public Class QueryJoin
     End Sub
     Private Sub LoadColnames(ByVal TableName As String)
         ' ColNames is shared by both sides and is overwritten on every call.
-        ColNames = SqcModule.GetColNames(TableName)
+        ColNames = HostModule.DatabaseAccess.Current.GetColumnValues(TableName)
     End Sub
     Private Sub CBtable1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CBtable1.SelectedIndexChanged
         LoadLeftCols()
@@ -78,7 +78,7 @@ Public Class QueryJoin
         End If
         ' Changing the table discards the chosen columns, and the following call then disables OK.
         LeftCols.Items.Clear()
-        ChkTable1.Text = rm.GetString("Lsrc") & CBtable1.Text
+        ChkTable1.Text = AppHelpers.Resources.GetString("Lsrc") & CBtable1.Text
         CBtable2_SelectedIndexChanged()
     End Sub
 
@@ -96,7 +96,7 @@ Public Class QueryJoin
             CBcolumn2.SelectedIndex = 0
         End If
         RightCols.Items.Clear()
-        ChkTable2.Text = rm.GetString("Lsrc") & CBtable2.Text
+        ChkTable2.Text = AppHelpers.Resources.GetString("Lsrc") & CBtable2.Text
         ' Calls the parameterless overload, which only updates OK, not the event handler above.
         CBtable2_SelectedIndexChanged()
     End Sub
@@ -257,7 +257,7 @@ Public Class QueryJoin
 
     Private Sub ButDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButDelete.Click
         ' Deleting only sets Readonly. The entry stays in myJoins, so other indexes do not shift.
-        myData.myJoins(JoinIndex).Readonly = True
+        AppHelpers.TableInfos(JoinIndex).IsNullable = True
         Me.Close()
     End Sub
 End Class

@@ -206,7 +206,7 @@ Public NotInheritable Class QueryWizardForm
                     newPanel.SetTitle(AppHelpers.SelectedTables(i))
                     clickedPanelItem = newPanel
 
-                    fields = HostModule.DatabaseAccess.GetInstance().GetTableFields(AppHelpers.SelectedTables(i))
+                    fields = HostModule.DatabaseAccess.Current.GetColumnValues(AppHelpers.SelectedTables(i))
                     ' Item 0 is always "* (all columns)", so panel row indexes are column indexes
                     ' + 1. Its flag stays False because the loop below starts at 1.
                     AppHelpers.InsertAt(fields, 0, "* (all columns)")
@@ -215,7 +215,7 @@ Public NotInheritable Class QueryWizardForm
 
                     ReDim isKeyword(upper)
                     For fieldIndex = 1 To upper
-                        isKeyword(fieldIndex) = HostModule.DatabaseAccess.GetInstance().FieldExists(AppHelpers.SelectedTables(i), fields(fieldIndex))
+                        isKeyword(fieldIndex) = HostModule.DatabaseAccess.Current.HasRecord(AppHelpers.SelectedTables(i), fields(fieldIndex))
                     Next
 
                     ReDim marks(upper)
@@ -369,7 +369,7 @@ Public NotInheritable Class QueryWizardForm
                                     For i = 0 To tablePanel.GetIndex()
                                         fieldText = tablePanel.GetItems()(i)
                                         'Key fields are shown in bold
-                                        Dim fieldFont As Font = If(HostModule.DatabaseAccess.GetInstance().FieldExists(panel.Name, fieldText), boldFont, descrFont)
+                                        Dim fieldFont As Font = If(HostModule.DatabaseAccess.Current.HasRecord(panel.Name, fieldText), boldFont, descrFont)
                                         ' Item i is drawn at y = 20 * (i + 1), matching the 20 px
                                         ' rows the mouse handlers compute.
                                         g.DrawString(fieldText, fieldFont, textBrush, 20, 20 * (i + 1))
@@ -712,27 +712,27 @@ Public NotInheritable Class QueryWizardForm
             Dim fNr As Integer = CInt(Int(dropY / 20) - 1)
             ' Dropping on the same field of the same table it started from does nothing.
             If sourceAlias <> panel.GetTitle() OrElse sourceKey <> panel.GetItems()(fNr) Then
-                Dim frmRelationJoin As New EntryEditorForm()
-                frmRelationJoin.Table1Box.Text = sourceAlias
-                frmRelationJoin.Table2Box.Text = panel.GetTitle()
-                frmRelationJoin.GetJoinType()
-                frmRelationJoin.PrepareRelationFrm()
-                frmRelationJoin.Column1Box.Text = sourceKey
-                frmRelationJoin.Column2Box.Text = panel.GetItems()(fNr)
-                frmRelationJoin.OperatorBox.SelectedIndex = 0
-                frmRelationJoin.Table1CheckBox.Text = "All rows from " + sourceAlias
-                frmRelationJoin.Table2CheckBox.Text = "All rows from " + panel.GetTitle()
-                frmRelationJoin.Table1Box.Enabled = False
-                frmRelationJoin.Table2Box.Enabled = False
-                frmRelationJoin.Column1Box.Enabled = True
-                frmRelationJoin.Column2Box.Enabled = True
-                frmRelationJoin.Table1Selector.Enabled = False
-                frmRelationJoin.Table2Selector.Enabled = False
-                frmRelationJoin.AddColumn1Button.Enabled = True
-                frmRelationJoin.AddColumn2Button.Enabled = True
-                frmRelationJoin.SaveButton.Enabled = True
-                frmRelationJoin.Column1List.Items.Add(sourceKey)
-                frmRelationJoin.Column2List.Items.Add(panel.GetItems()(fNr))
+                Dim frmRelationJoin As New QueryJoin()
+                frmRelationJoin.CBtable1.Text = sourceAlias
+                frmRelationJoin.CBtable2.Text = panel.GetTitle()
+                frmRelationJoin.LoadLeftCols()
+                frmRelationJoin.loadRightCols()
+                frmRelationJoin.CBcolumn1.Text = sourceKey
+                frmRelationJoin.CBcolumn2.Text = panel.GetItems()(fNr)
+                frmRelationJoin.CBoperator.SelectedIndex = 0
+                frmRelationJoin.ChkTable1.Text = "All rows from " + sourceAlias
+                frmRelationJoin.ChkTable2.Text = "All rows from " + panel.GetTitle()
+                frmRelationJoin.CBtable1.Enabled = False
+                frmRelationJoin.CBtable2.Enabled = False
+                frmRelationJoin.CBcolumn1.Enabled = True
+                frmRelationJoin.CBcolumn2.Enabled = True
+                frmRelationJoin.CBtable1.Enabled = False
+                frmRelationJoin.CBtable2.Enabled = False
+                frmRelationJoin.ButAddLeft.Enabled = True
+                frmRelationJoin.ButAddRt.Enabled = True
+                frmRelationJoin.ButOK.Enabled = True
+                frmRelationJoin.LeftCols.Items.Add(sourceKey)
+                frmRelationJoin.RightCols.Items.Add(panel.GetItems()(fNr))
                 frmRelationJoin.ShowDialog()
 
                 ' Cleared after the dialog so OnDragEnter refuses drags that did not start on a
@@ -784,7 +784,7 @@ Public NotInheritable Class QueryWizardForm
         columnData = New DataSet
 
         Try
-            HostModule.DatabaseAccess.GetInstance().ExecQuery("SELECT CONSTRAINT_NAME, CONSTRAINT_TABLE_NAME, UNIQUE_CONSTRAINT_TABLE_NAME FROM INFORMATION_SCHEMA.REFERENTIAL_CONSTRAINTS WHERE CONSTRAINT_TABLE_NAME IN (" + tableList + ") AND UNIQUE_CONSTRAINT_TABLE_NAME IN (" + tableList + ")", relationData)
+            HostModule.DatabaseAccess.Current.FillDataSet("SELECT CONSTRAINT_NAME, CONSTRAINT_TABLE_NAME, UNIQUE_CONSTRAINT_TABLE_NAME FROM INFORMATION_SCHEMA.REFERENTIAL_CONSTRAINTS WHERE CONSTRAINT_TABLE_NAME IN (" + tableList + ") AND UNIQUE_CONSTRAINT_TABLE_NAME IN (" + tableList + ")", relationData)
 
             ReDim AppHelpers.ReportRows(relationData.Tables(0).Rows.Count - 1)
             ' With no foreign keys the arrays get upper bound -1, and the caller's loop does
@@ -797,7 +797,7 @@ Public NotInheritable Class QueryWizardForm
                 relations(i).OwnerName = CStr(relationData.Tables(0).Rows(i)("UNIQUE_CONSTRAINT_TABLE_NAME"))
 
                 'Columns of the referencing table
-                HostModule.DatabaseAccess.GetInstance().ExecQuery("SELECT TABLE_NAME AS CONSTRAINT_TABLE_NAME, COLUMN_NAME FROM INFORMATION_SCHEMA.KEY_COLUMN_USAGE WHERE CONSTRAINT_NAME = '" + relations(i).TableName.Replace("'", "''") + "' AND TABLE_NAME = '" + relations(i).SchemaName.Replace("'", "''") + "' ORDER BY ORDINAL_POSITION", columnData)
+                HostModule.DatabaseAccess.Current.FillDataSet("SELECT TABLE_NAME AS CONSTRAINT_TABLE_NAME, COLUMN_NAME FROM INFORMATION_SCHEMA.KEY_COLUMN_USAGE WHERE CONSTRAINT_NAME = '" + relations(i).TableName.Replace("'", "''") + "' AND TABLE_NAME = '" + relations(i).SchemaName.Replace("'", "''") + "' ORDER BY ORDINAL_POSITION", columnData)
                 relations(i).SchemaName = CStr(columnData.Tables(0).Rows(0)("CONSTRAINT_TABLE_NAME"))
                 ReDim relations(i).KeyColumnNames(columnData.Tables(0).Rows.Count - 1)
                 For j = 0 To columnData.Tables(0).Rows.Count - 1
@@ -807,7 +807,7 @@ Public NotInheritable Class QueryWizardForm
                 columnData.Reset()
 
                 'Columns of the referenced table
-                HostModule.DatabaseAccess.GetInstance().ExecQuery("SELECT K.TABLE_NAME, K.COLUMN_NAME FROM INFORMATION_SCHEMA.REFERENTIAL_CONSTRAINTS R INNER JOIN INFORMATION_SCHEMA.KEY_COLUMN_USAGE K ON K.CONSTRAINT_NAME = R.UNIQUE_CONSTRAINT_NAME WHERE R.CONSTRAINT_NAME = '" + relations(i).TableName.Replace("'", "''") + "' ORDER BY K.ORDINAL_POSITION", columnData)
+                HostModule.DatabaseAccess.Current.FillDataSet("SELECT K.TABLE_NAME, K.COLUMN_NAME FROM INFORMATION_SCHEMA.REFERENTIAL_CONSTRAINTS R INNER JOIN INFORMATION_SCHEMA.KEY_COLUMN_USAGE K ON K.CONSTRAINT_NAME = R.UNIQUE_CONSTRAINT_NAME WHERE R.CONSTRAINT_NAME = '" + relations(i).TableName.Replace("'", "''") + "' ORDER BY K.ORDINAL_POSITION", columnData)
                 relations(i).OwnerName = CStr(columnData.Tables(0).Rows(0)("TABLE_NAME"))
                 ReDim relations(i).ColumnNames(columnData.Tables(0).Rows.Count - 1)
                 For j = 0 To columnData.Tables(0).Rows.Count - 1
@@ -826,7 +826,7 @@ Public NotInheritable Class QueryWizardForm
 #Region " Designer panel mouse actions "
     'Double click on a join symbol opens the join editor
     Private Sub designerPanel_MouseDoubleClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles DiagramPanel.MouseDoubleClick
-        Dim joinEditor As EntryEditorForm
+        Dim joinEditor As QueryJoin
         Dim i As Integer
         Dim k As Integer
         Dim m As Integer
@@ -836,55 +836,55 @@ Public NotInheritable Class QueryWizardForm
             ' Hit test against the symbol center that drawTableJoins stored in Flags and Id; the
             ' diamond reaches 15 px each way. Positions exist only after a draw.
             If Not AppHelpers.TableInfos(i).IsNullable AndAlso Math.Abs(e.X - AppHelpers.TableInfos(i).Flags) < 15 AndAlso Math.Abs(e.Y - AppHelpers.TableInfos(i).Id) < 15 Then
-                joinEditor = New EntryEditorForm()
-                joinEditor.DeleteButton.Visible = True
-                joinEditor.PrepareForm()
-                joinEditor.Table1Box.Text = AppHelpers.TableInfos(i).Description
-                joinEditor.Table2Box.Text = AppHelpers.TableInfos(i).Expression
-                joinEditor.OperatorBox.Text = AppHelpers.TableInfos(i).DataType
+                joinEditor = New QueryJoin()
+                joinEditor.ButDelete.Visible = True
+                joinEditor.LoadTables()
+                joinEditor.CBtable1.Text = AppHelpers.TableInfos(i).Description
+                joinEditor.CBtable2.Text = AppHelpers.TableInfos(i).Expression
+                joinEditor.CBoperator.Text = AppHelpers.TableInfos(i).DataType
 
                 For k = 0 To AppHelpers.TableInfos(i).KeyColumns.GetUpperBound(0)
-                    joinEditor.Column1List.Items.Add(AppHelpers.TableInfos(i).KeyColumns(k))
+                    joinEditor.LeftCols.Items.Add(AppHelpers.TableInfos(i).KeyColumns(k))
                 Next
-                joinEditor.Column1Box.Text = AppHelpers.TableInfos(i).KeyColumns(0)
+                joinEditor.CBcolumn1.Text = AppHelpers.TableInfos(i).KeyColumns(0)
 
                 For m = 0 To AppHelpers.TableInfos(i).ForeignColumns.GetUpperBound(0)
-                    joinEditor.Column2List.Items.Add(AppHelpers.TableInfos(i).ForeignColumns(m))
+                    joinEditor.RightCols.Items.Add(AppHelpers.TableInfos(i).ForeignColumns(m))
                 Next
-                joinEditor.Column2Box.Text = AppHelpers.TableInfos(i).ForeignColumns(0)
+                joinEditor.CBcolumn2.Text = AppHelpers.TableInfos(i).ForeignColumns(0)
 
                 joinType = AppHelpers.TableInfos(i).DefaultValue
                 ' Table1 is Description, so LEFT keeps all rows from Table1 and RIGHT all rows
                 ' from Table2.
                 Select Case joinType
                     Case "INNER"
-                        joinEditor.Table1CheckBox.Checked = False
-                        joinEditor.Table2CheckBox.Checked = False
+                        joinEditor.ChkTable1.Checked = False
+                        joinEditor.ChkTable2.Checked = False
                     Case "LEFT"
-                        joinEditor.Table1CheckBox.Checked = True
-                        joinEditor.Table2CheckBox.Checked = False
+                        joinEditor.ChkTable1.Checked = True
+                        joinEditor.ChkTable2.Checked = False
                     Case "RIGHT"
-                        joinEditor.Table1CheckBox.Checked = False
-                        joinEditor.Table2CheckBox.Checked = True
+                        joinEditor.ChkTable1.Checked = False
+                        joinEditor.ChkTable2.Checked = True
                     Case "FULL"
-                        joinEditor.Table1CheckBox.Checked = True
-                        joinEditor.Table2CheckBox.Checked = True
+                        joinEditor.ChkTable1.Checked = True
+                        joinEditor.ChkTable2.Checked = True
                 End Select
 
                 ' Tells the editor which entry of AppHelpers.TableInfos it changes.
-                joinEditor._editIndex = i
-                joinEditor.AddColumn1Button.Enabled = True
-                joinEditor.AddColumn2Button.Enabled = True
+                joinEditor.JoinIndex = i
+                joinEditor.ButAddLeft.Enabled = True
+                joinEditor.ButAddRt.Enabled = True
                 ' Previous and Next are only enabled when there is more than one column pair.
                 If AppHelpers.TableInfos(i).KeyColumns.GetUpperBound(0) > 0 Then
-                    joinEditor.Column1PreviousButton.Enabled = True
-                    joinEditor.Column1NextButton.Enabled = True
+                    joinEditor.ButUPLeft.Enabled = True
+                    joinEditor.ButDownLeft.Enabled = True
                 End If
                 If AppHelpers.TableInfos(i).ForeignColumns.GetUpperBound(0) > 0 Then
-                    joinEditor.Column2PreviousButton.Enabled = True
-                    joinEditor.Column2NextButton.Enabled = True
+                    joinEditor.ButUpRt.Enabled = True
+                    joinEditor.ButDownRt.Enabled = True
                 End If
-                joinEditor.SaveButton.Enabled = True
+                joinEditor.ButOK.Enabled = True
                 joinEditor.ShowDialog()
 
                 drawTableJoins()
@@ -1095,7 +1095,7 @@ Public NotInheritable Class QueryWizardForm
                     Me.Cursor = Cursors.WaitCursor
 
                     ds = New DataSet
-                    HostModule.DatabaseAccess.GetInstance().ExecQuery(SqlPreviewBox.Text, ds)
+                    HostModule.DatabaseAccess.Current.FillDataSet(SqlPreviewBox.Text, ds)
 
                     If ds IsNot Nothing Then
                         resultForm.DataGrid.DataSource = ds.Tables(0)
@@ -1503,9 +1503,9 @@ Public NotInheritable Class QueryWizardForm
 
     'Add a new join
     Private Sub OnAddJoinClick(ByVal sender As Object, ByVal e As EventArgs) Handles AddCriteriaMenuItem.Click
-        Dim joinEditor As New EntryEditorForm()
-        joinEditor.PrepareForm()
-        joinEditor.OperatorBox.SelectedIndex = 0
+        Dim joinEditor As New QueryJoin()
+        joinEditor.LoadTables()
+        joinEditor.CBoperator.SelectedIndex = 0
         joinEditor.ShowDialog()
         rebuildSQLStatement()
     End Sub
@@ -1718,7 +1718,7 @@ Public NotInheritable Class QueryWizardForm
         resultForm = New DataGridForm()
         ds = New DataSet
         ' Runs the one-line text from SqlPreviewBox, not the editor text.
-        HostModule.DatabaseAccess.GetInstance().ExecQuery(SqlPreviewBox.Text, ds)
+        HostModule.DatabaseAccess.Current.FillDataSet(SqlPreviewBox.Text, ds)
 
         If ds.Tables.Count > 0 Then
             resultForm.DataGrid.DataSource = ds.Tables(0)
@@ -1760,7 +1760,7 @@ Public NotInheritable Class QueryWizardForm
             strSQL.Append(")")
 
             ds = New DataSet()
-            HostModule.DatabaseAccess.GetInstance().ExecQuery(strSQL.ToString(), ds)
+            HostModule.DatabaseAccess.Current.FillDataSet(strSQL.ToString(), ds)
 
             fieldText = AppHelpers.QuoteIdentifier(fieldName)
             ' QuoteIdentifier wraps * as well, so it is turned back into a plain *.
@@ -1958,7 +1958,7 @@ Public NotInheritable Class QueryWizardForm
         Dim i As Integer
         Dim fields As String()
         For i = 0 To AppHelpers.SelectedTables.Count() - 1
-            fields = HostModule.DatabaseAccess.GetInstance().GetTableFields(AppHelpers.SelectedTables(i))
+            fields = HostModule.DatabaseAccess.Current.GetColumnValues(AppHelpers.SelectedTables(i))
             For Each field As String In fields
                 ' A name shared by several tables is listed once.
                 If Not fieldColumn.Items.Contains(field) Then

@@ -174,8 +174,8 @@ Partial Public NotInheritable Class SchemaExportForm
             StatusLabel.Refresh()
 
             ' When the table name appears in AppHelpers.ColumnNames, MessageDialogForm is shown
-            ' and AppHelpers.ServerVersion decides what follows. "abbrechen" asks for another
-            ' target name, "notracer" closes the form and ends the export, and "skip" bypasses
+            ' and AppHelpers.ServerVersion decides what follows. "Rename" asks for another
+            ' target name, "Cancel" closes the form and ends the export, and "Skip" bypasses
             ' this table at the check below.
             If Not AppHelpers.ColumnNames Is Nothing Then
                 For i As Integer = 0 To AppHelpers.ColumnNames.GetUpperBound(0)
@@ -183,13 +183,13 @@ Partial Public NotInheritable Class SchemaExportForm
                         Dim f As New MessageDialogForm
                         f.Message = strTable
                         f.ShowDialog()
-                        If AppHelpers.ServerVersion = "abbrechen" Then
+                        If AppHelpers.ServerVersion = "Rename" Then
                             ' Only strTable changes here. The schema and data reads below still
                             ' use the list item's text, so rows come from the original source
                             ' table and go into the table under the entered name.
                             strTable = InputBox(AppHelpers.Resources.GetString("InputFileName"))
                         End If
-                        If AppHelpers.ServerVersion = "notracer" Then
+                        If AppHelpers.ServerVersion = "Cancel" Then
                             Me.Close()
                             Return
                         End If
@@ -202,7 +202,7 @@ Partial Public NotInheritable Class SchemaExportForm
 
             ' This code does not reset ServerVersion between tables, so a value left by an earlier
             ' dialog still applies to later tables.
-            If AppHelpers.ServerVersion <> "skip" Then
+            If AppHelpers.ServerVersion <> "Skip" Then
                 ' Append and combine all Access CREATE TABLE statements.
 
                 ' Add the create table text.
@@ -349,7 +349,7 @@ Partial Public NotInheritable Class SchemaExportForm
                 ' ====================================================================================
 
 
-                If AppHelpers.ServerVersion = String.Empty OrElse AppHelpers.ServerVersion = "abbrechen" Then
+                If AppHelpers.ServerVersion = String.Empty OrElse AppHelpers.ServerVersion = "Rename" Then
 
                     ' Execute the Access CREATE TABLE statement.
                     HostModule.Forms.MainForm.ExecuteAndCount(sCreate.ToString)
@@ -954,8 +954,8 @@ Partial Public NotInheritable Class SchemaExportForm
         End Try
 
         ' The schema is cached in the DataTables, so the connection is closed here. The export
-        ' reopens it around each step.
-        Me.oleDBConn.Close()
+        ' reopens it around each step. When the engine could not be created no connection was made.
+        If Me.oleDBConn IsNot Nothing Then Me.oleDBConn.Close()
 
         Call AppHelpers.SetEnabled(True, New Control() {Me.ExportButton, Me.SelectAllTablesButton, Me.DeselectAllTablesButton, Me.DeselectAllKeysButton, Me.SelectAllKeysButton, Me.KeysList, Me.TablesList, Me.ColumnsCheckBox, Me.IndexesCheckBox, Me.TablesGroupBox, Me.ForeignKeysGroupBox})
 

@@ -13,7 +13,7 @@ Partial Public Class SqlScriptExportForm
 #Region "Constructors"
     ''' <summary>
     ''' Follows SaveToFileCheck. When True, statements are appended to the script file instead of
-    ''' run through MainForm.ExecuteSql.
+    ''' run through MainForm.ExecuteAndCount.
     ''' </summary>
     Private scriptOnly As Boolean = False
     ''' <summary>
@@ -382,7 +382,7 @@ Partial Public Class SqlScriptExportForm
 
         AppHelpers.SetEnabled(False, New Control() {Me.SaveToFileCheck, Me.ExportButton, Me.DatabaseCombo, Me.TablesList, Me.IndexesList, Me.ForeignKeysList, Me.IncludeColumnsCheck, Me.CheckTablesButton, Me.CheckIndexesButton, Me.CheckForeignKeysButton, Me.UncheckTablesButton, Me.UncheckIndexesButton, Me.UncheckForeignKeysButton, Me.ServerCombo, Me.AuthModeCombo, Me.UserBox, Me.PasswordBox, Me.RefreshDatabasesButton, Me.SearchServersButton})
 
-        ' Checks after each ExecuteSql stop the current loop once this becomes True, so it starts
+        ' Checks after each ExecuteAndCount stop the current loop once this becomes True, so it starts
         ' False for every export.
         AppHelpers.SkipValidation = False
 
@@ -472,7 +472,7 @@ Partial Public Class SqlScriptExportForm
                     For lItem42 As Integer = 0 To AppHelpers.ColumnNames.GetUpperBound(0)
                         If strTable42 = AppHelpers.ColumnNames(lItem42) Then
                             Dim objNameClash As New MessageDialogForm()
-                            objNameClash.Message(strTable42)
+                            objNameClash.Message = strTable42
                             objNameClash.ShowDialog()
                             Refresh()
                             If AppHelpers.ServerVersion = "Rename" Then
@@ -587,7 +587,7 @@ Partial Public Class SqlScriptExportForm
                         If scriptOnly Then
                             strScriptFile.AppendLine(strSQLNew.ToString())
                         Else
-                            My.Forms.MainForm.ExecuteSql(strSQLNew.ToString())
+                            My.Forms.MainForm.ExecuteAndCount(strSQLNew.ToString())
                             If AppHelpers.SkipValidation Then
                                 ' Exit For leaves the table loop, so the remaining checked tables
                                 ' are not processed. The key and index steps below still run.
@@ -649,7 +649,7 @@ Partial Public Class SqlScriptExportForm
                                 If scriptOnly Then
                                     strScriptFile.AppendLine(String.Format("SET IDENTITY_INSERT [{0}] ON", strTable42))
                                 Else
-                                    My.Forms.MainForm.ExecuteSql(String.Format("SET IDENTITY_INSERT [{0}] ON", strTable42))
+                                    My.Forms.MainForm.ExecuteAndCount(String.Format("SET IDENTITY_INSERT [{0}] ON", strTable42))
                                 End If
                             End If
                         End If
@@ -687,9 +687,9 @@ Partial Public Class SqlScriptExportForm
                                     strScriptFile.AppendLine()
                                 Else
                                     If Not bSupportsIdentityInsert AndAlso intSpecialCase > -1 Then
-                                        My.Forms.MainForm.ExecuteSql(String.Format("ALTER TABLE [{0}] ALTER COLUMN [{1}] IDENTITY ({2}, 1)", strTable42, strIdentityColumn, sqlDReader5(intSpecialCase)))
+                                        My.Forms.MainForm.ExecuteAndCount(String.Format("ALTER TABLE [{0}] ALTER COLUMN [{1}] IDENTITY ({2}, 1)", strTable42, strIdentityColumn, sqlDReader5(intSpecialCase)))
                                     End If
-                                    My.Forms.MainForm.ExecuteSql(arrInsert(nRow))
+                                    My.Forms.MainForm.ExecuteAndCount(arrInsert(nRow))
                                     If AppHelpers.SkipValidation Then
                                         sqlCon42.Close()
                                         ' Exit For here also leaves the table loop, so the
@@ -727,13 +727,13 @@ Partial Public Class SqlScriptExportForm
                                     My.Computer.FileSystem.WriteAllText(scriptFilePath, strScriptFile.ToString(), True)
                                     strScriptFile.Length = 0
                                 Else
-                                    My.Forms.MainForm.ExecuteSql(String.Format("SET IDENTITY_INSERT [{0}] OFF", strTable42))
+                                    My.Forms.MainForm.ExecuteAndCount(String.Format("SET IDENTITY_INSERT [{0}] OFF", strTable42))
                                     ' In direct mode the maximum is read from the target table; in
                                     ' script mode it is read from the source.
                                     AppHelpers.Command.CommandText = String.Format("SELECT MAX([{0}]) FROM [{1}]", strIdentityColumn, strTable42)
                                     Dim nTargetSeed As Integer = CInt(AppHelpers.Command.ExecuteScalar())
                                     nTargetSeed += nIncrID
-                                    My.Forms.MainForm.ExecuteSql(String.Format("ALTER TABLE [{0}] ALTER COLUMN [{1}] IDENTITY ({2}, {3})", strTable42, strIdentityColumn, nTargetSeed, nIncrID))
+                                    My.Forms.MainForm.ExecuteAndCount(String.Format("ALTER TABLE [{0}] ALTER COLUMN [{1}] IDENTITY ({2}, {3})", strTable42, strIdentityColumn, nTargetSeed, nIncrID))
                                 End If
                             End If
                         End If
@@ -784,7 +784,7 @@ Partial Public Class SqlScriptExportForm
                                     If scriptOnly Then
                                         strScriptFile.AppendLine(strAlter)
                                     Else
-                                        My.Forms.MainForm.ExecuteSql(strAlter)
+                                        My.Forms.MainForm.ExecuteAndCount(strAlter)
                                         If AppHelpers.SkipValidation Then
                                             ' Exit For leaves only the loop over checked keys; the
                                             ' reader moves on to the next row.
@@ -800,7 +800,7 @@ Partial Public Class SqlScriptExportForm
                                     If scriptOnly Then
                                         strScriptFile.AppendLine(strAlter)
                                     Else
-                                        My.Forms.MainForm.ExecuteSql(strAlter)
+                                        My.Forms.MainForm.ExecuteAndCount(strAlter)
                                         If AppHelpers.SkipValidation Then
                                             Exit For
                                         End If
@@ -809,7 +809,7 @@ Partial Public Class SqlScriptExportForm
                                     If scriptOnly Then
                                         strScriptFile.AppendLine(strAlter)
                                     Else
-                                        My.Forms.MainForm.ExecuteSql(strAlter)
+                                        My.Forms.MainForm.ExecuteAndCount(strAlter)
                                         If AppHelpers.SkipValidation Then
                                             Exit For
                                         End If
@@ -820,7 +820,7 @@ Partial Public Class SqlScriptExportForm
                                     If scriptOnly Then
                                         strScriptFile.AppendLine(strAlter)
                                     Else
-                                        My.Forms.MainForm.ExecuteSql(strAlter)
+                                        My.Forms.MainForm.ExecuteAndCount(strAlter)
                                         If AppHelpers.SkipValidation Then
                                             Exit For
                                         End If
@@ -834,7 +834,7 @@ Partial Public Class SqlScriptExportForm
                                     If scriptOnly Then
                                         strScriptFile.AppendLine(strAlter)
                                     Else
-                                        My.Forms.MainForm.ExecuteSql(strAlter)
+                                        My.Forms.MainForm.ExecuteAndCount(strAlter)
                                         If AppHelpers.SkipValidation Then
                                             Exit For
                                         End If
@@ -843,7 +843,7 @@ Partial Public Class SqlScriptExportForm
                                     If scriptOnly Then
                                         strScriptFile.AppendLine(strAlter)
                                     Else
-                                        My.Forms.MainForm.ExecuteSql(strAlter)
+                                        My.Forms.MainForm.ExecuteAndCount(strAlter)
                                         If AppHelpers.SkipValidation Then
                                             Exit For
                                         End If
@@ -876,7 +876,7 @@ Partial Public Class SqlScriptExportForm
                                         strScriptFile.AppendLine(strPrimarySQL)
                                         Continue For
                                     End If
-                                    My.Forms.MainForm.ExecuteSql(strPrimarySQL)
+                                    My.Forms.MainForm.ExecuteAndCount(strPrimarySQL)
                                     If Not AppHelpers.SkipValidation Then
                                         Continue For
                                     End If
@@ -890,7 +890,7 @@ Partial Public Class SqlScriptExportForm
                                         strScriptFile.AppendLine(strUniqueSQL)
                                         Continue For
                                     End If
-                                    My.Forms.MainForm.ExecuteSql(strUniqueSQL)
+                                    My.Forms.MainForm.ExecuteAndCount(strUniqueSQL)
                                     If Not AppHelpers.SkipValidation Then
                                         Continue For
                                     End If
@@ -957,7 +957,7 @@ Partial Public Class SqlScriptExportForm
                                 If scriptOnly Then
                                     strScriptFile.AppendLine(strForeignKeySQL)
                                 Else
-                                    My.Forms.MainForm.ExecuteSql(strForeignKeySQL)
+                                    My.Forms.MainForm.ExecuteAndCount(strForeignKeySQL)
                                     If AppHelpers.SkipValidation Then
                                         Exit For
                                     End If
@@ -980,7 +980,7 @@ Partial Public Class SqlScriptExportForm
             Else
                 For Each sPos As String In strSQLScript.ToString().Split(New Char() {";"c}).ToList()
                     If Not String.IsNullOrWhiteSpace(sPos) Then
-                        My.Forms.MainForm.ExecuteSql(sPos)
+                        My.Forms.MainForm.ExecuteAndCount(sPos)
                     End If
                 Next
             End If
@@ -1001,7 +1001,7 @@ Partial Public Class SqlScriptExportForm
 
         MessageBox.Show(AppHelpers.Resources.GetString("SelectedTablesScripted"), AppHelpers.Resources.GetString("SelectedTablesScripted"), MessageBoxButtons.OK)
         ' Refreshes the main form once all statements have run.
-        My.Forms.MainForm.RefreshDatabase()
+        My.Forms.MainForm.RebuildTree()
         Me.Close()
         AppHelpers.IsDirty = False
         Me.SaveToFileCheck.Enabled = True

@@ -64,6 +64,9 @@ Public NotInheritable Class SystemReportForm
                   AppHelpers.Resources.GetString("strStructureOfDatabaseTables") & Environment.NewLine, _
                   HorizontalAlignment.Left, 0)
     Dim tableNames As String() = MainForm.LoadNameList()
+    ' Without an open database the list is Nothing, after LoadNameList's own message: the report
+    ' keeps its general part only.
+    If tableNames Is Nothing Then Me.Cursor = Cursors.Default : Return
     Dim tabCount As Integer = tableNames.Length
     AppendSection(New Font("Arial", 10, FontStyle.Regular, GraphicsUnit.Point), _
                   Environment.NewLine & AppHelpers.Resources.GetString("strNumberOfTables") & (tabCount + 1) & Environment.NewLine & Environment.NewLine, _
@@ -237,7 +240,7 @@ Public NotInheritable Class SystemReportForm
     Dim printDialog1 As New PrintDialog()
     printDialog1.Document = PrintDoc
     If printDialog1.ShowDialog() = DialogResult.OK Then
-      PrintDoc.Print()
+      PrintTextBox()
     End If
   End Sub
 
@@ -351,7 +354,8 @@ Public NotInheritable Class SystemReportForm
     ev.Graphics.ReleaseHdc(charFormatRange.Hdc)
 
     ' Determine whether text remains for another page
-    If nPageOffset < ReportTextBox.TextLength Then
+    ' A result that does not move past the page start (Mono answers 0) ends the document too.
+    If nPageOffset > m_nFirstCharOnPage AndAlso nPageOffset < ReportTextBox.TextLength Then
       m_nFirstCharOnPage = nPageOffset
       ev.HasMorePages = True
     Else

@@ -80,8 +80,8 @@ Partial Public NotInheritable Class XmlViewerForm
                     .FileName = String.Empty,
                     .InitialDirectory = strPathXmlFile,
                     .Title = Me.SaveButton.Text,
-                    .Filter = "TYPEEXPORT_TXT",
-                    .DefaultExt = "TYPE_XML_NM",
+                    .Filter = AppHelpers.Resources.GetString("TYPEEXPORT_TXT"),
+                    .DefaultExt = AppHelpers.Resources.GetString("TYPE_XML_NM"),
                     .AddExtension = True
                 }
 
@@ -128,7 +128,7 @@ Partial Public NotInheritable Class XmlViewerForm
 
         Dim result As DialogResult = dlg.ShowDialog()
         If result = System.Windows.Forms.DialogResult.OK Then
-            Me._printDocument.Print()
+            PrintText()
         End If
 
     End Sub
@@ -194,7 +194,8 @@ Partial Public NotInheritable Class XmlViewerForm
         Marshal.FreeHGlobal(lPrint)
 
         e.Graphics.ReleaseHdc(nPages._hdc)
-        If nextCharIdx < XmlTextBox.TextLength Then
+        ' A result that does not move past the page start (Mono answers 0) ends the document too.
+        If nextCharIdx > prev AndAlso nextCharIdx < XmlTextBox.TextLength Then
             prev = nextCharIdx
             e.HasMorePages = True
         Else

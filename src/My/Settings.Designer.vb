@@ -17,6 +17,16 @@ Namespace My
             End Get
         End Property
 
+        ''' <summary>
+        ''' Mono saves a setting that was never assigned as an empty value, which then reads back
+        ''' empty; assigning every value before the save keeps each one.
+        ''' </summary>
+        Private Sub KeepValuesOnSave(ByVal sender As Object, ByVal e As Global.System.ComponentModel.CancelEventArgs) Handles Me.SettingsSaving
+            For Each p As Global.System.Configuration.SettingsProperty In Me.Properties
+                Me(p.Name) = Me(p.Name)
+            Next
+        End Sub
+
         <Global.System.Configuration.UserScopedSettingAttribute(),
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
          Global.System.Configuration.DefaultSettingValueAttribute("System.Data.SqlServerCe.dll")>
@@ -439,7 +449,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
-         Global.System.Configuration.DefaultSettingValueAttribute("True")>
+         Global.System.Configuration.DefaultSettingValueAttribute("False")>
         Public Property RequireUpgrade() As Boolean
             Get
                 Return CType(Me("RequireUpgrade"), Boolean)

@@ -1,0 +1,259 @@
+Imports System.Reflection
+Imports System.Text
+Imports SDFviewer
+
+' New database, copy/compact, options, locale, registration and the About and reminder screens,
+' each opened by the main window's own handler and worked through its own buttons.
+Public Class DatabaseToolsTests
+
+    <Fact>
+    Public Sub NewDatabase_IsCreatedByTheEngineAtTheChosenPath()
+        Dim target As String = Path.Combine(Path.GetTempPath(), "new-" & Guid.NewGuid().ToString("N") & ".sdf")
+        Try
+            OnUi(Sub()
+                     Dim main As MainForm = ShowMainForm()
+                     Try
+                         Answering(Sub() RunHandler(main, "OnOpenFileClicked"),
+                                   Sub(f)
+                                       If IsFormOf(main.ExportDialog, f) Then
+                                           ChooseFile(main.ExportDialog, target)
+                                       ElseIf TypeOf f Is ExportOptionsForm2 Then
+                                           Dim dlg = DirectCast(f, ExportOptionsForm2)
+                                           ' Create is enabled once the file dialog has returned a new name.
+                                           WhenReady(Function() dlg.btnCreate.Enabled, Sub() dlg.btnCreate.PerformClick())
+                                       Else
+                                           f.Close()
+                                       End If
+                                   End Sub)
+                     Finally
+                         CloseMainForm()
+                     End Try
+                 End Sub)
+
+            Assert.True(File.Exists(target))
+            Assert.Equal("SQLite format 3", Encoding.ASCII.GetString(File.ReadAllBytes(target), 0, 15))
+        Finally
+            AppHelpers.DatabasePath = String.Empty
+            File.Delete(target)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CopyDatabase_EndsInTheCodesOwnMessage()
+        Dim source As String = Path.Combine(Path.GetTempPath(), "copy-" & Guid.NewGuid().ToString("N") & ".sdf")
+        File.WriteAllBytes(source, New Byte(63) {})
+        Dim saveEnabled As Boolean
+        Try
+            OnUi(Sub()
+                     Dim main As MainForm = ShowMainForm()
+                     Try
+                         AppHelpers.DatabasePath = source
+                         Dim seen = Answering(Sub() RunHandler(main, "HandleViewClick"),
+                                              Sub(f)
+                                                  Dim dlg = TryCast(f, ExportForm2)
+                                                  If dlg Is Nothing Then
+                                                      f.Close()
+                                                  Else
+                                                      saveEnabled = dlg.SaveButton.Enabled
+                                                      dlg.SaveButton.PerformClick()
+                                                      dlg.Close()
+                                                  End If
+                                              End Sub)
+                         ' The screen, then the message for a file of no known engine version.
+                         Assert.Equal(2, seen.Count)
+                     Finally
+                         AppHelpers.DatabasePath = String.Empty
+                         CloseMainForm()
+                     End Try
+                 End Sub)
+            Assert.True(saveEnabled)
+        Finally
+            File.Delete(source)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Options_AreSavedAndAppliedToTheMainWindowAfterARestart()
+        Dim saved As New Dictionary(Of String, Object)
+        For Each name In {"Autosize", "DateTimeFormat", "Font", "ClearParam", "DefaultDatabaseLoc"}
+            saved(name) = SettingsAccess.Settings(name)
+        Next
+        Dim chosenFont As New Font(FontFamily.GenericMonospace, 11.0F)
+        Try
+            OnUi(Sub()
+                     Dim main As MainForm = ShowMainForm()
+                     Try
+                         Answering(Sub() RunHandler(main, "OpenOptionsDialog"),
+                                   Sub(f)
+                                       Dim dlg = TryCast(f, SettingsForm)
+                                       If dlg Is Nothing Then f.Close() : Return
+                                       dlg.AutosizeCheckBox.Checked = True
+                                       dlg.DateFormatCombo.Text = "yyyy-MM-dd"
+                                       dlg.ClearParamCheckBox.Checked = True
+                                       dlg.DatabaseLocationBox.Text = Path.GetTempPath()
+                                       dlg.FontLabel.Font = chosenFont
+                                       dlg.SaveButton.PerformClick()
+                                   End Sub)
+                         Assert.Equal(DataGridViewAutoSizeRowsMode.AllCells, main.GetRecordsGrid().AutoSizeRowsMode)
+                         Assert.Equal(11.0F, main.QueryTextBox.Font.Size)
+                     Finally
+                         CloseMainForm()
+                     End Try
+
+                     ' A new main window reads the saved options.
+                     main = ShowMainForm()
+                     Try
+                         Assert.Equal(DataGridViewAutoSizeRowsMode.AllCells, main.GetRecordsGrid().AutoSizeRowsMode)
+                         Assert.Equal(11.0F, main.QueryTextBox.Font.Size)
+                         Assert.Equal("yyyy-MM-dd", AppHelpers.Separator)
+                         Assert.Equal(Path.GetTempPath(), AppHelpers.SavedPath)
+                         Assert.True(SettingsAccess.Settings.ClearParam)
+                     Finally
+                         CloseMainForm()
+                     End Try
+                 End Sub)
+        Finally
+            For Each pair In saved
+                SettingsAccess.Settings(pair.Key) = pair.Value
+            Next
+            SettingsAccess.Settings.Save()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Locale_ChosenInTheLanguageScreenIsStored()
+        Dim before As Integer = SettingsAccess.Settings.LCID
+        Dim chosen As Integer
+        Try
+            OnUi(Sub()
+                     Dim main As MainForm = ShowMainForm()
+                     Try
+                         Answering(Sub() RunHandler(main, "ShowAboutDialog"),
+                                   Sub(f)
+                                       Dim dlg = TryCast(f, RegionSelectorForm)
+                                       If dlg Is Nothing Then
+                                           ' "Rebuild the open database now?" No.
+                                           f.DialogResult = DialogResult.No
+                                           Return
+                                       End If
+                                       ' The list is filled by a background worker.
+                                       WhenReady(Function() dlg.LanguageCombo.Items.Count > 0,
+                                                 Sub()
+                                                     Dim item = dlg.LanguageCombo.Items.Cast(Of RegionSelectorForm.RegionItem)().First(Function(x) CInt(x.Lcid) <> before)
+                                                     chosen = CInt(item.Lcid)
+                                                     dlg.LanguageCombo.SelectedItem = item
+                                                     dlg.ApplyButton.PerformClick()
+                                                 End Sub)
+                                   End Sub)
+                     Finally
+                         CloseMainForm()
+                     End Try
+                 End Sub)
+            Assert.NotEqual(0, chosen)
+            SettingsAccess.Settings.Reload()
+            Assert.Equal(chosen, SettingsAccess.Settings.LCID)
+        Finally
+            SettingsAccess.Settings.LCID = before
+            SettingsAccess.Settings.Save()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Registration_RefusesAMadeUpKeyAndTheTrialGoesOn()
+        Try
+            OnUi(Sub()
+                     Dim main As MainForm = ShowMainForm()
+                     Try
+                         Dim stateBefore As Integer = AppHelpers.LicenseState
+                         Dim seen = Answering(Sub() RunHandler(main, "ShowOptions"),
+                                              Sub(f)
+                                                  Dim dlg = TryCast(f, RegistrationForm)
+                                                  If dlg Is Nothing Then f.Close() : Return
+                                                  dlg.NameBox.Text = "Test User"
+                                                  dlg.KeyBox.Text = "ABCD-1234-EFGH-5678"
+                                                  dlg.OkButton.PerformClick()
+                                              End Sub)
+                         ' The registration screen, then the refusal.
+                         Assert.Equal(2, seen.Count)
+                         Assert.Equal(1, stateBefore)
+                         Assert.Equal(stateBefore, AppHelpers.LicenseState)
+                         Assert.True(main.MenuEntry41.Visible)
+                     Finally
+                         CloseMainForm()
+                     End Try
+                 End Sub)
+        Finally
+            SettingsAccess.Settings.Name = String.Empty
+            SettingsAccess.Settings.KeyString = String.Empty
+            SettingsAccess.Settings.Save()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AboutAndTrialReminder_Open()
+        OnUi(Sub()
+                 Dim main As MainForm = ShowMainForm()
+                 Try
+                     Dim title As String = Nothing
+                     Dim seen = Answering(Sub() RunHandler(main, "ShowHelp"),
+                                          Sub(f)
+                                              If TypeOf f Is AboutForm2 Then title = DirectCast(f, AboutForm2).TitleLabel.Text
+                                              f.Close()
+                                          End Sub)
+                     Assert.Single(seen)
+                     Assert.False(String.IsNullOrEmpty(title))
+
+                     ' The reminder as the main window shows it during the trial.
+                     Dim reminder As New AboutForm()
+                     reminder.MessageLabel.Text = AppHelpers.StatusMessage
+                     Dim shown As String = Nothing
+                     Answering(Sub() reminder.ShowDialog(),
+                               Sub(f)
+                                   If TypeOf f Is AboutForm Then
+                                       shown = DirectCast(f, AboutForm).MessageLabel.Text
+                                       DirectCast(f, AboutForm).CloseButton.PerformClick()
+                                   Else
+                                       f.Close()
+                                   End If
+                               End Sub)
+                     Assert.False(reminder.Visible)
+                     Assert.Equal(AppHelpers.StatusMessage, shown)
+                     Assert.False(String.IsNullOrEmpty(shown))
+                 Finally
+                     CloseMainForm()
+                 End Try
+             End Sub)
+    End Sub
+
+    ' Runs one of the main window's (sender, e) handlers.
+    Private Shared Sub RunHandler(ByVal main As MainForm, ByVal name As String)
+        GetType(MainForm).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).
+            Invoke(main, New Object() {main, EventArgs.Empty})
+    End Sub
+
+    ' Runs action on the UI thread once ready() holds (checked every 100 ms).
+    Private Shared Sub WhenReady(ByVal ready As Func(Of Boolean), ByVal action As Action)
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   If ready() Then
+                                       timer.Stop()
+                                       timer.Dispose()
+                                       action()
+                                   End If
+                               End Sub
+        timer.Start()
+    End Sub
+
+    ' Mono's file dialogs are forms of their own: true when f is the one dialog shows.
+    Private Shared Function IsFormOf(ByVal dialog As FileDialog, ByVal f As Form) As Boolean
+        Return f Is GetType(FileDialog).GetField("form", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)
+    End Function
+
+    ' Types the file name into Mono's file dialog and presses its Open/Save button.
+    Private Shared Sub ChooseFile(ByVal dialog As FileDialog, ByVal fileName As String)
+        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        DirectCast(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = fileName
+        DirectCast(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
+    End Sub
+
+End Class

@@ -1,0 +1,167 @@
+Imports System.Reflection
+Imports SDFviewer
+
+' The mobile device screens, opened by the main window's own handlers: open a database found on
+' the device, copy the current database to a folder on the device, and both without a device.
+' The device is a folder the test makes, named by SDFVIEWER_DEVICE_DIR.
+Public Class DeviceTests
+
+    Private Const DeviceVariable As String = "SDFVIEWER_DEVICE_DIR"
+
+    <Fact>
+    Public Sub OpenFromDevice_ListsNestedFiles_CopiesTheChosenOne_AndOpensIt()
+        Dim device As String = MakeDevice()
+        Dim target As String = Path.Combine(Path.GetTempPath(), "fromdevice-" & Guid.NewGuid().ToString("N") & ".sdf")
+        Dim listed As New List(Of String)
+        Dim seen As List(Of String) = Nothing
+        Try
+            File.WriteAllBytes(Path.Combine(device, "Sub", "Deeper", "c.SDF"), New Byte() {1, 2, 3, 4})
+            OnUi(Sub()
+                     Dim main As MainForm = ShowMainForm()
+                     Try
+                         seen = Answering(Sub() RunHandler(main, "OnCloseMenuClick"),
+                                          Sub(f)
+                                              Dim browser = TryCast(f, FileBrowserForm)
+                                              If browser IsNot Nothing Then
+                                                  browser.LoadButton.PerformClick()
+                                                  listed.AddRange(browser.ResultsList.Items.Cast(Of String)())
+                                                  ' Choosing an entry opens the save dialog.
+                                                  WhenReady(Function() True, Sub() browser.ResultsList.SelectedItem = "Sub\Deeper\c.SDF")
+                                              ElseIf Application.OpenForms.OfType(Of FileBrowserForm)().Any(Function(b) IsFormOf(b.SaveDialog, f)) Then
+                                                  ChooseFile(Application.OpenForms.OfType(Of FileBrowserForm)().First().SaveDialog, target)
+                                              Else
+                                                  f.Close()
+                                              End If
+                                          End Sub)
+                     Finally
+                         CloseMainForm()
+                     End Try
+                 End Sub)
+
+            Assert.Equal({"a.sdf", "Sub\b.sdf", "Sub\Deeper\c.SDF"}, listed.Where(Function(s) s <> String.Empty).ToArray())
+            Assert.Equal(New Byte() {1, 2, 3, 4}, File.ReadAllBytes(target))
+            Assert.Equal(target, AppHelpers.DatabasePath)
+            ' The browser, the save dialog, then the open's own message about the engine.
+            Assert.True(seen.Count >= 3, String.Join(" | ", seen))
+        Finally
+            AppHelpers.DatabasePath = String.Empty
+            Environment.SetEnvironmentVariable(DeviceVariable, Nothing)
+            File.Delete(target)
+            Directory.Delete(device, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CopyToDevice_ListsTheFolders_AndCopiesTheDatabaseIntoTheChosenOne()
+        Dim device As String = MakeDevice()
+        Dim source As String = Path.Combine(Path.GetTempPath(), "todevice-" & Guid.NewGuid().ToString("N") & ".sdf")
+        Dim folders As New List(Of String)
+        Try
+            File.WriteAllBytes(source, New Byte() {5, 6, 7})
+            OnUi(Sub()
+                     Dim main As MainForm = ShowMainForm()
+                     Try
+                         AppHelpers.DatabasePath = source
+                         Answering(Sub() RunHandler(main, "HandleAboutClick"),
+                                   Sub(f)
+                                       Dim browser = TryCast(f, DeviceFileBrowser)
+                                       If browser Is Nothing Then f.Close() : Return
+                                       ' The tree is filled off the UI thread; the progress bar hides when it is done.
+                                       WhenReady(Function() browser.FileTree.Nodes.Count > 0 AndAlso Not browser.ProgressBar.Visible,
+                                                 Sub()
+                                                     Dim root As TreeNode = browser.FileTree.Nodes(0)
+                                                     folders.AddRange(root.Nodes.Cast(Of TreeNode)().Where(Function(n) n.Nodes.Count > 0).Select(Function(n) n.Text))
+                                                     Dim chosen As TreeNode = root.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Sub")
+                                                     GetType(DeviceFileBrowser).GetMethod("Selector", BindingFlags.NonPublic Or BindingFlags.Instance).
+                                                         Invoke(browser, New Object() {browser.FileTree, New TreeNodeMouseClickEventArgs(chosen, MouseButtons.Left, 1, 0, 0)})
+                                                     browser.UploadButton.PerformClick()
+                                                 End Sub)
+                                   End Sub)
+                     Finally
+                         AppHelpers.DatabasePath = String.Empty
+                         CloseMainForm()
+                     End Try
+                 End Sub)
+
+            Assert.Equal({"Sub"}, folders.ToArray())
+            Assert.Equal(New Byte() {5, 6, 7}, File.ReadAllBytes(Path.Combine(device, "Sub", Path.GetFileName(source))))
+        Finally
+            Environment.SetEnvironmentVariable(DeviceVariable, Nothing)
+            File.Delete(source)
+            Directory.Delete(device, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WithoutDevice_BothScreensShowTheirNoDeviceMessage()
+        Environment.SetEnvironmentVariable(DeviceVariable, Nothing)
+        Dim openSeen As List(Of String) = Nothing
+        Dim copySeen As List(Of String) = Nothing
+        OnUi(Sub()
+                 Dim main As MainForm = ShowMainForm()
+                 Try
+                     openSeen = Answering(Sub() RunHandler(main, "OnCloseMenuClick"),
+                                          Sub(f)
+                                              Dim browser = TryCast(f, FileBrowserForm)
+                                              If browser Is Nothing Then f.Close() : Return
+                                              ' Deferred: the click opens a message box, answered on a later tick.
+                                              WhenReady(Function() True, Sub()
+                                                                             browser.LoadButton.PerformClick()
+                                                                             browser.Close()
+                                                                         End Sub)
+                                          End Sub)
+                     copySeen = Answering(Sub() RunHandler(main, "HandleAboutClick"),
+                                          Sub(f)
+                                              Dim browser = TryCast(f, DeviceFileBrowser)
+                                              If browser Is Nothing Then f.Close() : Return
+                                              WhenReady(Function() Not browser.ProgressBar.Visible, Sub() browser.Close())
+                                          End Sub)
+                 Finally
+                     CloseMainForm()
+                 End Try
+             End Sub)
+
+        Assert.Contains(AppHelpers.Resources.GetString("OPENNETCFMISSING"), openSeen)
+        Assert.Contains(AppHelpers.Resources.GetString("Msg_ActiveSync_Error"), copySeen)
+    End Sub
+
+    ' A device folder holding a.sdf, Sub\b.sdf, Sub\Deeper\ and a text file, named by the variable.
+    Private Shared Function MakeDevice() As String
+        Dim device As String = Path.Combine(Path.GetTempPath(), "device-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(device, "Sub", "Deeper"))
+        File.WriteAllText(Path.Combine(device, "a.sdf"), "a")
+        File.WriteAllText(Path.Combine(device, "notes.txt"), "n")
+        File.WriteAllText(Path.Combine(device, "Sub", "b.sdf"), "b")
+        Environment.SetEnvironmentVariable(DeviceVariable, device)
+        Return device
+    End Function
+
+    Private Shared Sub RunHandler(ByVal main As MainForm, ByVal name As String)
+        GetType(MainForm).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).
+            Invoke(main, New Object() {main, EventArgs.Empty})
+    End Sub
+
+    ' Runs action on a later tick of the UI thread once ready() holds.
+    Private Shared Sub WhenReady(ByVal ready As Func(Of Boolean), ByVal action As Action)
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   If ready() Then
+                                       timer.Stop()
+                                       timer.Dispose()
+                                       action()
+                                   End If
+                               End Sub
+        timer.Start()
+    End Sub
+
+    Private Shared Function IsFormOf(ByVal dialog As FileDialog, ByVal f As Form) As Boolean
+        Return f Is GetType(FileDialog).GetField("form", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)
+    End Function
+
+    Private Shared Sub ChooseFile(ByVal dialog As FileDialog, ByVal fileName As String)
+        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        DirectCast(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = fileName
+        DirectCast(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
+    End Sub
+
+End Class
