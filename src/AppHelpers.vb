@@ -305,6 +305,7 @@ Module AppHelpers
     End Function
 
     Function HasEnabledProperty() As Boolean
+        If Connection Is Nothing Then Return False
         Try
             If CallByName(Connection, CallerValidator.brl(319856587), CallType.Get) <> ConnectionState.Open Then CallByName(Connection, CallerValidator.brl(319876959), CallType.Method)
             Dim properties As List(Of KeyValuePair(Of String, String)) = CType(CallByName(Connection, CallerValidator.brl(319824208), CallType.Get), List(Of KeyValuePair(Of String, String)))

@@ -606,7 +606,7 @@ Partial Public Class SqlScriptExportForm
                         ' When identity insert is not available, the identity column is left out
                         ' of the INSERT. Before each row, the target column is re-seeded to that
                         ' row's source identity value instead.
-                        Dim bSupportsIdentityInsert As Boolean = Not AppHelpers.DatabaseType.Equals("None")
+                        Dim bSupportsIdentityInsert As Boolean = AppHelpers.DatabaseType <> "None"
                         Dim alISig2 As New List(Of String)
                         ' The INSERT column list comes from this call, but the values are read by
                         ' position from SELECT *. Both must return columns in the same order, and

@@ -10,17 +10,30 @@ Public Class ExportImportTests
                      v.SetXmlContent("<plan><step id=""1""/></plan>")
                      v.Show()
                      Application.DoEvents()
-                     Console.WriteLine("TEXT:" & v.XmlTextBox.Text)
-                     Dim seen = Answering(Sub() v.SaveButton.PerformClick(), Sub(f)
-                                                                                  Console.WriteLine("FORM " & f.GetType().FullName & " " & f.Text)
-                                                                                  Dump(f, "  ")
-                                                                                  f.Close()
-                                                                              End Sub)
+                     Dim seen = Answering(Sub() v.PrintButton.PerformClick(), Sub(f)
+                                                                                   Console.WriteLine("FORM " & f.GetType().FullName & " " & f.Text)
+                                                                                   Dump(f, "  ")
+                                                                                   For Each b In Descendants(f).OfType(Of Button)()
+                                                                                       If b.Text.Replace("&", "") = "OK" OrElse b.Text.Replace("&", "") = "Print" Then b.PerformClick() : Return
+                                                                                   Next
+                                                                                   f.Close()
+                                                                               End Sub)
                      Console.WriteLine("SEEN " & String.Join("|", seen))
+                     Console.WriteLine("visible " & v.Visible)
+                     v.Close()
                  Finally
                  End Try
              End Sub)
     End Sub
+
+    Private Shared Function Descendants(ByVal c As Control) As List(Of Control)
+        Dim r As New List(Of Control)
+        For Each x As Control In c.Controls
+            r.Add(x)
+            r.AddRange(Descendants(x))
+        Next
+        Return r
+    End Function
 
     Private Shared Sub Dump(ByVal c As Control, ByVal ind As String)
         For Each x As Control In c.Controls
