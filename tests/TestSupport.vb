@@ -45,7 +45,8 @@ Public Module TestSupport
     ''' <summary>
     ''' Runs action (on the UI thread, inside OnUi). Each modal form or message box that opens
     ''' meanwhile is handed to answer, which fills it and closes it; without answer it is closed.
-    ''' Returns what each one said: a message box's message, any other form's caption.
+    ''' Each is disposed once action returns. Returns what each one said: a message box's message,
+    ''' any other form's caption.
     ''' </summary>
     Public Function Answering(ByVal action As Action, Optional ByVal answer As Action(Of Form) = Nothing) As List(Of String)
         Dim seen As New List(Of String)
@@ -65,6 +66,10 @@ Public Module TestSupport
         Finally
             ticker.Stop()
             ticker.Dispose()
+            ' A dialog left to the finalizer takes Mono down when it detaches from its owner there.
+            For Each f As Form In handled
+                If Not f.IsDisposed Then f.Dispose()
+            Next
         End Try
         Return seen
     End Function
