@@ -14,7 +14,7 @@ Module AppHelpers
     Public ConfigPath As String
     Public BackupPath As String
     Public ExportFolder As String
-    Public TempFolder As String
+    Public TempFolder As String = String.Empty
     Public ServerName As String
     Public UserName As String
     Public Password As String

@@ -584,7 +584,12 @@ Public NotInheritable Class DiagramForm
 
     Private Sub SchemaAdjust(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintItem.Click
 
-        PrepareSchema()
+        ' A print system without printers throws from Print, so it ends in a message as saving does.
+        Try
+            PrepareSchema()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        End Try
 
     End Sub
 

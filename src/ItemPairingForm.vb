@@ -56,7 +56,8 @@ Public NotInheritable Class ItemPairingForm
     Private Sub Fill_ComboBox(cb As ComboBox, field As String)
         cb.BeginUpdate()
         cb.Items.Clear()
-        cb.Items.AddRange(HostModule.DatabaseAccess.Current.GetColumnValues(field).ToArray)
+        ' GetColumnValues gives Nothing once it has shown why the query failed.
+        cb.Items.AddRange(If(HostModule.DatabaseAccess.Current.GetColumnValues(field), New String() {}).ToArray)
         cb.Sorted = True
         cb.EndUpdate()
     End Sub

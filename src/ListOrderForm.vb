@@ -5,7 +5,8 @@ Public NotInheritable Class ListOrderForm
 
     Private Sub IOOrderDatabasesDialog_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.listKey = Me.KeyLabel.Text.Trim
-        Dim adbl As String() = My.Forms.MainForm.GetColumnValues(Me.listKey)
+        ' GetColumnValues gives Nothing once it has shown why the query failed.
+        Dim adbl As String() = If(My.Forms.MainForm.GetColumnValues(Me.listKey), New String() {})
         Me.ItemsListBox.Items.AddRange(adbl)
         Me.MoveUpButton.Enabled = (Me.ItemsListBox.Items.Count > 1)
         Me.MoveDownButton.Enabled = (Me.ItemsListBox.Items.Count > 1)

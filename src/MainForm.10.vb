@@ -109,7 +109,7 @@ Partial Public NotInheritable Class MainForm
         _autocompleteMenu.Items.SetAutocompleteItems(items)
     End Sub
 
-    Private Sub OpenHelpLink(sender As Object, e As EventArgs)
+    Private Sub OpenHelpLink(sender As Object, e As EventArgs) Handles MenuEntry42.Click
         Try
             With New Process()
                 .StartInfo.UseShellExecute = True
@@ -124,7 +124,7 @@ Partial Public NotInheritable Class MainForm
 
     End Sub
 
-    Private Sub ExportToExcel(sender As Object, e As EventArgs)
+    Private Sub ExportToExcel(sender As Object, e As EventArgs) Handles MenuEntry18.Click
         Dim VIn As Integer
         Dim VEx As String
         Dim Vn As Long
@@ -405,7 +405,7 @@ Partial Public NotInheritable Class MainForm
 
     End Sub
 
-    Private Sub ExportToXml(sender As Object, e As EventArgs)
+    Private Sub ExportToXml(sender As Object, e As EventArgs) Handles MenuEntry19.Click
         Dim VPath As String
         Dim Vwrite As XmlTextWriter
         Dim VI2 As Integer
@@ -520,7 +520,7 @@ Partial Public NotInheritable Class MainForm
         Return Vnst.Replace(" "c, "_"c)
     End Function
 
-    Private Sub ShowAboutDialog(sender As Object, e As EventArgs)
+    Private Sub ShowAboutDialog(sender As Object, e As EventArgs) Handles MenuEntry44.Click
         Dim Aut = New RegionSelectorForm()
         Aut.ShowDialog()
     End Sub

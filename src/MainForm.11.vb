@@ -9,7 +9,7 @@ Partial Public NotInheritable Class MainForm
     Inherits Form
 
     'Deleting an object
-    Private Sub DeleteSelectedItem(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub DeleteSelectedItem(ByVal sender As Object, ByVal e As EventArgs) Handles FilterMenuItem.Click
         ' Acts only on a level-2 node whose parent has the given caption. Selections anywhere else
         ' are ignored.
         If GetFolderTree().SelectedNode.Level = 2 Then
@@ -40,7 +40,7 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
     'Opening the object
-    Private Sub ShowSelectedItemInfo(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ShowSelectedItemInfo(ByVal sender As Object, ByVal e As EventArgs) Handles ZoomInMenuItem.Click
         If GetFolderTree().SelectedNode.Level = 2 Then
             If GetFolderTree().SelectedNode.Parent.Text = AppHelpers.Resources.GetString(CallerValidator.GetText(319827335)) Then
                 CurrentFileName = GetFolderTree().SelectedNode.Text
@@ -51,7 +51,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub EditSelectedItem(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub EditSelectedItem(ByVal sender As Object, ByVal e As EventArgs) Handles ViewMenuItem.Click
         If GetFolderTree().SelectedNode.Level = 2 Then
             If GetFolderTree().SelectedNode.Parent.Text = AppHelpers.Resources.GetString(CallerValidator.GetText(319827335)) Then
                 ' Pending edits are saved before the dialog runs a statement against the same
@@ -101,7 +101,7 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
     'Display the objects settings
-    Private Sub EditNode(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub EditNode(ByVal sender As Object, ByVal e As EventArgs) Handles OptionsMenuItem.Click
         Dim SocketPropertiestForm As New OrderEditorForm
 
         If GetFolderTree().SelectedNode.Level = 2 Then
@@ -132,7 +132,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub AddItem(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub AddItem(ByVal sender As Object, ByVal e As EventArgs) Handles TreeMenuItem.Click
         SaveChangesIfModified()
         Dim SocketPropertiestForm As New OrderEditorForm
 
@@ -147,7 +147,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub AddEntry(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub AddEntry(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem11.Click
         SaveChangesIfModified()
 
         Dim aInsertLayoutForm As New ReportOptionsForm
@@ -166,7 +166,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub DeleteRow(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub DeleteRow(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem12.Click
         SaveChangesIfModified()
 
         ' With exactly one row in this grid, the whole object is dropped instead of a single
@@ -194,7 +194,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub RunBatchDialog(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub RunBatchDialog(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem1.Click, MenuItem22.Click
         Dim find As New ItemPairingForm()
 
         find.LeftCategoryComboBox.Text = CurrentFileName

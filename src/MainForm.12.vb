@@ -218,7 +218,7 @@ Partial Public NotInheritable Class MainForm
         QueryTextBox.Text = String.Empty
         GetStatusLabel().Text = String.Empty
     End Sub
-    Private Sub ShowDetailsDialog(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ShowDetailsDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuEntry23.Click
         Dim Frm2 As New ImportForm
         Frm2.TableComboBox.Text = CurrentFileName
         Frm2.Text = AppHelpers.Resources.GetString(CallerValidator.brl(319828625))
@@ -227,7 +227,7 @@ Partial Public NotInheritable Class MainForm
 
         Frm2.ShowDialog()
     End Sub
-    Private Sub ShowHelpDialog(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ShowHelpDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuEntry24.Click
         Dim t As New ImportForm
         t.TableComboBox.Text = CurrentFileName
         t.Text = AppHelpers.Resources.GetString(CallerValidator.brl(319828845))
@@ -236,7 +236,7 @@ Partial Public NotInheritable Class MainForm
 
         t.ShowDialog()
     End Sub
-    Private Sub SaveScriptFile(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem16.Click
+    Private Sub SaveScriptFile(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem16.Click, MenuEntry15.Click
         ' save sql text to file
         Try
             Dim savescript As SaveFileDialog = GetExportDialog()
@@ -269,7 +269,7 @@ Partial Public NotInheritable Class MainForm
             MessageBox.Show(ex.Message)
         End Try
     End Sub
-    Private Sub OpenScriptFile(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem17.Click
+    Private Sub OpenScriptFile(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem17.Click, MenuEntry16.Click
         Try
             Dim loadscript As OpenFileDialog = OpenFileDialog1
             loadscript.FileName = String.Empty
@@ -408,7 +408,7 @@ Partial Public NotInheritable Class MainForm
         GetRecordsGrid().Visible = True
         Me.Cursor = Cursors.Default
     End Sub
-    Private Sub OpenHelpFile(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OpenHelpFile(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuEntry38.Click
         Dim o As New Process
 
         Try
@@ -421,7 +421,7 @@ Partial Public NotInheritable Class MainForm
             MessageBox.Show(ex.Message)
         End Try
     End Sub
-    Private Sub ExportTableToFile(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ExportTableToFile(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuEntry20.Click
         Dim i As String = String.Empty
         If My.Forms.OptionForm.ShowDialog = DialogResult.OK Then
             i = My.Forms.OptionForm.GetSelectedOption()

@@ -5,7 +5,7 @@ Imports System.Net
 Partial Public NotInheritable Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Private Sub ShowNewItemDialog(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ShowNewItemDialog(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEntry22.Click
         Dim prwA As New ImportForm
         prwA.TableComboBox.Text = CurrentFileName
         prwA.Text = AppHelpers.Resources.GetString(My.Resources.strRes319828775)
@@ -14,7 +14,7 @@ Partial Public NotInheritable Class MainForm
         prwA.ShowDialog()
     End Sub
 
-    Private Sub RefreshFilterView(sender As Object, e As EventArgs)
+    Private Sub RefreshFilterView(sender As Object, e As EventArgs) Handles ViewTabs.SelectedIndexChanged
 
         ' Selecting tab 1 to 4 applies that tab's column order. Every tab that is not selected has
         ' its order saved on each change.
@@ -41,7 +41,7 @@ Partial Public NotInheritable Class MainForm
 
     End Sub
 
-    Private Sub OpenOptionsDialog(sender As Object, e As EventArgs)
+    Private Sub OpenOptionsDialog(sender As Object, e As EventArgs) Handles MenuEntry31.Click
         Dim dlg As New SettingsForm
         dlg.ShowDialog()
         ' This is reapplied after the dialog so a changed demo setting takes effect on the open
@@ -49,7 +49,7 @@ Partial Public NotInheritable Class MainForm
         ApplyGridAutoSize()
     End Sub
 
-    Private Sub OpenAboutDialog(sender As Object, e As EventArgs)
+    Private Sub OpenAboutDialog(sender As Object, e As EventArgs) Handles MenuEntry29.Click
         Dim frm As New ExportForm3
         frm.ShowDialog()
     End Sub
@@ -109,7 +109,7 @@ Partial Public NotInheritable Class MainForm
         QueryTextBox.Redo()
     End Sub
 
-    Private Sub ShowEditorView(sender As Object, e As EventArgs)
+    Private Sub ShowEditorView(sender As Object, e As EventArgs) Handles SaveButton.Click
         GetNotesBox.Visible = False
         GetSaveButton.Visible = False
         GetCancelButton.Enabled = True
@@ -117,7 +117,7 @@ Partial Public NotInheritable Class MainForm
         GetCountLabel.Text = My.Resources.strRes319846820
     End Sub
 
-    Private Sub OpenImportDialog(sender As Object, e As EventArgs)
+    Private Sub OpenImportDialog(sender As Object, e As EventArgs) Handles MenuEntry25.Click
         Dim frm As New SqlScriptExportForm
         frm.ShowDialog()
         ' Pending window messages are processed before the tree is rebuilt.
@@ -125,7 +125,7 @@ Partial Public NotInheritable Class MainForm
         RebuildTree()
     End Sub
 
-    Private Sub RenameCurrentItem(sender As Object, e As EventArgs)
+    Private Sub RenameCurrentItem(sender As Object, e As EventArgs) Handles GroupMenuItem.Click
         Dim strTableName = InputBox(String.Format(AppHelpers.Resources.GetString(My.Resources.strRes319828322), CurrentFileName), AppHelpers.Resources.GetString(My.Resources.strRes319828309), CurrentFileName)
         ' A cancelled InputBox returns an empty string, which ends the rename.
         If strTableName = String.Empty Then
@@ -140,7 +140,7 @@ Partial Public NotInheritable Class MainForm
         ResetView()
     End Sub
 
-    Private Sub EditSelectedEntry(sender As Object, e As EventArgs)
+    Private Sub EditSelectedEntry(sender As Object, e As EventArgs) Handles RefreshMenuItem.Click
 
         ' Only nodes three levels deep, whose grandparent text matches the resource string, open
         ' the editor.
@@ -215,7 +215,7 @@ Partial Public NotInheritable Class MainForm
 
     End Sub
 
-    Private Sub CheckForUpdates(sender As Object, e As EventArgs)
+    Private Sub CheckForUpdates(sender As Object, e As EventArgs) Handles MenuEntry39.Click
         Try
             Cursor = Cursors.WaitCursor
 
@@ -253,7 +253,7 @@ Partial Public NotInheritable Class MainForm
         End Try
     End Sub
 
-    Private Sub DeleteSelectedEntry(sender As Object, e As EventArgs)
+    Private Sub DeleteSelectedEntry(sender As Object, e As EventArgs) Handles ZoomOutMenuItem.Click
         Dim strTempTableName = GetFolderTree.SelectedNode.Parent.Text
         Dim strTableIDSelected = CStr(GetFolderTree.SelectedNode.Tag)
 
@@ -286,7 +286,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub ApplyNodeChange(sender As Object, e As EventArgs)
+    Private Sub ApplyNodeChange(sender As Object, e As EventArgs) Handles ToolsMenuItem.Click
         SaveChangesIfModified()
 
         Dim strSelectedItem = GetFolderTree.SelectedNode.Text
@@ -302,7 +302,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub EditSelectedRow(sender As Object, e As EventArgs)
+    Private Sub EditSelectedRow(sender As Object, e As EventArgs) Handles ImportMenuItem.Click
         ' The row index is taken before pending changes are saved.
         Dim iRow = GetLogGrid.CurrentRow.Index
         SaveChangesIfModified()
@@ -362,7 +362,7 @@ Partial Public NotInheritable Class MainForm
 
     End Sub
 
-    Private Sub EditSelectedColumnRecord(sender As Object, e As EventArgs)
+    Private Sub EditSelectedColumnRecord(sender As Object, e As EventArgs) Handles MenuItem13.Click
         Dim iColumn As Integer = GetRecordsGrid.CurrentCell.ColumnIndex
         Dim strColumn = GetRecordsGrid.Columns.Item(iColumn).HeaderText
         Dim iRow = 0
@@ -421,7 +421,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub ShowEditorContextMenu(sender As Object, e As MouseEventArgs)
+    Private Sub ShowEditorContextMenu(sender As Object, e As MouseEventArgs) Handles NotesBox.MouseUp
         If e.Button = MouseButtons.Right Then
             Try
                 ContextMenu4.Show(CType(sender, Control), e.Location)
@@ -430,7 +430,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub OnCopySelectedText(sender As Object, e As EventArgs)
+    Private Sub OnCopySelectedText(sender As Object, e As EventArgs) Handles MenuItem27.Click
         Try
             ' SetText throws on an empty selection. The swallowed exception makes that a no-op.
             System.Windows.Forms.Clipboard.SetText(GetNotesBox.SelectedText)
@@ -438,7 +438,7 @@ Partial Public NotInheritable Class MainForm
         End Try
     End Sub
 
-    Private Sub AutoResizeCurrentCell(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub AutoResizeCurrentCell(sender As Object, e As DataGridViewCellEventArgs) Handles RecordsGrid.CellContentClick
         If Not AppHelpers.IsDemo Then
             GetRecordsGrid.AutoResizeRow(GetRecordsGrid.CurrentCell.RowIndex)
             GetRecordsGrid.AutoResizeColumn(GetRecordsGrid.CurrentCell.ColumnIndex)
@@ -475,7 +475,7 @@ Partial Public NotInheritable Class MainForm
         QueryTextBox.ShowReplaceDialog()
     End Sub
 
-    Private Sub DeleteSelectedItem2(sender As Object, e As EventArgs)
+    Private Sub DeleteSelectedItem2(sender As Object, e As EventArgs) Handles MenuItem2.Click
         SaveChangesIfModified()
 
         Dim strSelectedItem = GetFolderTree.SelectedNode.Text
@@ -492,7 +492,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub DeleteSelectedRow(sender As Object, e As EventArgs)
+    Private Sub DeleteSelectedRow(sender As Object, e As EventArgs) Handles MenuItem23.Click
 
         SaveChangesIfModified()
 
@@ -513,7 +513,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub OnGridContextMenu(sender As Object, e As MouseEventArgs)
+    Private Sub OnGridContextMenu(sender As Object, e As MouseEventArgs) Handles DetailGrid.MouseUp
         If e.Button = MouseButtons.Right Then
             Try
                 Dim hti As DataGridView.HitTestInfo = CType(CallByName(sender, My.Resources.strRes319843593, CallType.Get, e.X, e.Y), DataGridView.HitTestInfo)
@@ -527,7 +527,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub OpenScriptFile2(sender As Object, e As EventArgs)
+    Private Sub OpenScriptFile2(sender As Object, e As EventArgs) Handles MenuEntry33.Click
         Try
             With OpenFileDialog1
                 .FileName = String.Empty
@@ -593,7 +593,7 @@ Partial Public NotInheritable Class MainForm
 
     End Sub
 
-    Private Sub OpenViewerForm(sender As Object, e As EventArgs)
+    Private Sub OpenViewerForm(sender As Object, e As EventArgs) Handles MenuEntry32.Click
         Dim li As New SystemReportForm
         li.Show()
     End Sub

@@ -54,7 +54,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub OnOpenFileClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnOpenFileClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEntry02.Click
         SaveChangesIfModified()
         Dim dialog As New ExportOptionsForm2
         dialog.ShowDialog()
@@ -75,7 +75,7 @@ Partial Public NotInheritable Class MainForm
             End Try
         End If
     End Sub
-    Private Sub OnFeedbackClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnFeedbackClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEntry40.Click
         Try
 
             Dim Version = If(String.IsNullOrEmpty(NativeMethods.GetServicePack()), CallerValidator.DecodeString(319857516), NativeMethods.GetServicePack())
@@ -97,7 +97,7 @@ Partial Public NotInheritable Class MainForm
         End Try
     End Sub
 
-    Private Sub OnExportNodeClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnExportNodeClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles HelpMenuItem.Click
         Dim tableName = Me.GetFolderTree.SelectedNode.Parent.Text
         Dim columnName = CStr(Me.GetFolderTree.SelectedNode.Tag)
 
@@ -352,7 +352,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub OnLoadNodeClicked(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnLoadNodeClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles LogMenuItem.Click
         Dim nodeText = Me.GetFolderTree.SelectedNode.Text
         Dim nodeTag = CStr(Me.GetFolderTree.SelectedNode.Tag)
         ScriptTableObject(nodeTag, nodeText)

@@ -258,7 +258,7 @@ Partial Public NotInheritable Class MainForm
 
     End Sub
 
-    Private Sub OnScriptNodeClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnScriptNodeClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
         Dim mycol As String
 
         mycol = GetFolderTree.SelectedNode.Text
@@ -343,7 +343,7 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
 
-    Private Sub OnGridCellScript(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnGridCellScript(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem14.Click
 
         Dim mycol As String
 
@@ -355,7 +355,7 @@ Partial Public NotInheritable Class MainForm
 
     End Sub
 
-    Private Sub OnGridRowScript(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnGridRowScript(ByVal sender As Object, ByVal e As System.EventArgs) Handles GridMenuItem.Click
 
         Dim mycol As String
 
@@ -364,7 +364,7 @@ Partial Public NotInheritable Class MainForm
         Me.ExportSchemaScript(Me.CurrentFileName, mycol)
     End Sub
 
-    Private Sub OnGridRowDataScript(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnGridRowDataScript(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteMenuItem.Click
 
         Dim mycol As String
 
@@ -374,7 +374,7 @@ Partial Public NotInheritable Class MainForm
 
     End Sub
 
-    Private Sub OnGridRowDataScriptRows(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnGridRowDataScriptRows(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem25.Click
 
         Dim mycol As String
 
@@ -383,7 +383,7 @@ Partial Public NotInheritable Class MainForm
         Me.ScriptTableData(mycol)
     End Sub
 
-    Private Sub OnDeleteRowsClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnDeleteRowsClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem10.Click
         ' Errors are swallowed, for example when CurrentRow is Nothing on an empty grid.
         Try
             If GetRecordsGrid.SelectedRows.Count > 0 Then
@@ -411,7 +411,7 @@ Partial Public NotInheritable Class MainForm
         End Try
     End Sub
 
-    Private Sub OnGoToLastRowClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnGoToLastRowClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem15.Click
 
         GetRecordsGrid.CurrentCell = GetRecordsGrid.Item(0, GetRecordsGrid.RowCount - 1)
 
@@ -443,7 +443,7 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
 
-    Private Sub OnEditNodeClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnEditNodeClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles AboutMenuItem.Click
         Dim mycol As String
         Dim i As Integer
 
@@ -630,7 +630,7 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
 
-    Private Sub OnRefreshClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnRefreshClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
         Me.SaveChangesIfModified()
 
         Me.LoadTables()
@@ -638,7 +638,7 @@ Partial Public NotInheritable Class MainForm
 
     End Sub
 
-    Private Sub OnOpenOptionsClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnOpenOptionsClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEntry26.Click
         Dim diag As New SchemaExportForm
         diag.ShowDialog()
         ' Pending messages are processed before the tree is rebuilt.
@@ -646,12 +646,12 @@ Partial Public NotInheritable Class MainForm
         Me.RebuildTree()
     End Sub
 
-    Private Sub OnShowDialogClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnShowDialogClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEntry30.Click
         Dim diag As New ExportForm
         diag.ShowDialog()
     End Sub
 
-    Private Sub OnApplyEditClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnApplyEditClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles UpdateMenuItem.Click
         Dim diag As New OrderEditorForm
 
         ' Source and name come from the selected node and are locked, so the dialog works on that
@@ -680,7 +680,7 @@ Partial Public NotInheritable Class MainForm
 
     End Sub
 
-    Private Sub OnEditNodeTextClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnEditNodeTextClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
         Dim diag As New ItemPairingForm
         diag.LookupTextBox.Text = Me.GetFolderTree.SelectedNode.Text
         diag.LookupTextBox.Enabled = False

@@ -8,7 +8,7 @@ Imports System.Text.RegularExpressions
 Partial Public NotInheritable Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Private Sub EditRowAndRunPending(sender As Object, e As EventArgs)
+    Private Sub EditRowAndRunPending(sender As Object, e As EventArgs) Handles RenameMenuItem.Click
         ' Requires the grid to have a current row.
         Dim row As Integer = GetPendingGrid().CurrentRow.Index
 
@@ -40,7 +40,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub EditRowAndRunQueued(sender As Object, e As EventArgs)
+    Private Sub EditRowAndRunQueued(sender As Object, e As EventArgs) Handles MenuItem24.Click
         Dim row As Integer = GetDetailGrid().CurrentRow.Index
 
         Dim pairingForm As New ItemPairingForm()
@@ -64,17 +64,17 @@ Partial Public NotInheritable Class MainForm
 
     End Sub
 
-    Private Sub ShowOptionsForm(sender As Object, e As EventArgs)
+    Private Sub ShowOptionsForm(sender As Object, e As EventArgs) Handles MenuEntry27.Click
         Dim diagram As New DiagramForm
         diagram.ShowDialog()
     End Sub
-    Private Sub ShowToolForm(sender As Object, e As EventArgs)
+    Private Sub ShowToolForm(sender As Object, e As EventArgs) Handles MenuEntry28.Click
         Dim wizard As New QueryWizardForm
         wizard.ShowDialog()
         wizard.Dispose()
     End Sub
 
-    Private Sub DeleteSelectedTable(sender As Object, e As EventArgs)
+    Private Sub DeleteSelectedTable(sender As Object, e As EventArgs) Handles RecentFile3Item.Click
         ' Only level-2 nodes under the node titled with this resource string are handled; any
         ' other selection does nothing.
         If (GetFolderTree().SelectedNode.Level = 2) AndAlso (GetFolderTree().SelectedNode.Parent.Text = AppHelpers.Resources.GetString(CallerValidator.Decrypt(319827335))) Then
@@ -168,7 +168,8 @@ Partial Public NotInheritable Class MainForm
 
     Private Function RemoveExcluded(ByVal arg1 As String(), ByVal arg2 As String()) As String()
         ' Сравнение столбцов таблиц со словами
-        Dim notEqual As List(Of String) = arg1.ToList()
+        ' A failed name lookup gives Nothing after its own message; it then adds no names.
+        Dim notEqual As List(Of String) = If(arg1, New String() {}).ToList()
         ' Comparison ignores case, so a table or column named like a keyword is dropped and never
         ' quoted.
         notEqual.RemoveAll(Function(str) arg2.Contains(str, StringComparer.OrdinalIgnoreCase))
@@ -192,11 +193,11 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub ExitForm(sender As Object, e As EventArgs)
+    Private Sub ExitForm(sender As Object, e As EventArgs) Handles RecentFile5Item.Click
         Close()
     End Sub
 
-    Private Sub ShowSelectStatement(sender As Object, e As EventArgs)
+    Private Sub ShowSelectStatement(sender As Object, e As EventArgs) Handles PrintItem.Click
         Dim selectAll As New StringBuilder
         Dim i As Integer
         Dim selTable As String = GetFolderTree().SelectedNode.Text
@@ -215,7 +216,7 @@ Partial Public NotInheritable Class MainForm
         RQ.ShowDialog()
     End Sub
 
-    Private Sub ShowInsertStatement(sender As Object, e As EventArgs)
+    Private Sub ShowInsertStatement(sender As Object, e As EventArgs) Handles CloseItem.Click
         Dim selectAll As New StringBuilder
         Dim i As Integer
         Dim selTable As String = GetFolderTree().SelectedNode.Text
@@ -232,7 +233,7 @@ Partial Public NotInheritable Class MainForm
         RQ.ShowDialog()
     End Sub
 
-    Private Sub ShowUpdateStatement(sender As Object, e As EventArgs)
+    Private Sub ShowUpdateStatement(sender As Object, e As EventArgs) Handles SaveItem.Click
         Dim selectAll As New StringBuilder
         Dim i As Integer
         Dim selTable As String = GetFolderTree().SelectedNode.Text
@@ -257,7 +258,7 @@ Partial Public NotInheritable Class MainForm
         Dim RQ As New SqlCopyForm()
         RQ.ShowDialog()
     End Sub
-    Private Sub ShowCountStatement(sender As Object, e As EventArgs)
+    Private Sub ShowCountStatement(sender As Object, e As EventArgs) Handles SaveAsItem.Click
         AppHelpers.LastError = CallerValidator.Decrypt(319853771) + AppHelpers.QuoteIdentifier(GetFolderTree().SelectedNode.Text) + CallerValidator.Decrypt(319833486)
         Dim RQ As New SqlCopyForm()
         RQ.ShowDialog()
@@ -298,7 +299,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub ExpandAllNodes(sender As Object, e As EventArgs)
+    Private Sub ExpandAllNodes(sender As Object, e As EventArgs) Handles UndoItem.Click
         ' Redrawing is suspended while every node expands. Nodes(0).FirstNode requires a root node
         ' with at least one child.
         GetFolderTree().BeginUpdate()
@@ -308,11 +309,11 @@ Partial Public NotInheritable Class MainForm
         GetFolderTree().EndUpdate()
     End Sub
 
-    Private Sub CollapseAllNodes(sender As Object, e As EventArgs)
+    Private Sub CollapseAllNodes(sender As Object, e As EventArgs) Handles RedoItem.Click
         GetFolderTree().Nodes(0).FirstNode.Collapse()
     End Sub
 
-    Private Sub CopyQualifiedName(sender As Object, e As EventArgs)
+    Private Sub CopyQualifiedName(sender As Object, e As EventArgs) Handles HelpItem.Click
         Dim toClipboard As String = CallerValidator.Decrypt(319834690)
         ' Level-2 nodes under the resource-titled parent use Text alone, other level-2 nodes
         ' combine Tag and Text, and level 3 uses the parent's text. Any other level leaves only
@@ -333,7 +334,7 @@ Partial Public NotInheritable Class MainForm
         LoadQueryResults(toClipboard)
     End Sub
 
-    Private Sub CopyBracketedName(sender As Object, e As EventArgs)
+    Private Sub CopyBracketedName(sender As Object, e As EventArgs) Handles OptionsItem.Click
         Dim TableName As String = GetFolderTree().SelectedNode.Text
         Dim ColumnOwner As String = CType(GetFolderTree().SelectedNode.Tag, String)
         Dim toClipboard As String = CallerValidator.Decrypt(319834667) + ColumnOwner + CallerValidator.Decrypt(319873040) + TableName + CallerValidator.Decrypt(319861375)
@@ -341,7 +342,7 @@ Partial Public NotInheritable Class MainForm
         LoadQueryResults(toClipboard)
     End Sub
 
-    Private Sub CopyQuotedName(sender As Object, e As EventArgs)
+    Private Sub CopyQuotedName(sender As Object, e As EventArgs) Handles ExitItem.Click
         Dim TableName As String = GetFolderTree().SelectedNode.Text
         Dim ColumnOwner As String = CType(GetFolderTree().SelectedNode.Tag, String)
         Dim toClipboard As String = CallerValidator.Decrypt(319834638) + ColumnOwner + CallerValidator.Decrypt(319873040) + TableName + CallerValidator.Decrypt(319861375)

@@ -51,7 +51,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub OnNewClick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnNewClick(ByVal sender As Object, ByVal e As EventArgs) Handles MenuItem34.Click
         SaveChangesIfModified()
         ShowOpenDialog(String.Empty)
         AddRecentFile(AppHelpers.DatabasePath)
@@ -62,10 +62,10 @@ Partial Public NotInheritable Class MainForm
         Dim start As Integer = MenuItem35.DropDownItems.Count - 1
         Dim index As Integer
 
-        ' The first four items of this menu are fixed. Removing at index 4 repeatedly deletes
+        ' The first five items of this menu are fixed. Removing at index 5 repeatedly deletes
         ' every recent entry after them.
-        For index = 4 To start
-            MenuItem35.DropDownItems.RemoveAt(4)
+        For index = 5 To start
+            MenuItem35.DropDownItems.RemoveAt(5)
         Next
 
         ' Update Menu
@@ -84,7 +84,7 @@ Partial Public NotInheritable Class MainForm
         If itemstring >= "&1" AndAlso itemstring <= "&5" Then
             Dim Recent_File As String
 
-            Recent_File = Trim(item.Text).Substring(5, (Trim(item.Text).Length - 5))
+            Recent_File = Trim(item.Text).Substring(3, (Trim(item.Text).Length - 3))
 
             If File.Exists(Recent_File) Then
                 SaveChangesIfModified()
@@ -295,7 +295,7 @@ Partial Public NotInheritable Class MainForm
 
     End Function
 
-    Private Sub OnCloseMenuClick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OnCloseMenuClick(ByVal sender As Object, ByVal e As EventArgs) Handles MenuEntry03.Click, MenuEntry35.Click
         SaveChangesIfModified()
         ChooseAndLoadFile()
     End Sub

@@ -308,7 +308,7 @@ Partial Public NotInheritable Class MainForm
     End Function
 
 
-    Private Sub OnActionClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnActionClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
 
         ' The button caption selects the mode. One mode saves pending edits and opens another
         ' file. The other discards the edits and rebuilds the view.
@@ -375,7 +375,7 @@ Partial Public NotInheritable Class MainForm
 
     End Sub
 
-    Private Sub OnRunClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnRunClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApplyButton.Click
 
         ' Both checks run one after the other, not as an else branch.
         If GetApplyButton().Text = AppHelpers.Resources.GetString(CallerValidator.DecodeString(319827391)) Then
@@ -452,7 +452,7 @@ Partial Public NotInheritable Class MainForm
         End Try
     End Sub
 
-    Private Sub OnTreeBeforeExpand(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs)
+    Private Sub OnTreeBeforeExpand(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles FolderTree.BeforeExpand
         ' Level 2 is a table node: root is 0 and the tables group is 1. Column and row lists are
         ' fetched on every expand. The nodes are built only while the placeholder is present.
         If e.Node.Level = 2 AndAlso e.Node.Parent.Text.ToString() = AppHelpers.Resources.GetString(CallerValidator.DecodeString(319827335)) Then

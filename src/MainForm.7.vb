@@ -66,7 +66,7 @@ Partial Public NotInheritable Class MainForm
 #Region " Private Event Handlers "
 
 
-    Private Sub OnTreeItemDrag(ByVal sender As Object, ByVal e As ItemDragEventArgs)
+    Private Sub OnTreeItemDrag(ByVal sender As Object, ByVal e As ItemDragEventArgs) Handles FolderTree.ItemDrag
 
         ' Only nodes below the group level can be dragged. Level 0 and level 1 nodes start no
         ' drag.
@@ -86,7 +86,7 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
 
-    Private Sub ShowTreeContextMenu(ByVal sender As Object, ByVal e As MouseEventArgs)
+    Private Sub ShowTreeContextMenu(ByVal sender As Object, ByVal e As MouseEventArgs) Handles FolderTree.MouseUp
         'show context menu for treeview
         If e.Button <> Windows.Forms.MouseButtons.Right Then
             Return
@@ -100,6 +100,7 @@ Partial Public NotInheritable Class MainForm
             GetOptionsItem.Enabled = False
             GetExitItem.Enabled = False
             Dim node As Windows.Forms.TreeNode = GetFolderTree.GetNodeAt(e.X, e.Y)
+            If node Is Nothing Then Return
             GetFolderTree.SelectedNode = node
 
             If GetFolderTree.SelectedNode.Level = 1 Then
@@ -189,7 +190,7 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
 
-    Private Sub OnTreeNodeClicked(ByVal sender As Object, ByVal e As Windows.Forms.TreeNodeMouseClickEventArgs)
+    Private Sub OnTreeNodeClicked(ByVal sender As Object, ByVal e As Windows.Forms.TreeNodeMouseClickEventArgs) Handles FolderTree.NodeMouseClick
         If e.Node.Level = 2 Then
 
             ' LoadTables sets the status label to this exact "<text>: <name>" form. The comparison
@@ -228,7 +229,7 @@ Partial Public NotInheritable Class MainForm
 
     End Sub
 
-    Private Sub InvokeContextMenuAction(ByVal sender As Object, ByVal e As Windows.Forms.TreeNodeMouseClickEventArgs)
+    Private Sub InvokeContextMenuAction(ByVal sender As Object, ByVal e As Windows.Forms.TreeNodeMouseClickEventArgs) Handles FolderTree.NodeMouseDoubleClick
         If e.Node.Level <> 2 Then Return
 
         If e.Node.Parent.Text = AppHelpers.Resources.GetString(963) Then
@@ -269,7 +270,7 @@ Partial Public NotInheritable Class MainForm
         _resultDataSet = New DataSet
 
         ' A name that is not in the list clears CurrentFileName and nothing is loaded.
-        If LoadNameList().Contains(CurrentFileName) Then
+        If LoadNameList()?.Contains(CurrentFileName) Then
             If AppHelpers.DatabaseType <> AppHelpers.Resources.GetString(999) AndAlso AppHelpers.UseCache Then
 
                 AppHelpers.Command.CommandText = "SELECT COUNT(*) FROM " & AppHelpers.QuoteIdentifier(CurrentFileName)
@@ -377,6 +378,7 @@ Partial Public NotInheritable Class MainForm
     ''' AutoSizeMode is turned off, which freezes the width the layout gave it.
     ''' </summary>
     Private Sub BindGridColumns(ByVal grid As DataGridView, ByVal data As DataSet, ByVal applyOrder As System.Action)
+        If data.Tables.Count = 0 Then Return
         grid.DataSource = data.Tables(0)
         applyOrder.Invoke()
         grid.Refresh()

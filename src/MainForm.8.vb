@@ -31,13 +31,13 @@ Partial Public NotInheritable Class MainForm
         End Try
     End Sub
 
-    Private Sub HandleCellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub HandleCellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles RecordsGrid.CellValueChanged
         If e.RowIndex >= 0 Then
             EnableEditActions()
         End If
     End Sub
 
-    Private Sub HandleConnectionSelected(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HandleConnectionSelected(ByVal sender As Object, ByVal e As System.EventArgs) Handles SortMenuItem.Click, MenuEntry11.Click
         Dim objFrmLayerSettings As New ListEditorForm
         objFrmLayerSettings.ShowDialog()
         ' An empty TempFolder means nothing was chosen in the dialog. Failures after the statement
@@ -92,17 +92,17 @@ Partial Public NotInheritable Class MainForm
 
 #End Region
 
-    Private Sub HandleAboutClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HandleAboutClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles RecentFile2Item.Click
         Dim afrmSql As New DeviceFileBrowser
         afrmSql.ShowDialog()
     End Sub
 
-    Private Sub HandleViewClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HandleViewClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEntry09.Click, MenuEntry36.Click
         My.Forms.ExportForm2.ShowDialog()
     End Sub
 
 #Region "Database import"
-    Private Sub HandleOpenFileClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HandleOpenFileClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEntry05.Click
         Dim dlgOpen As OpenFileDialog = OpenFileDialog1
         dlgOpen.Title = AppHelpers.Resources.GetString("Open SDF/SDS file(s)")
         dlgOpen.Filter = AppHelpers.Resources.GetString("SDF files (*.sdf)|*.sdf|All files (*.*)|*.*")
@@ -222,7 +222,7 @@ Partial Public NotInheritable Class MainForm
 
 #End Region
 
-    Private Sub HandleRenameClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HandleRenameClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEntry06.Click
 
         ' The text entered here becomes the new password. It is not a file name. An empty entry,
         ' including Cancel, produces a file without a password.
@@ -272,13 +272,13 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
 #Region "Save menu commands"
-    Private Sub HandleSaveClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HandleSaveClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEntry07.Click
         ' Save targets version 3.5 and Save As targets 4.0. Any other type exits before a dialog
         ' is shown.
         SaveDocument("SQLCe35")
     End Sub
 
-    Private Sub HandleSaveAsClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HandleSaveAsClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEntry08.Click
         SaveDocument("SQLCe40")
     End Sub
 

@@ -140,14 +140,14 @@ Partial Public NotInheritable Class MainForm
     End Sub
 #End Region
 
-    Private Sub OnGridCellChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs)
+    Private Sub OnGridCellChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles RecordsGrid.CellBeginEdit
         Me.EnableEditActions()
     End Sub
-    Private Sub OnGridRowChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs)
+    Private Sub OnGridRowChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles RecordsGrid.UserDeletedRow
         Me.EnableEditActions()
     End Sub
 
-    Private Sub OnGridDataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs)
+    Private Sub OnGridDataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles RecordsGrid.DataError
         ' Errors from one exception source are passed over silently; all others are shown.
         If e.Exception.Source.ToString <> CallerValidator.DecodeString(319843488) Then
             MessageBox.Show(e.Exception.Message, AppHelpers.Resources.GetString(CallerValidator.DecodeString(319861627)), MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -177,7 +177,7 @@ Partial Public NotInheritable Class MainForm
         Application.DoEvents()
     End Sub
 
-    Private Sub BrowsePicture(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub BrowsePicture(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem9.Click
         If GetRecordsGrid().CurrentCell.FormattedValueType.ToString = CallerValidator.DecodeString(319843509) Then
             Dim ofd As OpenFileDialog
             Dim path As String = SettingsAccess.Settings.PicFileName
@@ -229,7 +229,7 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
 #Region "Keyboard and mouse in grid"
-    Private Sub OnKeyShortcut(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub OnKeyShortcut(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles RecordsGrid.KeyDown
         'specific keys
         If e.Control AndAlso e.KeyCode = System.Windows.Forms.Keys.V Then
             Me.PasteSelection(sender, e)
@@ -242,7 +242,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub ShowGridContextMenu(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub ShowGridContextMenu(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles RecordsGrid.MouseUp
         Try
             If e.Button = Windows.Forms.MouseButtons.Right Then
                 ' A click on a header or outside the cells gives index -1, so Item throws. The
@@ -268,7 +268,7 @@ Partial Public NotInheritable Class MainForm
 
 #Region "Cut - Copy - Paste standard functions"
 
-    Private Sub CutSelection(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub CutSelection(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
         Try
             If GetRecordsGrid().CurrentCell.FormattedValueType.ToString = CallerValidator.DecodeString(319843509) Then
                 Clipboard.SetImage(CType(GetRecordsGrid().CurrentCell.FormattedValue, Image))
@@ -294,7 +294,7 @@ Partial Public NotInheritable Class MainForm
         End Try
     End Sub
 
-    Private Sub CopySelection(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub CopySelection(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem7.Click
         Try
             If GetRecordsGrid().CurrentCell.FormattedValueType.ToString = CallerValidator.DecodeString(319843509) Then
                 Clipboard.SetImage(CType(GetRecordsGrid().CurrentCell.FormattedValue, Image))
@@ -312,7 +312,7 @@ Partial Public NotInheritable Class MainForm
         End Try
     End Sub
 
-    Private Sub PasteSelection(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PasteSelection(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem8.Click
         Try
             If GetRecordsGrid().CurrentCell.FormattedValueType.ToString = CallerValidator.DecodeString(319843509) Then
                 If Clipboard.ContainsImage Then
@@ -388,7 +388,7 @@ Partial Public NotInheritable Class MainForm
 #End Region
 
 #Region "Save, delete row"
-    Private Sub ShowRowContextMenu(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub ShowRowContextMenu(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LogGrid.MouseUp
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Try
                 Dim hti As DataGridView.HitTestInfo = CType(sender.HitTest(e.X, e.Y), DataGridView.HitTestInfo)
@@ -400,7 +400,7 @@ Partial Public NotInheritable Class MainForm
         End If
 
     End Sub
-    Private Sub DeleteRecord(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DeleteRecord(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExportMenuItem.Click
         ' With a single row left, the statement names only CurrentFileName, so it acts on the
         ' whole table and not on one column.
         If GetLogGrid().Rows.Count = 1 Then
@@ -436,11 +436,11 @@ Partial Public NotInheritable Class MainForm
         Me.ResetView()
     End Sub
 
-    Private Sub OnReplaceClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnReplaceClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyMenuItem.Click
         ShowReplaceDialog2()
     End Sub
 
-    Private Sub OnUpdateRowClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnUpdateRowClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles EditMenuItem.Click
         SaveChangesIfModified()
         Dim indexActiveRow As Integer = GetColumnDetailsGrid().CurrentRow.Index
         Dim columnName As String = CType(GetColumnDetailsGrid().Rows(indexActiveRow).Cells(CallerValidator.DecodeString(319843815)).Value, String)
@@ -471,7 +471,7 @@ Partial Public NotInheritable Class MainForm
         ShowTextEditor()
     End Sub
 
-    Private Sub ShowToggleMenu(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub ShowToggleMenu(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles SummaryGrid.MouseUp
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Try
                 Dim hti As DataGridView.HitTestInfo = CType(sender.HitTest(e.X, e.Y), DataGridView.HitTestInfo)
@@ -490,11 +490,11 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub OnEditMenuClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnEditMenuClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEntry13.Click
         ShowReplaceDialog2()
     End Sub
 
-    Private Sub OnTextEditClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnTextEditClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEntry12.Click
         ShowTextEditor()
     End Sub
 
@@ -565,14 +565,14 @@ Partial Public NotInheritable Class MainForm
 #End Region
 
 #Region "Help and options"
-    Private Sub ShowHelp(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ShowHelp(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEntry43.Click
 
         Dim frmAbout As New AboutForm2
         frmAbout.ShowDialog()
 
     End Sub
 
-    Private Sub ShowOptions(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ShowOptions(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEntry41.Click
 
         Dim frmRegistration As New RegistrationForm
         frmRegistration.ShowDialog()

@@ -301,7 +301,8 @@ Public NotInheritable Class OrderEditorForm
         AddComboBox.Text = String.Empty
 
         Dim sField() As String = Nothing
-        sField = HostModule.DatabaseAccess.Current.GetColumnValues(SourceComboBox.Text)
+        ' GetColumnValues gives Nothing once it has shown why the query failed.
+        sField = If(HostModule.DatabaseAccess.Current.GetColumnValues(SourceComboBox.Text), New String() {})
         For Each Fds As String In sField
             AddComboBox.Items.Add(Fds.ToString)
         Next

@@ -73,6 +73,8 @@ Public NotInheritable Class ReportOptionsForm
 
         schemaData.Clear()
         HostModule.DatabaseAccess.Current.FillDataSet(CallerValidator.GetString(319858377) & LiteralText(tableName) & CallerValidator.GetString(319858333), schemaData)
+        ' With no table, FillDataSet has shown why the query failed: nothing is built or run.
+        If schemaData.Tables.Count = 0 Then Return
         ReDim indexNames(schemaData.Tables(0).Rows.Count - 1)
 
         For i = 0 To schemaData.Tables(0).Rows.Count - 1

@@ -730,8 +730,14 @@ Partial Public Class SqlScriptExportForm
                                     My.Forms.MainForm.ExecuteAndCount(String.Format("SET IDENTITY_INSERT [{0}] OFF", strTable42))
                                     ' In direct mode the maximum is read from the target table; in
                                     ' script mode it is read from the source.
-                                    AppHelpers.Command.CommandText = String.Format("SELECT MAX([{0}]) FROM [{1}]", strIdentityColumn, strTable42)
-                                    Dim nTargetSeed As Integer = CInt(AppHelpers.Command.ExecuteScalar())
+                                    Dim nTargetSeed As Integer
+                                    Try
+                                        AppHelpers.Command.CommandText = String.Format("SELECT MAX([{0}]) FROM [{1}]", strIdentityColumn, strTable42)
+                                        nTargetSeed = CInt(AppHelpers.Command.ExecuteScalar())
+                                    Catch ex As Exception
+                                        ' No open local database (or no such table there): reported as ExecuteAndCount does.
+                                        MessageBox.Show(ex.Message, AppHelpers.Resources.GetString("Error message text"), MessageBoxButtons.OK)
+                                    End Try
                                     nTargetSeed += nIncrID
                                     My.Forms.MainForm.ExecuteAndCount(String.Format("ALTER TABLE [{0}] ALTER COLUMN [{1}] IDENTITY ({2}, {3})", strTable42, strIdentityColumn, nTargetSeed, nIncrID))
                                 End If
@@ -882,7 +888,7 @@ Partial Public Class SqlScriptExportForm
                                     End If
                                     sqlDReader4.Close()
                                     sqlCon42.Close()
-                                    Exit For
+                                    Exit While
                                 End If
                                 If strIndexDescription.IndexOf("unique key") >= 0 Then
                                     Dim strUniqueSQL As String = "ALTER TABLE " & AppHelpers.QuoteIdentifier(FindDatabasePath(Me.TablesList.Items.Item(j).ToString())) & " ADD CONSTRAINT [" & strIndexName & "] UNIQUE (" & strIndexKeys & vbCrLf & ")"
@@ -896,7 +902,7 @@ Partial Public Class SqlScriptExportForm
                                     End If
                                     sqlDReader4.Close()
                                     sqlCon42.Close()
-                                    Exit For
+                                    Exit While
                                 End If
                                 ' sp_helpindex marks descending key columns with "(-)".
                                 ' "OrderDate(-), Id" becomes "OrderDate DESC, Id".

@@ -36,7 +36,7 @@ Public NotInheritable Class SystemReportForm
     ' password
     ReportTextBox.AppendText(AppHelpers.Resources.GetString("strPassword") & ": " & (AppHelpers.Message <> String.Empty).ToString & Environment.NewLine)
     ' balance threshold
-    ReportTextBox.AppendText(AppHelpers.Resources.GetString("strBalanceThreshold") & ": " & MainForm.StatusStrip1.Items("StatusLabel1").Text & Environment.NewLine)
+    ReportTextBox.AppendText(AppHelpers.Resources.GetString("strBalanceThreshold") & ": " & MainForm.StatusLabel1.Text & Environment.NewLine)
 
     ' connection parameters of synchronized databases
     If syncTypeString = "MERGE_REPLICATION" _

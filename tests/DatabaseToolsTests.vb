@@ -121,34 +121,41 @@ Public Class DatabaseToolsTests
     End Sub
 
     <Fact>
-    Public Sub Locale_ChosenInTheLanguageScreenIsStored()
+    Public Sub Locale_IsStoredAndTheRebuildEndsInTheCodesOwnMessage()
         Dim before As Integer = SettingsAccess.Settings.LCID
         Dim chosen As Integer
+        Dim seen As List(Of String) = Nothing
         Try
             OnUi(Sub()
                      Dim main As MainForm = ShowMainForm()
                      Try
-                         Answering(Sub() RunHandler(main, "ShowAboutDialog"),
-                                   Sub(f)
-                                       Dim dlg = TryCast(f, RegionSelectorForm)
-                                       If dlg Is Nothing Then
-                                           ' "Rebuild the open database now?" No.
-                                           f.DialogResult = DialogResult.No
-                                           Return
-                                       End If
-                                       ' The list is filled by a background worker.
-                                       WhenReady(Function() dlg.LanguageCombo.Items.Count > 0,
-                                                 Sub()
-                                                     Dim item = dlg.LanguageCombo.Items.Cast(Of RegionSelectorForm.RegionItem)().First(Function(x) CInt(x.Lcid) <> before)
-                                                     chosen = CInt(item.Lcid)
-                                                     dlg.LanguageCombo.SelectedItem = item
-                                                     dlg.ApplyButton.PerformClick()
-                                                 End Sub)
-                                   End Sub)
+                         Dim boxes As Integer = 0
+                         seen = Answering(Sub() RunHandler(main, "ShowAboutDialog"),
+                                          Sub(f)
+                                              Dim dlg = TryCast(f, RegionSelectorForm)
+                                              If dlg Is Nothing Then
+                                                  boxes += 1
+                                                  ' "Rebuild the open database now?" Yes; then the engine's error.
+                                                  If boxes = 1 Then f.DialogResult = DialogResult.Yes Else f.Close()
+                                                  Return
+                                              End If
+                                              ' The list is filled by a background worker.
+                                              WhenReady(Function() dlg.LanguageCombo.Items.Count > 0,
+                                                        Sub()
+                                                            Dim item = dlg.LanguageCombo.Items.Cast(Of RegionSelectorForm.RegionItem)().First(Function(x) CInt(x.Lcid) <> before)
+                                                            chosen = CInt(item.Lcid)
+                                                            dlg.LanguageCombo.SelectedItem = item
+                                                            dlg.ApplyButton.PerformClick()
+                                                            ' After the error the screen stays open.
+                                                            If dlg.Visible Then dlg.Close()
+                                                        End Sub)
+                                          End Sub)
                      Finally
                          CloseMainForm()
                      End Try
                  End Sub)
+            ' The screen, the question and the error message.
+            Assert.Equal(3, seen.Count)
             Assert.NotEqual(0, chosen)
             SettingsAccess.Settings.Reload()
             Assert.Equal(chosen, SettingsAccess.Settings.LCID)

@@ -1,44 +1,281 @@
 Imports System.Reflection
 Imports SDFviewer
 
+' The export, import, report and plan screens, opened the way the main window's handlers open them,
+' on files the tests write. No database can be opened here (the engine names are hidden), so what
+' needs one ends in the code's own messages, which Answering closes.
 Public Class ExportImportTests
+    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "sdfviewer-exportimport")
+
+    Public Sub New()
+        Directory.CreateDirectory(Folder)
+    End Sub
+
     <Fact>
-    Public Sub Explore()
+    Public Sub ScriptExportListsTheTablesAndWritesWhatItHas()
+        Dim target As String = Path.Combine(Folder, "script.txt")
+        File.Delete(target)
+        Dim listed As New List(Of String)
+        WithMainForm(Sub(main)
+                         AppHelpers.ColumnNames = New String() {"Orders"}
+                         AppHelpers.DatabaseType = "4.0"
+                         Dim seen = Answering(Sub() Run(main, "OpenAboutDialog"),
+                                              Sub(f)
+                                                  Dim export = TryCast(f, ExportForm3)
+                                                  If export Is Nothing Then f.Close() : Return
+                                                  listed.AddRange(export.PageList.CheckedItems.Cast(Of String))
+                                                  export.PathTextBox.Text = target
+                                                  Later(f, AddressOf export.btnSave.PerformClick)
+                                              End Sub)
+                         Assert.Contains(AppHelpers.Resources.GetString("EXPORT_DONE"), seen)
+                     End Sub)
+        Assert.Equal(New String() {"Orders"}, listed)
+        ' Only the table's opening tag could be built: its column list needs the database.
+        Assert.Contains("Orders", File.ReadAllText(target))
+    End Sub
+
+    <Fact>
+    Public Sub DelimiterFormGivesTheChosenDelimiterToTheTextExport()
+        Dim chosen As String = Nothing
         OnUi(Sub()
+                 ' As ExportTableToFile asks for the delimiter (its file dialog filter is hidden,
+                 ' so the export itself stops there).
+                 Answering(Sub()
+                               If Global.SDFviewer.My.MyProject.Forms.OptionForm.ShowDialog() = DialogResult.OK Then
+                                   chosen = Global.SDFviewer.My.MyProject.Forms.OptionForm.GetSelectedOption()
+                               End If
+                               Global.SDFviewer.My.MyProject.Forms.OptionForm.Close()
+                           End Sub,
+                           Sub(f)
+                               DirectCast(f, OptionForm).OptionsComboBox.SelectedItem = ","
+                               DirectCast(f, OptionForm).OkButton.PerformClick()
+                           End Sub)
+             End Sub)
+        Assert.Equal(",", chosen)
+    End Sub
+
+    <Fact>
+    Public Sub XmlExportWritesTheGridRows()
+        Dim target As String = Path.Combine(Folder, "grid.xml")
+        File.Delete(target)
+        WithMainForm(Sub(main)
+                         FillGrid(main)
+                         Answering(Sub() Run(main, "ExportToXml"), Sub(f) ChooseFile(f, target))
+                     End Sub)
+        Dim rows = XDocument.Load(target).Root.Elements("SubRecord").ToList()
+        Assert.Equal("Ann", rows(0).Element("Name").Value)
+        Assert.Equal("B,ob", rows(1).Element("Name").Value)
+    End Sub
+
+    <Fact>
+    Public Sub ExcelExportEndsInItsMessageWithoutExcel()
+        WithMainForm(Sub(main)
+                         FillGrid(main)
+                         Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+                         Dim seen = Answering(Sub() Run(main, "ExportToExcel"))
+                         Assert.Single(seen)
+                         Assert.StartsWith(AppHelpers.Resources.GetString("1083"), seen(0))
+                         Assert.Equal(culture, Threading.Thread.CurrentThread.CurrentCulture)
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ImportShowsTheColumnsOfACsvFile()
+        Dim source As String = Path.Combine(Folder, "people.csv")
+        File.WriteAllLines(source, {"Id;Name", "1;Ann", "2;Bob"})
+        Dim grid As List(Of String()) = Nothing
+        WithMainForm(Sub(main)
+                         Answering(Sub() Run(main, "ShowHelpDialog"),
+                                   Sub(f)
+                                       Dim import = TryCast(f, ImportForm)
+                                       If import Is Nothing Then ChooseFile(f, source) : Return
+                                       Later(f, Sub()
+                                                    import.BrowseButton.PerformClick()
+                                                    grid = Cells(import.PreviewGrid)
+                                                    import.Close()
+                                                End Sub)
+                                   End Sub)
+                     End Sub)
+        Assert.Equal(New String() {"Id", "Name"}, grid(1))
+        Assert.Equal(New String() {"2", "Bob"}, grid(3))
+    End Sub
+
+    <Fact>
+    Public Sub ImportShowsTheColumnsOfAnXmlFile()
+        Dim source As String = Path.Combine(Folder, "people.xml")
+        File.WriteAllText(source, "<people><person><Id>1</Id><Name>Ann</Name></person><person><Id>2</Id><Name>Bob</Name></person></people>")
+        Dim grid As List(Of String()) = Nothing
+        WithMainForm(Sub(main)
+                         Answering(Sub() Run(main, "ShowNewItemDialog"),
+                                   Sub(f)
+                                       Dim import = TryCast(f, ImportForm)
+                                       If import Is Nothing Then ChooseFile(f, source) : Return
+                                       Later(f, Sub()
+                                                    import.BrowseButton.PerformClick()
+                                                    grid = Cells(import.PreviewGrid)
+                                                    import.Close()
+                                                End Sub)
+                                   End Sub)
+                     End Sub)
+        Assert.Equal(New String() {"Id", "Name"}, grid(1))
+        Assert.Equal(New String() {"1", "Ann"}, grid(2))
+    End Sub
+
+    <Fact>
+    Public Sub AccessImportEndsInTheEngineMessageWithoutAConnection()
+        Dim source As String = Path.Combine(Folder, "shop.mdb")
+        File.WriteAllText(source, String.Empty)
+        Dim connection As Object = "unset"
+        WithMainForm(Sub(main)
+                         Dim seen = Answering(Sub() Run(main, "OnOpenOptionsClick"),
+                                              Sub(f)
+                                                  Dim access = TryCast(f, SchemaExportForm)
+                                                  If access Is Nothing Then f.Close() : Return
+                                                  access.DatabasePathTextBox.Text = source
+                                                  Later(f, Sub()
+                                                               access.ConnectButton.PerformClick()
+                                                               connection = GetType(SchemaExportForm).GetField("oleDBConn", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(access)
+                                                               access.Close()
+                                                           End Sub)
+                                              End Sub)
+                         Assert.Contains(seen, Function(m) m.StartsWith("No Access database engine"))
+                     End Sub)
+        Assert.Null(connection)
+    End Sub
+
+    <Fact>
+    Public Sub ReportKeepsItsGeneralPartSavesItAndPrintsOnePage()
+        Dim target As String = Path.Combine(Folder, "report.rtf")
+        File.Delete(target)
+        WithMainForm(Sub(main)
+                         Answering(Sub() Run(main, "OpenViewerForm"))
+                         Dim report As SystemReportForm = Application.OpenForms.OfType(Of SystemReportForm).Single()
+                         Try
+                             Assert.Contains("Database File: ", report.ReportTextBox.Text)
+                             Answering(Sub() report.SaveButton.PerformClick(), Sub(f) ChooseFile(f, target))
+                             Assert.StartsWith("{\rtf", File.ReadAllText(target))
+                             Assert.False(PrintOnePage(report, "PrintTextBox_PrintPage"))
+                         Finally
+                             report.Close()
+                         End Try
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PlanViewerShowsSavesAndPrintsTheXml()
+        Dim target As String = Path.Combine(Folder, "plan.xml")
+        File.Delete(target)
+        Dim plan As String = "<plan><step id=""1""/></plan>"
+        OnUi(Sub()
+                 Dim viewer As New XmlViewerForm
+                 viewer.SetXmlContent(plan)
+                 viewer.Show()
                  Try
-                     Dim v As New XmlViewerForm
-                     v.SetXmlContent("<plan><step id=""1""/></plan>")
-                     v.Show()
-                     Application.DoEvents()
-                     Dim seen = Answering(Sub() v.PrintButton.PerformClick(), Sub(f)
-                                                                                   Console.WriteLine("FORM " & f.GetType().FullName & " " & f.Text)
-                                                                                   Dump(f, "  ")
-                                                                                   For Each b In Descendants(f).OfType(Of Button)()
-                                                                                       If b.Text.Replace("&", "") = "OK" OrElse b.Text.Replace("&", "") = "Print" Then b.PerformClick() : Return
-                                                                                   Next
-                                                                                   f.Close()
-                                                                               End Sub)
-                     Console.WriteLine("SEEN " & String.Join("|", seen))
-                     Console.WriteLine("visible " & v.Visible)
-                     v.Close()
+                     Assert.Contains("  <step id=""1"" />", viewer.XmlTextBox.Text)
+                     Answering(Sub() viewer.SaveButton.PerformClick(), Sub(f) ChooseFile(f, target))
+                     Assert.Equal(plan, File.ReadAllText(target))
+                     Assert.False(PrintOnePage(viewer, "PrintPage"))
                  Finally
+                     viewer.Close()
                  End Try
              End Sub)
     End Sub
 
-    Private Shared Function Descendants(ByVal c As Control) As List(Of Control)
-        Dim r As New List(Of Control)
-        For Each x As Control In c.Controls
-            r.Add(x)
-            r.AddRange(Descendants(x))
-        Next
-        Return r
+    <Fact>
+    Public Sub EveryScreenShowsItsControlsInsideItsWindowWithoutOverlap()
+        OnUi(Sub()
+                 For Each screen As Form In New Form() {New ExportForm, New ExportForm3, New OptionForm, New ImportForm, New SchemaExportForm, New SystemReportForm, New XmlViewerForm}
+                     Answering(Sub()
+                                   screen.Show()
+                                   Application.DoEvents()
+                               End Sub)
+                     Try
+                         CheckLayout(screen)
+                     Finally
+                         screen.Close()
+                     End Try
+                 Next
+             End Sub)
+    End Sub
+
+    ' Runs a page of the form's print handler on a bitmap (no printer is installed here) and
+    ' returns whether the handler asks for another page.
+    Private Shared Function PrintOnePage(ByVal form As Form, ByVal handler As String) As Boolean
+        Using page As New Bitmap(850, 1100), g As Graphics = Graphics.FromImage(page)
+            Dim e As New System.Drawing.Printing.PrintPageEventArgs(g, New Rectangle(50, 50, 750, 1000), New Rectangle(0, 0, 850, 1100), New System.Drawing.Printing.PageSettings())
+            form.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, New Object() {Nothing, e})
+            Return e.HasMorePages
+        End Using
     End Function
 
-    Private Shared Sub Dump(ByVal c As Control, ByVal ind As String)
-        For Each x As Control In c.Controls
-            Console.WriteLine(ind & x.GetType().FullName & " name=" & x.Name & " text=" & x.Text & " vis=" & x.Visible)
-            Dump(x, ind & "  ")
+    Private Shared Sub CheckLayout(ByVal parent As Control)
+        Dim shown = parent.Controls.Cast(Of Control).Where(Function(c) c.Visible).ToList()
+        For Each c As Control In shown
+            Assert.True(parent.ClientRectangle.Contains(c.Bounds), parent.Name & "." & c.Name & " lies outside " & parent.Name)
+            Assert.False(shown.Any(Function(o) o IsNot c AndAlso o.Bounds.IntersectsWith(c.Bounds)), parent.Name & "." & c.Name & " overlaps another control")
+            If Not TypeOf c Is DataGridView AndAlso Not TypeOf c Is NumericUpDown Then CheckLayout(c)
         Next
     End Sub
+
+    ' The main window the handlers belong to (not shown: the handlers run without it on screen).
+    Private Shared Sub WithMainForm(ByVal test As Action(Of MainForm))
+        OnUi(Sub()
+                 Dim main As MainForm = Global.SDFviewer.My.MyProject.Forms.MainForm
+                 Try
+                     test(main)
+                 Finally
+                     AppHelpers.ColumnNames = Nothing
+                     AppHelpers.DatabaseType = Nothing
+                     Global.SDFviewer.My.MyProject.Forms.MainForm = Nothing
+                 End Try
+             End Sub)
+    End Sub
+
+    ' Clicks that open further dialogs run after the answer returns, from the dialog's own loop, so
+    ' that Answering can see the dialogs they open.
+    Private Shared Sub Later(ByVal dialog As Form, ByVal action As Action)
+        dialog.BeginInvoke(action)
+    End Sub
+
+    Private Shared Sub Run(ByVal main As MainForm, ByVal handler As String)
+        GetType(MainForm).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, New Object() {Nothing, EventArgs.Empty})
+    End Sub
+
+    Private Shared Sub FillGrid(ByVal main As MainForm)
+        Dim table As New DataTable
+        table.Columns.Add("Id", GetType(Integer))
+        table.Columns.Add("Name", GetType(String))
+        table.Rows.Add(1, "Ann")
+        table.Rows.Add(2, "B,ob")
+        ' Mono's DataGridView cannot bind while its columns size to the displayed cells (the new
+        ' row has no cells yet when the first column comes), so the binding is made without it.
+        Dim grid As DataGridView = main.GetRecordsGrid()
+        Dim sizing As DataGridViewAutoSizeColumnsMode = grid.AutoSizeColumnsMode
+        grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
+        grid.DataSource = table
+        grid.AutoSizeColumnsMode = sizing
+    End Sub
+
+    Private Shared Function Cells(ByVal grid As DataGridView) As List(Of String())
+        Return grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)).ToArray()).ToList()
+    End Function
+
+    ' Types the file name into an open or save dialog (Mono's own form) and presses its button.
+    ' Any other window (a message box) is closed.
+    Private Shared Sub ChooseFile(ByVal dialog As Form, ByVal fileName As String)
+        Dim controls = Descendants(dialog)
+        Dim accept As Button = controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = "Save" OrElse b.Text = "Open")
+        If accept Is Nothing Then dialog.Close() : Return
+        controls.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
+        accept.PerformClick()
+    End Sub
+
+    Private Shared Function Descendants(ByVal parent As Control) As List(Of Control)
+        Dim all As New List(Of Control)
+        For Each c As Control In parent.Controls
+            all.Add(c)
+            all.AddRange(Descendants(c))
+        Next
+        Return all
+    End Function
 End Class

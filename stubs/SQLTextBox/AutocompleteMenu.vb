@@ -62,6 +62,8 @@ Namespace SQLTextBoxNS
             While start > 0 AndAlso IsWordChar(text(start - 1))
                 start -= 1
             End While
+            ' A bracket opening a quoted name belongs to the word, so [names] can be completed.
+            If start > 0 AndAlso text(start - 1) = "["c Then start -= 1
             Dim fragment = text.Substring(start, caret - start)
             If fragment.Length = 0 OrElse fragment.Length < MinFragmentLength Then
                 HideList()

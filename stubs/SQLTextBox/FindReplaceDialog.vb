@@ -122,6 +122,16 @@ Namespace SQLTextBoxNS
             End If
             MyBase.OnFormClosing(e)
         End Sub
+
+        Protected Overrides Sub OnVisibleChanged(e As EventArgs)
+            MyBase.OnVisibleChanged(e)
+            ' Once hidden, the keyboard goes back to the editor (without a window manager nothing
+            ' else gives it back).
+            If Not Visible AndAlso Not _tb.IsDisposed Then
+                _tb.FindForm()?.Activate()
+                _tb.Focus()
+            End If
+        End Sub
     End Class
 
 End Namespace

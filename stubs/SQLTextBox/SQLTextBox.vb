@@ -209,7 +209,8 @@ Namespace SQLTextBoxNS
         End Sub
 
         Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
-            ' Handled here so the control's own undo never runs.
+            ' Handled here so the control's own undo never runs; Ctrl+F and Ctrl+H open the
+            ' find and replace dialogs, as in the editor this control stands for.
             MyBase.OnKeyDown(e)
             If e.Handled Then Return
             Select Case e.KeyData
@@ -217,6 +218,10 @@ Namespace SQLTextBoxNS
                     Undo()
                 Case Keys.Control Or Keys.Y, Keys.Control Or Keys.Shift Or Keys.Z
                     Redo()
+                Case Keys.Control Or Keys.F
+                    ShowFindDialog()
+                Case Keys.Control Or Keys.H
+                    ShowReplaceDialog()
                 Case Else
                     Return
             End Select
