@@ -19,6 +19,12 @@ Public Class ParamsForm
         ' SchemaSet is shared, so it is emptied before reading; otherwise rows from an earlier
         ' open would be loaded twice.
         AppHelpers.SchemaSet.Clear()
+        ' The set holds the table under this name only when the names AppHelpers.ResetTables
+        ' gives it read as these; otherwise it is made here, with the value column named as
+        ' RunQuery reads it, before the saved values are read into it.
+        If Not AppHelpers.SchemaSet.Tables.Contains("sdfparam") Then
+            AppHelpers.SchemaSet.Tables.Add("sdfparam").Columns.AddRange({New DataColumn("param"), New DataColumn("paramkey"), New DataColumn(CallerValidator.DecodeString(319843552))})
+        End If
         If (SettingsAccess.Settings.ParamXML.Length > 0) Then
             AppHelpers.SchemaSet.ReadXml(New IO.StringReader(SettingsAccess.Settings.ParamXML))
 

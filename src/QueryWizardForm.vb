@@ -1860,7 +1860,7 @@ Public NotInheritable Class QueryWizardForm
 
     Private Function GetTableAlias(ByVal tableName As String) As String
         Dim tableAlias As String = String.Empty
-        For i As Integer = 0 To DiagramPanel.Controls.Count
+        For i As Integer = 0 To DiagramPanel.Controls.Count - 1
             If DiagramPanel.Controls(i).Name = tableName Then
                 Dim tablePanel As ItemPanel = CType(DiagramPanel.Controls(i), ItemPanel)
                 If tablePanel.GetNote() IsNot Nothing Then

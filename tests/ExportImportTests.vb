@@ -25,6 +25,7 @@ Public Class ExportImportTests
                                                   If export Is Nothing Then f.Close() : Return
                                                   listed.AddRange(export.PageList.CheckedItems.Cast(Of String))
                                                   export.PathTextBox.Text = target
+                                                  export.SummaryCheck.Checked = False
                                                   Later(f, AddressOf export.btnSave.PerformClick)
                                               End Sub)
                          Assert.Contains(AppHelpers.Resources.GetString("EXPORT_DONE"), seen)
@@ -92,7 +93,6 @@ Public Class ExportImportTests
                                        Later(f, Sub()
                                                     import.BrowseButton.PerformClick()
                                                     grid = Cells(import.PreviewGrid)
-                                                    import.Close()
                                                 End Sub)
                                    End Sub)
                      End Sub)
@@ -113,7 +113,6 @@ Public Class ExportImportTests
                                        Later(f, Sub()
                                                     import.BrowseButton.PerformClick()
                                                     grid = Cells(import.PreviewGrid)
-                                                    import.Close()
                                                 End Sub)
                                    End Sub)
                      End Sub)
@@ -135,7 +134,6 @@ Public Class ExportImportTests
                                                   Later(f, Sub()
                                                                access.ConnectButton.PerformClick()
                                                                connection = GetType(SchemaExportForm).GetField("oleDBConn", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(access)
-                                                               access.Close()
                                                            End Sub)
                                               End Sub)
                          Assert.Contains(seen, Function(m) m.StartsWith("No Access database engine"))
@@ -184,17 +182,25 @@ Public Class ExportImportTests
     <Fact>
     Public Sub EveryScreenShowsItsControlsInsideItsWindowWithoutOverlap()
         OnUi(Sub()
-                 For Each screen As Form In New Form() {New ExportForm, New ExportForm3, New OptionForm, New ImportForm, New SchemaExportForm, New SystemReportForm, New XmlViewerForm}
-                     Answering(Sub()
-                                   screen.Show()
-                                   Application.DoEvents()
-                               End Sub)
-                     Try
-                         CheckLayout(screen)
-                     Finally
-                         screen.Close()
-                     End Try
-                 Next
+                 ' The script export lists the tables of an open database.
+                 AppHelpers.ColumnNames = New String() {"Orders"}
+                 AppHelpers.DatabaseType = "4.0"
+                 Try
+                     For Each screen As Form In New Form() {New ExportForm, New ExportForm3, New OptionForm, New ImportForm, New SchemaExportForm, New SystemReportForm, New XmlViewerForm}
+                         Answering(Sub()
+                                       screen.Show()
+                                       Application.DoEvents()
+                                   End Sub)
+                         Try
+                             CheckLayout(screen)
+                         Finally
+                             screen.Close()
+                         End Try
+                     Next
+                 Finally
+                     AppHelpers.ColumnNames = Nothing
+                     AppHelpers.DatabaseType = Nothing
+                 End Try
              End Sub)
     End Sub
 
@@ -218,23 +224,35 @@ Public Class ExportImportTests
     End Sub
 
     ' The main window the handlers belong to (not shown: the handlers run without it on screen).
+    ' Exceptions that escape a handler on the UI thread fail the test.
     Private Shared Sub WithMainForm(ByVal test As Action(Of MainForm))
+        Dim escaped As New List(Of Exception)
+        Dim record As New Threading.ThreadExceptionEventHandler(Sub(sender, e) escaped.Add(e.Exception))
         OnUi(Sub()
                  Dim main As MainForm = Global.SDFviewer.My.MyProject.Forms.MainForm
+                 AddHandler Application.ThreadException, record
                  Try
                      test(main)
                  Finally
+                     RemoveHandler Application.ThreadException, record
                      AppHelpers.ColumnNames = Nothing
                      AppHelpers.DatabaseType = Nothing
                      Global.SDFviewer.My.MyProject.Forms.MainForm = Nothing
                  End Try
              End Sub)
+        Assert.Empty(escaped)
     End Sub
 
     ' Clicks that open further dialogs run after the answer returns, from the dialog's own loop, so
-    ' that Answering can see the dialogs they open.
+    ' that Answering can see the dialogs they open; the dialog is closed afterwards in any case.
     Private Shared Sub Later(ByVal dialog As Form, ByVal action As Action)
-        dialog.BeginInvoke(action)
+        dialog.BeginInvoke(New Action(Sub()
+                                          Try
+                                              action()
+                                          Finally
+                                              If Not dialog.IsDisposed Then dialog.Close()
+                                          End Try
+                                      End Sub))
     End Sub
 
     Private Shared Sub Run(ByVal main As MainForm, ByVal handler As String)

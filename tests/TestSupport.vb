@@ -88,7 +88,7 @@ Public Module TestSupport
     ''' next to the tests.
     ''' </summary>
     Public Function ShowMainForm(Optional ByVal answer As Action(Of Form) = Nothing) As Global.SDFviewer.MainForm
-        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Environment.CurrentDirectory = Path.GetDirectoryName(GetType(TestSupport).Assembly.Location)
         Dim main As Global.SDFviewer.MainForm = Global.SDFviewer.My.MyProject.Forms.MainForm
         Answering(Sub()
                       main.Show()

@@ -1,0 +1,250 @@
+Imports System.Reflection
+Imports Mono.Data.Sqlite
+Imports SDFviewer
+
+' The database diagram, the query builder and the parameter dialog, opened from their places in
+' the main window. No database can be open (the engine names are hidden), so the table lists stay
+' empty and each lookup ends in the code's own message box; the tests work on what is entered by
+' hand or read from a saved diagram file.
+Public Class DiagramQueryTests
+
+    Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    ''' <summary>
+    ''' Opens a dialog of type T from the main window (open clicks its item); steps run on it from
+    ''' its own message loop, so the boxes they open are answered too: each file dialog of the form
+    ''' gets the next of files, its print dialog is accepted, every other box is closed. Returns what each box said.
+    ''' </summary>
+    Private Shared Function RunFromMenu(Of T As Form)(ByVal open As Func(Of MainForm, Action), ByVal steps As Action(Of T), ParamArray files() As String) As List(Of String)
+        Dim seen As List(Of String) = Nothing
+        Dim nextFile As Integer = 0
+        Dim opened As T = Nothing
+        OnUi(Sub()
+                 Dim main As MainForm = ShowMainForm()
+                 Try
+                     seen = Answering(open(main), Sub(f)
+                                                      Dim dialog As CommonDialog = If(opened Is Nothing, Nothing, DialogOf(opened, f))
+                                                      If TypeOf f Is T Then
+                                                          opened = DirectCast(f, T)
+                                                          f.BeginInvoke(New Action(Sub() steps(opened)))
+                                                      ElseIf TypeOf dialog Is FileDialog Then
+                                                          DirectCast(GetType(FileDialog).GetField("fileNameComboBox", Flags).GetValue(dialog), ComboBox).Text = files(nextFile)
+                                                          nextFile += 1
+                                                          DirectCast(GetType(FileDialog).GetField("openSaveButton", Flags).GetValue(dialog), Button).PerformClick()
+                                                      ElseIf TypeOf dialog Is PrintDialog Then
+                                                          DirectCast(GetType(PrintDialog).GetField("accept_button", Flags).GetValue(dialog), Button).PerformClick()
+                                                      Else
+                                                          f.Close()
+                                                      End If
+                                                  End Sub)
+                 Finally
+                     CloseMainForm()
+                 End Try
+             End Sub)
+        Return seen
+    End Function
+
+    ''' <summary>
+    ''' The file or print dialog of owner (one of its fields) that shows as f, or Nothing.
+    ''' </summary>
+    Private Shared Function DialogOf(ByVal owner As Form, ByVal f As Form) As CommonDialog
+        Return owner.GetType().GetFields(Flags).Select(Function(field) TryCast(field.GetValue(owner), CommonDialog)).
+            FirstOrDefault(Function(dialog) dialog IsNot Nothing AndAlso GetType(CommonDialog).GetField("form", Flags).GetValue(dialog) Is f)
+    End Function
+
+    Private Shared Sub Raise(ByVal target As Control, ByVal method As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(method, Flags, Nothing, New Type() {e.GetType()}, Nothing).Invoke(target, New Object() {e})
+    End Sub
+
+    <Fact>
+    Public Sub Diagram_PanelsFromASavedFileMoveUndoRedo_AndAreSavedAndReopenedWhereTheyStand()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "diagram-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Dim saved As String = Path.Combine(folder, "in.sch"), resaved As String = Path.Combine(folder, "out.sch")
+        File.WriteAllText(saved, String.Join(Environment.NewLine, {"", "Orders|30|40", "Customers|300|60", ""}))
+        Dim afterMove, afterUndo, afterRedo, reopened As Point
+        Dim names As String() = Nothing
+        RunFromMenu(Of DiagramForm)(Function(main) AddressOf main.MenuEntry27.PerformClick,
+                                    Sub(d)
+                                        AppHelpers.DatabasePath = String.Empty
+                                        d.OpenItem.PerformClick()
+                                        names = d.CanvasPanel.Controls.Cast(Of Control).Select(Function(c) c.Name).OrderBy(Function(n) n).ToArray()
+                                        ' Dragged by 100, 50 from the grab point 5, 5.
+                                        Dim orders As Control = d.CanvasPanel.Controls("Orders")
+                                        Raise(orders, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                                        Raise(orders, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 105, 55, 0))
+                                        Raise(orders, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 105, 55, 0))
+                                        afterMove = orders.Location
+                                        Raise(d, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.Z))
+                                        afterUndo = orders.Location
+                                        Raise(d, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.Y))
+                                        afterRedo = orders.Location
+                                        d.SaveItem.PerformClick()
+                                        d.Close()
+                                    End Sub, saved, resaved)
+        RunFromMenu(Of DiagramForm)(Function(main) AddressOf main.MenuEntry27.PerformClick,
+                                    Sub(d)
+                                        d.OpenItem.PerformClick()
+                                        reopened = d.CanvasPanel.Controls("Orders").Location
+                                        d.Close()
+                                    End Sub, resaved)
+        Assert.Equal({"Customers", "Orders"}, names)
+        Assert.Equal(New Point(130, 90), afterMove)
+        Assert.Equal(New Point(30, 40), afterUndo)
+        Assert.Equal(New Point(130, 90), afterRedo)
+        ' The database path (none is open), then one line per table, the moved one first.
+        Assert.Equal(String.Join(Environment.NewLine, {"", "Orders|130|90", "Customers|300|60", ""}), File.ReadAllText(resaved))
+        Assert.Equal(New Point(130, 90), reopened)
+    End Sub
+
+    <Fact>
+    Public Sub Diagram_ExportsAPictureOfItsTables_AndPrintingEndsInAMessage()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "diagram-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Dim saved As String = Path.Combine(folder, "in.sch"), picture As String = Path.Combine(folder, "out.png")
+        File.WriteAllText(saved, String.Join(Environment.NewLine, {"", "Orders|30|40", ""}))
+        Dim box As Rectangle
+        Dim seen = RunFromMenu(Of DiagramForm)(Function(main) AddressOf main.MenuEntry27.PerformClick,
+                                    Sub(d)
+                                        AppHelpers.DatabasePath = String.Empty
+                                        d.OpenItem.PerformClick()
+                                        box = d.CanvasPanel.Controls("Orders").Bounds
+                                        d.SaveItem.PerformClick()
+                                        d.PrintItem.PerformClick()
+                                        d.Close()
+                                    End Sub, saved, picture)
+        Using image As New Bitmap(picture)
+            ' The table's box is drawn where it stands; the rest of the picture is white.
+            Assert.Equal(SystemColors.InactiveBorder.ToArgb(), image.GetPixel(box.Left + 5, box.Top + 5).ToArgb())
+            Assert.Equal(Color.White.ToArgb(), image.GetPixel(box.Right + 20, box.Bottom + 20).ToArgb())
+        End Using
+        ' Mono's print system has no printer here: the print ends in the form's message.
+        Assert.Equal({"Print", "No printers are installed."}, seen.Skip(seen.Count - 2))
+    End Sub
+
+    <Fact>
+    Public Sub Builder_FieldsAndAJoinEnteredByHand_BuildTheStatement_ItsOneLinePreview_AndTheResultWindow()
+        ' The builder asks the open database which of the tables hold a column name (one: the name
+        ' stands alone, more: it is qualified); an in-memory catalog answers in place of the engine.
+        Dim catalog As New SqliteConnection("Data Source=:memory:")
+        catalog.Open()
+        Using command = catalog.CreateCommand()
+            command.CommandText = "ATTACH ':memory:' AS INFORMATION_SCHEMA; CREATE TABLE INFORMATION_SCHEMA.COLUMNS (TABLE_NAME TEXT, COLUMN_NAME TEXT); " &
+                                  "INSERT INTO INFORMATION_SCHEMA.COLUMNS VALUES ('Orders', 'Id'), ('Orders', 'CustomerId'), ('Orders', 'Total'), ('Customers', 'Id'), ('Customers', 'Name');"
+            command.ExecuteNonQuery()
+        End Using
+        Dim sql As String = Nothing, preview As String = Nothing, resultName As String = Nothing
+        OnUi(Sub()
+                 Dim main As MainForm = ShowMainForm()
+                 AppHelpers.Connection = catalog
+                 AppHelpers.CatalogObject = New SqliteCommand()
+                 AppHelpers.TableObject = New SqliteDataAdapter()
+                 Try
+                     Answering(Sub() main.MenuEntry28.PerformClick(),
+                               Sub(f)
+                                   If TypeOf f Is QueryWizardForm Then
+                                       f.BeginInvoke(New Action(Sub()
+                                                                    Dim w = DirectCast(f, QueryWizardForm)
+                                                                    AppHelpers.SelectedTables = {"Orders", "Customers"}
+                                                                    w.JoinGrid.Rows.Add("Total", Nothing, "Orders", Nothing, True)
+                                                                    w.JoinGrid.Rows.Add("Name", Nothing, "Customers", Nothing, True)
+                                                                    w.AddCriteriaMenuItem.PerformClick()
+                                                                    ' The editor reports its new text after a short delay.
+                                                                    For waited As Integer = 1 To 50
+                                                                        Application.DoEvents()
+                                                                        Threading.Thread.Sleep(20)
+                                                                    Next
+                                                                    sql = w.SqlEditor.Text
+                                                                    preview = w.SqlPreviewBox.Text
+                                                                    w.ViewDataButton.PerformClick()
+                                                                    Dim result = Application.OpenForms.OfType(Of DataGridForm)().Single()
+                                                                    resultName = result.Name
+                                                                    result.Close()
+                                                                    w.Close()
+                                                                End Sub))
+                                   ElseIf TypeOf f Is QueryJoin Then
+                                       f.BeginInvoke(New Action(Sub()
+                                                                    ' The column lists come from the database; the names are
+                                                                    ' picked as if it had listed them.
+                                                                    Dim j = DirectCast(f, QueryJoin)
+                                                                    j.CBtable1.Text = "Orders"
+                                                                    j.CBtable2.Text = "Customers"
+                                                                    j.CBcolumn1.Items.Add("CustomerId")
+                                                                    j.CBcolumn1.SelectedIndex = 0
+                                                                    j.ButAddLeft.PerformClick()
+                                                                    j.CBcolumn2.Items.Add("Id")
+                                                                    j.CBcolumn2.SelectedIndex = 0
+                                                                    j.ButAddRt.PerformClick()
+                                                                    j.ButOK.PerformClick()
+                                                                End Sub))
+                                   Else
+                                       f.Close()
+                                   End If
+                               End Sub)
+                 Finally
+                     AppHelpers.Connection = Nothing
+                     AppHelpers.CatalogObject = Nothing
+                     AppHelpers.TableObject = Nothing
+                     AppHelpers.SelectedTables = Nothing
+                     CloseMainForm()
+                 End Try
+             End Sub)
+        catalog.Dispose()
+        Dim q = Function(name As String) AppHelpers.QuoteIdentifier(name)
+        Dim nl As String = Environment.NewLine
+        Assert.Equal("SELECT" & nl & "    " & q("Total") & ", " & nl & "    " & q("Name") & nl & "FROM" & nl & vbTab & q("Orders") & " " & nl &
+                     "    INNER JOIN " & q("Customers") & " " & nl & "    ON " & q("CustomerId") & " = " & q("Customers") & "." & q("Id") & " " & nl, sql)
+        Assert.DoesNotContain(nl, preview)
+        Assert.StartsWith("SELECT ", preview)
+        Assert.Contains("INNER JOIN " & q("Customers"), preview)
+        Assert.Contains(q("CustomerId") & " = " & q("Customers") & "." & q("Id"), preview)
+        Assert.Equal("ResultView", resultName)
+    End Sub
+
+    <Fact>
+    Public Sub Parameters_ValuesEnteredWhenAQueryRuns_AreKeptAndShownAtTheNextRun()
+        Dim shownAgain As String = Nothing
+        Dim first, second As List(Of String)
+        OnUi(Sub()
+                 Dim main As MainForm = ShowMainForm()
+                 Try
+                     AppHelpers.DatabasePath = Path.Combine(Path.GetTempPath(), "shop.sdf")
+                     SettingsAccess.Settings.ParamXML = String.Empty
+                     main.QueryTextBox.Text = "select name from customer where id = @id"
+                     first = Answering(Sub() main.CancelButton.PerformClick(),
+                                       Sub(f)
+                                           If TypeOf f Is ParamsForm Then
+                                               f.BeginInvoke(New Action(Sub()
+                                                                            Dim p = DirectCast(f, ParamsForm)
+                                                                            p.ParamsGrid.Rows(0).Cells(2).Value = "seven"
+                                                                            p.OkButton.PerformClick()
+                                                                        End Sub))
+                                           Else
+                                               f.Close()
+                                           End If
+                                       End Sub)
+                     second = Answering(Sub() main.CancelButton.PerformClick(),
+                                        Sub(f)
+                                            If TypeOf f Is ParamsForm Then
+                                                f.BeginInvoke(New Action(Sub()
+                                                                             Dim p = DirectCast(f, ParamsForm)
+                                                                             shownAgain = String.Join("|", p.ParamsGrid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(1).Value & "=" & r.Cells(2).Value))
+                                                                             p.CancelParamsButton.PerformClick()
+                                                                         End Sub))
+                                            Else
+                                                f.Close()
+                                            End If
+                                        End Sub)
+                 Finally
+                     AppHelpers.DatabasePath = String.Empty
+                     CloseMainForm()
+                 End Try
+             End Sub)
+        Assert.Equal("@id=seven", shownAgain)
+        Assert.Contains(">seven<", SettingsAccess.Settings.ParamXML)
+        ' RunQuery looks the value up in the table AppHelpers.ResetTables names with hidden strings,
+        ' which has no column of that name here, so the run ends in its own message.
+        Assert.Equal({"Parameter values", "Cannot find column [param]."}, first.Skip(first.Count - 2))
+    End Sub
+
+End Class

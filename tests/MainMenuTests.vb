@@ -1,0 +1,98 @@
+Imports System.Reflection
+Imports SDFviewer
+
+' The main menu and the recent-files list of the main window, clicked as a user clicks them.
+Public Class MainMenuTests
+
+    <Fact>
+    Public Sub EachMenuGroupRunsTheHandlerItsItemsNameAndExitCloses()
+        OnUi(Sub()
+                 Dim main As MainForm = ShowMainForm()
+                 Try
+                     AppHelpers.DatabasePath = String.Empty
+                     ' File, Database, Tools, Device and Help, one or two items each.
+                     Dim items = New ToolStripMenuItem() {main.MenuEntry02, main.MenuEntry09, main.MenuEntry11, main.MenuEntry28,
+                                                          main.MenuEntry35, main.MenuEntry41, main.MenuEntry43}
+                     Dim opened As New List(Of Type)
+                     For Each item In items
+                         Answering(Sub() item.PerformClick(), Sub(f)
+                                                                  opened.Add(f.GetType())
+                                                                  f.Close()
+                                                              End Sub)
+                     Next
+                     Assert.Equal({GetType(ExportOptionsForm2), GetType(ExportForm2), GetType(ListEditorForm), GetType(QueryWizardForm),
+                                   GetType(FileBrowserForm), GetType(RegistrationForm), GetType(AboutForm2)},
+                                  opened.Where(Function(t) t.Assembly Is GetType(MainForm).Assembly).ToArray())
+
+                     main.RecentFile5Item.PerformClick()
+                     Assert.True(main.IsDisposed OrElse Not main.Visible)
+                 Finally
+                     CloseMainForm()
+                 End Try
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RecentFilesKeepShowAndReopenTheFilesOpened()
+        Dim first As String = Path.Combine(Path.GetTempPath(), "recent-a-" & Guid.NewGuid().ToString("N") & ".sdf")
+        Dim second As String = Path.Combine(Path.GetTempPath(), "recent-b-" & Guid.NewGuid().ToString("N") & ".sdf")
+        For Each f In {first, second}
+            File.WriteAllBytes(f, New Byte(63) {})
+            ' A read-only file stops at the code's own "make it writable?" question, before the
+            ' engine is asked to open it.
+            File.SetAttributes(f, FileAttributes.ReadOnly)
+        Next
+        Try
+            OnUi(Sub()
+                     With Global.SDFviewer.My.MySettings.Default
+                         .Recent1 = String.Empty : .Recent2 = String.Empty : .Recent3 = String.Empty : .Recent4 = String.Empty : .Recent5 = String.Empty
+                     End With
+                     ' Each opening in a window of its own: Answering disposes the file dialog it answered.
+                     Dim main As MainForm = Nothing
+                     For Each f In {first, second}
+                         main = ShowMainForm()
+                         Answering(Sub() main.MenuItem34.PerformClick(),
+                                   Sub(dlg)
+                                       If IsFormOf(main.OpenFileDialog1, dlg) Then ChooseFile(main.OpenFileDialog1, f) Else dlg.Close()
+                                   End Sub)
+                         CloseMainForm()
+                     Next
+                     Global.SDFviewer.My.MySettings.Default.Reload()
+                     main = ShowMainForm()
+                     Try
+                         Assert.Equal({"&1 " & second, "&2 " & first}, RecentEntries(main))
+                         Assert.Same(main.MenuSeparator01, main.MenuItem35.DropDownItems(4))
+
+                         Answering(Sub() main.MenuItem35.DropDownItems(6).PerformClick())
+                         Assert.Equal(first, AppHelpers.DatabasePath)
+                         Assert.Equal({"&1 " & first, "&2 " & second}, RecentEntries(main))
+                     Finally
+                         CloseMainForm()
+                     End Try
+                 End Sub)
+        Finally
+            AppHelpers.DatabasePath = String.Empty
+            For Each f In {first, second}
+                File.SetAttributes(f, FileAttributes.Normal)
+                File.Delete(f)
+            Next
+        End Try
+    End Sub
+
+    ' The entries after the File menu's five fixed items.
+    Private Shared Function RecentEntries(ByVal main As MainForm) As String()
+        Return main.MenuItem35.DropDownItems.Cast(Of ToolStripItem)().Skip(5).Select(Function(i) i.Text).ToArray()
+    End Function
+
+    ' Mono's file dialogs are forms of their own: true when f is the one dialog shows.
+    Private Shared Function IsFormOf(ByVal dialog As FileDialog, ByVal f As Form) As Boolean
+        Return f Is GetType(FileDialog).GetField("form", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)
+    End Function
+
+    ' Types the file name into Mono's file dialog and presses its Open button.
+    Private Shared Sub ChooseFile(ByVal dialog As FileDialog, ByVal fileName As String)
+        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        DirectCast(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = fileName
+        DirectCast(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
+    End Sub
+End Class
