@@ -14,8 +14,10 @@ Public Class DeviceTests
         Dim target As String = Path.Combine(Path.GetTempPath(), "fromdevice-" & Guid.NewGuid().ToString("N") & ".sdf")
         Dim listed As New List(Of String)
         Dim seen As List(Of String) = Nothing
+        ' The open's error path clears the engine locations and saves them; put back afterwards.
+        Dim saved = {"asm40Loc", "asm35Loc", "asm31Loc", "filename"}.ToDictionary(Function(n) n, Function(n) SettingsAccess.Settings(n))
         Try
-            File.WriteAllBytes(Path.Combine(device, "Sub", "Deeper", "c.SDF"), New Byte() {1, 2, 3, 4})
+            File.WriteAllBytes(Path.Combine(device, "Sub", "Deeper", "c.SDF"), New Byte(63) {})
             OnUi(Sub()
                      Dim main As MainForm = ShowMainForm()
                      Try
@@ -39,11 +41,16 @@ Public Class DeviceTests
                  End Sub)
 
             Assert.Equal({"a.sdf", "Sub\b.sdf", "Sub\Deeper\c.SDF"}, listed.Where(Function(s) s <> String.Empty).ToArray())
-            Assert.Equal(New Byte() {1, 2, 3, 4}, File.ReadAllBytes(target))
+            Assert.Equal(New Byte(63) {}, File.ReadAllBytes(target))
             Assert.Equal(target, AppHelpers.DatabasePath)
-            ' The browser, the save dialog, then the open's own message about the engine.
+            ' The browser, the save dialog, then the open's own messages (the engine names are hidden).
+            Assert.Equal("Open database from device", seen(0))
             Assert.True(seen.Count >= 3, String.Join(" | ", seen))
         Finally
+            For Each pair In saved
+                SettingsAccess.Settings(pair.Key) = pair.Value
+            Next
+            SettingsAccess.Settings.Save()
             AppHelpers.DatabasePath = String.Empty
             Environment.SetEnvironmentVariable(DeviceVariable, Nothing)
             File.Delete(target)

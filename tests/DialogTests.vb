@@ -5,29 +5,33 @@ Imports SDFviewer
 ' be open (the engine names are hidden), so every query ends in the code's own message box.
 Public Class DialogTests
 
+    ' Mono raises Shown right after Load; a message box Load opens is answered before it.
+    Private Shared ReadOnly ShownRaised As FieldInfo = GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance)
+
     ''' <summary>
     ''' Opens a dialog on the UI thread. answer fills and clicks each of the program's own dialogs
-    ''' once no message box is open (so its Load has run), outside the answering tick, so the boxes
-    ''' its clicks open are answered too; message boxes are closed. Returns what each box said; an
+    ''' once it is shown and no message box is open, outside the answering tick, so the boxes its
+    ''' clicks open are answered too; message boxes are closed. Returns what each box said; an
     ''' exception of answer closes its dialog and is thrown.
     ''' </summary>
     Private Shared Function Run(ByVal open As Action, ByVal answer As Action(Of Form)) As List(Of String)
         Dim seen As List(Of String) = Nothing
         Dim failure As Exception = Nothing
         Dim isOurs = Function(f As Form) f.GetType().Assembly Is GetType(MainForm).Assembly
-        Dim later As Action(Of Form) = Nothing
-        later = Sub(f) f.BeginInvoke(New Action(Sub()
-                                                    If Application.OpenForms.Cast(Of Form).Any(Function(o) o.Visible AndAlso Not isOurs(o)) Then
-                                                        later(f)
-                                                        Return
-                                                    End If
-                                                    Try
-                                                        answer(f)
-                                                    Catch ex As Exception
-                                                        failure = ex
-                                                        f.Close()
-                                                    End Try
-                                                End Sub))
+        Dim later = Sub(f As Form)
+                        Dim poll As New Timer With {.Interval = 50}
+                        AddHandler poll.Tick, Sub()
+                                                  If Not CBool(ShownRaised.GetValue(f)) OrElse Application.OpenForms.Cast(Of Form).Any(Function(o) o.Visible AndAlso Not isOurs(o)) Then Return
+                                                  poll.Dispose()
+                                                  Try
+                                                      answer(f)
+                                                  Catch ex As Exception
+                                                      failure = ex
+                                                      f.Close()
+                                                  End Try
+                                              End Sub
+                        poll.Start()
+                    End Sub
         OnUi(Sub() seen = Answering(open, Sub(f)
                                               If isOurs(f) Then later(f) Else f.Close()
                                           End Sub))
