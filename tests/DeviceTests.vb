@@ -14,23 +14,25 @@ Public Class DeviceTests
         Dim target As String = Path.Combine(Path.GetTempPath(), "fromdevice-" & Guid.NewGuid().ToString("N") & ".sdf")
         Dim listed As New List(Of String)
         Dim seen As List(Of String) = Nothing
+        Dim browser As FileBrowserForm = Nothing
+        Dim content As Byte() = Enumerable.Range(0, 64).Select(Function(i) CByte(i)).ToArray()
         ' The open's error path clears the engine locations and saves them; put back afterwards.
         Dim saved = {"asm40Loc", "asm35Loc", "asm31Loc", "filename"}.ToDictionary(Function(n) n, Function(n) SettingsAccess.Settings(n))
         Try
-            File.WriteAllBytes(Path.Combine(device, "Sub", "Deeper", "c.SDF"), New Byte(63) {})
+            File.WriteAllBytes(Path.Combine(device, "Sub", "Deeper", "c.SDF"), content)
             OnUi(Sub()
                      Dim main As MainForm = ShowMainForm()
                      Try
                          seen = Answering(Sub() RunHandler(main, "OnCloseMenuClick"),
                                           Sub(f)
-                                              Dim browser = TryCast(f, FileBrowserForm)
-                                              If browser IsNot Nothing Then
+                                              If TypeOf f Is FileBrowserForm Then
+                                                  browser = DirectCast(f, FileBrowserForm)
                                                   browser.LoadButton.PerformClick()
                                                   listed.AddRange(browser.ResultsList.Items.Cast(Of String)())
                                                   ' Choosing an entry opens the save dialog.
                                                   WhenReady(Function() True, Sub() browser.ResultsList.SelectedItem = "Sub\Deeper\c.SDF")
-                                              ElseIf Application.OpenForms.OfType(Of FileBrowserForm)().Any(Function(b) IsFormOf(b.SaveDialog, f)) Then
-                                                  ChooseFile(Application.OpenForms.OfType(Of FileBrowserForm)().First().SaveDialog, target)
+                                              ElseIf browser IsNot Nothing AndAlso IsFormOf(browser.SaveDialog, f) Then
+                                                  ChooseFile(browser.SaveDialog, target)
                                               Else
                                                   f.Close()
                                               End If
@@ -41,7 +43,7 @@ Public Class DeviceTests
                  End Sub)
 
             Assert.Equal({"a.sdf", "Sub\b.sdf", "Sub\Deeper\c.SDF"}, listed.Where(Function(s) s <> String.Empty).ToArray())
-            Assert.Equal(New Byte(63) {}, File.ReadAllBytes(target))
+            Assert.Equal(content, File.ReadAllBytes(target))
             Assert.Equal(target, AppHelpers.DatabasePath)
             ' The browser, the save dialog, then the open's own messages (the engine names are hidden).
             Assert.Equal("Open database from device", seen(0))

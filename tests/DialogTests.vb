@@ -4,6 +4,13 @@ Imports SDFviewer
 ' The table, column, index and relationship dialogs, opened as MainForm opens them. No database can
 ' be open (the engine names are hidden), so every query ends in the code's own message box.
 Public Class DialogTests
+    Implements IDisposable
+
+    ' No main window and no table list is left for the next test.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        OnUi(Sub() Global.SDFviewer.My.MyProject.Forms.MainForm = Nothing)
+        AppHelpers.ColumnNames = Nothing
+    End Sub
 
     ' Mono raises Shown right after Load; a message box Load opens is answered before it.
     Private Shared ReadOnly ShownRaised As FieldInfo = GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance)
@@ -21,7 +28,8 @@ Public Class DialogTests
         Dim later = Sub(f As Form)
                         Dim poll As New Timer With {.Interval = 50}
                         AddHandler poll.Tick, Sub()
-                                                  If Not CBool(ShownRaised.GetValue(f)) OrElse Application.OpenForms.Cast(Of Form).Any(Function(o) o.Visible AndAlso Not isOurs(o)) Then Return
+                                                  If f.IsDisposed Then poll.Dispose()
+                                                  If f.IsDisposed OrElse Not CBool(ShownRaised.GetValue(f)) OrElse Application.OpenForms.Cast(Of Form).Any(Function(o) o.Visible AndAlso Not isOurs(o)) Then Return
                                                   poll.Dispose()
                                                   Try
                                                       answer(f)
