@@ -83,12 +83,17 @@ Public Module TestSupport
     End Function
 
     ''' <summary>
-    ''' The main window as My.Application creates it, shown and loaded (call inside OnUi). The
-    ''' settings start from their defaults, as on a fresh machine; the engine stand-in is found
-    ''' next to the tests.
+    ''' The main window as My.Application creates it, shown and loaded (call inside OnUi); the
+    ''' engine stand-in is found next to the tests.
     ''' </summary>
     Public Function ShowMainForm(Optional ByVal answer As Action(Of Form) = Nothing) As Global.SDFviewer.MainForm
         Environment.CurrentDirectory = Path.GetDirectoryName(GetType(TestSupport).Assembly.Location)
+        ' A failed open clears the engine paths (the program's own error path); each start points
+        ' them at the stand-in again, as a fresh machine has them.
+        With Global.SDFviewer.My.MySettings.Default
+            If .asm40Loc = String.Empty Then .asm40Loc = "System.Data.SqlServerCe.dll"
+            If .asm35Loc = String.Empty Then .asm35Loc = "System.Data.SqlServerCe.dll"
+        End With
         Dim main As Global.SDFviewer.MainForm = Global.SDFviewer.My.MyProject.Forms.MainForm
         Answering(Sub()
                       main.Show()
