@@ -95,6 +95,7 @@ Public Class DiagramQueryTests
         ' The database path (none is open), then one line per table, the moved one first.
         Assert.Equal(String.Join(Environment.NewLine, {"", "Orders|130|90", "Customers|300|60", ""}), File.ReadAllText(resaved))
         Assert.Equal(New Point(130, 90), reopened)
+        Directory.Delete(folder, True)
     End Sub
 
     <Fact>
@@ -120,6 +121,7 @@ Public Class DiagramQueryTests
         End Using
         ' Mono's print system has no printer here: the print ends in the form's message.
         Assert.Equal({"Print", "No printers are installed."}, seen.Skip(seen.Count - 2))
+        Directory.Delete(folder, True)
     End Sub
 
     <Fact>
