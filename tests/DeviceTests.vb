@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports SDFviewer
 
-' The mobile device screens, opened by the main window's own handlers: open a database found on
+' The mobile device screens, opened from their main window menu items: open a database found on
 ' the device, copy the current database to a folder on the device, and both without a device.
 ' The device is a folder the test makes, named by SDFVIEWER_DEVICE_DIR.
 Public Class DeviceTests
@@ -23,7 +23,7 @@ Public Class DeviceTests
             OnUi(Sub()
                      Dim main As MainForm = ShowMainForm()
                      Try
-                         seen = Answering(Sub() RunHandler(main, "OnCloseMenuClick"),
+                         seen = Answering(Sub() main.MenuEntry35.PerformClick(),
                                           Sub(f)
                                               If TypeOf f Is FileBrowserForm Then
                                                   browser = DirectCast(f, FileBrowserForm)
@@ -70,8 +70,10 @@ Public Class DeviceTests
             OnUi(Sub()
                      Dim main As MainForm = ShowMainForm()
                      Try
+                         ' As the open of a 3.5 or 3.1 database leaves them.
                          AppHelpers.DatabasePath = source
-                         Answering(Sub() RunHandler(main, "HandleAboutClick"),
+                         main.RecentFile2Item.Enabled = True
+                         Answering(Sub() main.RecentFile2Item.PerformClick(),
                                    Sub(f)
                                        Dim browser = TryCast(f, DeviceFileBrowser)
                                        If browser Is Nothing Then f.Close() : Return
@@ -109,7 +111,7 @@ Public Class DeviceTests
         OnUi(Sub()
                  Dim main As MainForm = ShowMainForm()
                  Try
-                     openSeen = Answering(Sub() RunHandler(main, "OnCloseMenuClick"),
+                     openSeen = Answering(Sub() main.MenuEntry35.PerformClick(),
                                           Sub(f)
                                               Dim browser = TryCast(f, FileBrowserForm)
                                               If browser Is Nothing Then f.Close() : Return
@@ -119,7 +121,8 @@ Public Class DeviceTests
                                                                              browser.Close()
                                                                          End Sub)
                                           End Sub)
-                     copySeen = Answering(Sub() RunHandler(main, "HandleAboutClick"),
+                     main.RecentFile2Item.Enabled = True
+                     copySeen = Answering(Sub() main.RecentFile2Item.PerformClick(),
                                           Sub(f)
                                               Dim browser = TryCast(f, DeviceFileBrowser)
                                               If browser Is Nothing Then f.Close() : Return
@@ -144,11 +147,6 @@ Public Class DeviceTests
         Environment.SetEnvironmentVariable(DeviceVariable, device)
         Return device
     End Function
-
-    Private Shared Sub RunHandler(ByVal main As MainForm, ByVal name As String)
-        GetType(MainForm).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).
-            Invoke(main, New Object() {main, EventArgs.Empty})
-    End Sub
 
     ' Runs action on a later tick of the UI thread once ready() holds.
     Private Shared Sub WhenReady(ByVal ready As Func(Of Boolean), ByVal action As Action)
