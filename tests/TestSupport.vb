@@ -11,8 +11,20 @@ Public Module TestSupport
     Private ReadOnly Work As New BlockingCollection(Of Action)
     Private ReadOnly UiThread As Thread = StartUiThread()
 
+    Private Aborting As Boolean
+
     Private Function StartUiThread() As Thread
         Dim t As New Thread(Sub()
+                                ' Closes the dialogs a timed-out test left open, so the next test
+                                ' finds the UI thread free.
+                                Dim watchdog As New System.Windows.Forms.Timer With {.Interval = 500}
+                                AddHandler watchdog.Tick, Sub()
+                                                              If Not Aborting Then Return
+                                                              For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                                                  If f.Modal Then f.Close()
+                                                              Next
+                                                          End Sub
+                                watchdog.Start()
                                 For Each item As Action In Work.GetConsumingEnumerable()
                                     item()
                                 Next
@@ -38,7 +50,12 @@ Public Module TestSupport
                          done.Set()
                      End Try
                  End Sub)
-        If Not done.Wait(TimeSpan.FromMinutes(2)) Then Throw New TimeoutException("The UI thread did not finish.")
+        If Not done.Wait(TimeSpan.FromMinutes(2)) Then
+            Aborting = True
+            done.Wait(TimeSpan.FromSeconds(30))
+            Aborting = False
+            Throw New TimeoutException("The UI thread did not finish.")
+        End If
         If failure IsNot Nothing Then Throw New TargetInvocationException(failure.Message, failure)
     End Sub
 
