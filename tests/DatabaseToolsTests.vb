@@ -234,36 +234,4 @@ Public Class DatabaseToolsTests
                  End Try
              End Sub)
     End Sub
-
-    ' Runs one of the main window's (sender, e) handlers.
-    Private Shared Sub RunHandler(ByVal main As MainForm, ByVal name As String)
-        GetType(MainForm).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).
-            Invoke(main, New Object() {main, EventArgs.Empty})
-    End Sub
-
-    ' Runs action on the UI thread once ready() holds (checked every 100 ms).
-    Private Shared Sub WhenReady(ByVal ready As Func(Of Boolean), ByVal action As Action)
-        Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   If ready() Then
-                                       timer.Stop()
-                                       timer.Dispose()
-                                       action()
-                                   End If
-                               End Sub
-        timer.Start()
-    End Sub
-
-    ' Mono's file dialogs are forms of their own: true when f is the one dialog shows.
-    Private Shared Function IsFormOf(ByVal dialog As FileDialog, ByVal f As Form) As Boolean
-        Return f Is GetType(FileDialog).GetField("form", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)
-    End Function
-
-    ' Types the file name into Mono's file dialog and presses its Open/Save button.
-    Private Shared Sub ChooseFile(ByVal dialog As FileDialog, ByVal fileName As String)
-        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-        DirectCast(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = fileName
-        DirectCast(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
-    End Sub
-
 End Class

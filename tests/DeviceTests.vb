@@ -147,28 +147,4 @@ Public Class DeviceTests
         Environment.SetEnvironmentVariable(DeviceVariable, device)
         Return device
     End Function
-
-    ' Runs action on a later tick of the UI thread once ready() holds.
-    Private Shared Sub WhenReady(ByVal ready As Func(Of Boolean), ByVal action As Action)
-        Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   If ready() Then
-                                       timer.Stop()
-                                       timer.Dispose()
-                                       action()
-                                   End If
-                               End Sub
-        timer.Start()
-    End Sub
-
-    Private Shared Function IsFormOf(ByVal dialog As FileDialog, ByVal f As Form) As Boolean
-        Return f Is GetType(FileDialog).GetField("form", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)
-    End Function
-
-    Private Shared Sub ChooseFile(ByVal dialog As FileDialog, ByVal fileName As String)
-        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-        DirectCast(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = fileName
-        DirectCast(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
-    End Sub
-
 End Class

@@ -239,10 +239,6 @@ Public Class EditorTests
         target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, New Object() {args})
     End Sub
 
-    Private Shared Sub RunHandler(ByVal main As MainForm, ByVal name As String)
-        GetType(MainForm).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, New Object() {main, EventArgs.Empty})
-    End Sub
-
     Private Shared Function Dialog(ByVal caption As String) As Form
         Return Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Visible AndAlso f.Text = caption)
     End Function

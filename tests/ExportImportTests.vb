@@ -19,7 +19,7 @@ Public Class ExportImportTests
         WithMainForm(Sub(main)
                          AppHelpers.ColumnNames = New String() {"Orders"}
                          AppHelpers.DatabaseType = "4.0"
-                         Dim seen = Answering(Sub() Run(main, "OpenAboutDialog"),
+                         Dim seen = Answering(Sub() RunHandler(main, "OpenAboutDialog"),
                                               Sub(f)
                                                   Dim export = TryCast(f, ExportForm3)
                                                   If export Is Nothing Then f.Close() : Return
@@ -61,7 +61,7 @@ Public Class ExportImportTests
         File.Delete(target)
         WithMainForm(Sub(main)
                          FillGrid(main)
-                         Answering(Sub() Run(main, "ExportToXml"), Sub(f) ChooseFile(f, target))
+                         Answering(Sub() RunHandler(main, "ExportToXml"), Sub(f) TypeFileName(f, target))
                      End Sub)
         Dim rows = XDocument.Load(target).Root.Elements("SubRecord").ToList()
         Assert.Equal("Ann", rows(0).Element("Name").Value)
@@ -73,7 +73,7 @@ Public Class ExportImportTests
         WithMainForm(Sub(main)
                          FillGrid(main)
                          Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-                         Dim seen = Answering(Sub() Run(main, "ExportToExcel"))
+                         Dim seen = Answering(Sub() RunHandler(main, "ExportToExcel"))
                          Assert.Single(seen)
                          Assert.StartsWith(AppHelpers.Resources.GetString("1083"), seen(0))
                          Assert.Equal(culture, Threading.Thread.CurrentThread.CurrentCulture)
@@ -86,10 +86,10 @@ Public Class ExportImportTests
         File.WriteAllLines(source, {"Id;Name", "1;Ann", "2;Bob"})
         Dim grid As List(Of String()) = Nothing
         WithMainForm(Sub(main)
-                         Answering(Sub() Run(main, "ShowHelpDialog"),
+                         Answering(Sub() RunHandler(main, "ShowHelpDialog"),
                                    Sub(f)
                                        Dim import = TryCast(f, ImportForm)
-                                       If import Is Nothing Then ChooseFile(f, source) : Return
+                                       If import Is Nothing Then TypeFileName(f, source) : Return
                                        Later(f, Sub()
                                                     import.BrowseButton.PerformClick()
                                                     grid = Cells(import.PreviewGrid)
@@ -106,10 +106,10 @@ Public Class ExportImportTests
         File.WriteAllText(source, "<people><person><Id>1</Id><Name>Ann</Name></person><person><Id>2</Id><Name>Bob</Name></person></people>")
         Dim grid As List(Of String()) = Nothing
         WithMainForm(Sub(main)
-                         Answering(Sub() Run(main, "ShowNewItemDialog"),
+                         Answering(Sub() RunHandler(main, "ShowNewItemDialog"),
                                    Sub(f)
                                        Dim import = TryCast(f, ImportForm)
-                                       If import Is Nothing Then ChooseFile(f, source) : Return
+                                       If import Is Nothing Then TypeFileName(f, source) : Return
                                        Later(f, Sub()
                                                     import.BrowseButton.PerformClick()
                                                     grid = Cells(import.PreviewGrid)
@@ -121,12 +121,33 @@ Public Class ExportImportTests
     End Sub
 
     <Fact>
+    Public Sub ImportOfAnExcelSheetEndsInItsMessageWithoutExcel()
+        Dim source As String = Path.Combine(Folder, "people.xlsx")
+        File.WriteAllText(source, String.Empty)
+        Dim seen As List(Of String) = Nothing
+        Dim caption As String = Nothing
+        WithMainForm(Sub(main)
+                         seen = Answering(Sub() RunHandler(main, "ShowDetailsDialog"),
+                                          Sub(f)
+                                              Dim import = TryCast(f, ImportForm)
+                                              If import Is Nothing Then TypeFileName(f, source) : Return
+                                              Later(f, Sub()
+                                                           import.BrowseButton.PerformClick()
+                                                           caption = import.Text
+                                                       End Sub)
+                                          End Sub)
+                     End Sub)
+        Assert.Equal(ResourceStrings.GetString("Text"), caption)
+        Assert.Contains("Cannot create ActiveX component.", seen)
+    End Sub
+
+    <Fact>
     Public Sub AccessImportEndsInTheEngineMessageWithoutAConnection()
         Dim source As String = Path.Combine(Folder, "shop.mdb")
         File.WriteAllText(source, String.Empty)
         Dim connection As Object = "unset"
         WithMainForm(Sub(main)
-                         Dim seen = Answering(Sub() Run(main, "OnOpenOptionsClick"),
+                         Dim seen = Answering(Sub() RunHandler(main, "OnOpenOptionsClick"),
                                               Sub(f)
                                                   Dim access = TryCast(f, SchemaExportForm)
                                                   If access Is Nothing Then f.Close() : Return
@@ -146,11 +167,11 @@ Public Class ExportImportTests
         Dim target As String = Path.Combine(Folder, "report.rtf")
         File.Delete(target)
         WithMainForm(Sub(main)
-                         Answering(Sub() Run(main, "OpenViewerForm"))
+                         Answering(Sub() RunHandler(main, "OpenViewerForm"))
                          Dim report As SystemReportForm = Application.OpenForms.OfType(Of SystemReportForm).Single()
                          Try
                              Assert.Contains("Database File: ", report.ReportTextBox.Text)
-                             Answering(Sub() report.SaveButton.PerformClick(), Sub(f) ChooseFile(f, target))
+                             Answering(Sub() report.SaveButton.PerformClick(), Sub(f) TypeFileName(f, target))
                              Assert.StartsWith("{\rtf", File.ReadAllText(target))
                              Assert.False(PrintOnePage(report, "PrintTextBox_PrintPage"))
                          Finally
@@ -170,7 +191,7 @@ Public Class ExportImportTests
                  viewer.Show()
                  Try
                      Assert.Contains("  <step id=""1"" />", viewer.XmlTextBox.Text)
-                     Answering(Sub() viewer.SaveButton.PerformClick(), Sub(f) ChooseFile(f, target))
+                     Answering(Sub() viewer.SaveButton.PerformClick(), Sub(f) TypeFileName(f, target))
                      Assert.Equal(plan, File.ReadAllText(target))
                      Assert.False(PrintOnePage(viewer, "PrintPage"))
                  Finally
@@ -200,6 +221,7 @@ Public Class ExportImportTests
                  Finally
                      AppHelpers.ColumnNames = Nothing
                      AppHelpers.DatabaseType = Nothing
+                     Global.SDFviewer.My.MyProject.Forms.MainForm = Nothing
                  End Try
              End Sub)
     End Sub
@@ -255,10 +277,6 @@ Public Class ExportImportTests
                                       End Sub))
     End Sub
 
-    Private Shared Sub Run(ByVal main As MainForm, ByVal handler As String)
-        GetType(MainForm).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, New Object() {Nothing, EventArgs.Empty})
-    End Sub
-
     Private Shared Sub FillGrid(ByVal main As MainForm)
         Dim table As New DataTable
         table.Columns.Add("Id", GetType(Integer))
@@ -278,9 +296,10 @@ Public Class ExportImportTests
         Return grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)).ToArray()).ToList()
     End Function
 
-    ' Types the file name into an open or save dialog (Mono's own form) and presses its button.
-    ' Any other window (a message box) is closed.
-    Private Shared Sub ChooseFile(ByVal dialog As Form, ByVal fileName As String)
+    ' Types the file name into an open or save dialog (Mono's own form, also when the code keeps
+    ' no reference to the dialog) and presses its button. Any other window (a message box) is
+    ' closed.
+    Private Shared Sub TypeFileName(ByVal dialog As Form, ByVal fileName As String)
         Dim controls = Descendants(dialog)
         Dim accept As Button = controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = "Save" OrElse b.Text = "Open")
         If accept Is Nothing Then dialog.Close() : Return

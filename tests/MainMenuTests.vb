@@ -84,15 +84,4 @@ Public Class MainMenuTests
         Return main.MenuItem35.DropDownItems.Cast(Of ToolStripItem)().Skip(5).Select(Function(i) i.Text).ToArray()
     End Function
 
-    ' Mono's file dialogs are forms of their own: true when f is the one dialog shows.
-    Private Shared Function IsFormOf(ByVal dialog As FileDialog, ByVal f As Form) As Boolean
-        Return f Is GetType(FileDialog).GetField("form", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)
-    End Function
-
-    ' Types the file name into Mono's file dialog and presses its Open button.
-    Private Shared Sub ChooseFile(ByVal dialog As FileDialog, ByVal fileName As String)
-        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-        DirectCast(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = fileName
-        DirectCast(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
-    End Sub
 End Class

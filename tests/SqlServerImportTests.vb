@@ -161,24 +161,6 @@ Public Class SqlServerImportTests
         timer.Start()
     End Sub
 
-    ' Runs one of the main window's (sender, e) handlers.
-    Private Shared Sub RunHandler(ByVal main As MainForm, ByVal name As String)
-        GetType(MainForm).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).
-            Invoke(main, New Object() {main, EventArgs.Empty})
-    End Sub
-
-    ' Mono's file dialogs are forms of their own: true when f is the one dialog shows.
-    Private Shared Function IsFormOf(ByVal dialog As FileDialog, ByVal f As Form) As Boolean
-        Return f Is GetType(FileDialog).GetField("form", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)
-    End Function
-
-    ' Types the file name into Mono's file dialog and presses its Save button.
-    Private Shared Sub ChooseFile(ByVal dialog As FileDialog, ByVal fileName As String)
-        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-        DirectCast(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = fileName
-        DirectCast(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
-    End Sub
-
     ' The stand-in server (built next to its project by the ProjectReference of the tests project)
     ' on a free port of 127.0.0.1, stopped on Dispose.
     Private NotInheritable Class StandInServer

@@ -126,4 +126,43 @@ Public Module TestSupport
         Answering(Sub() Global.SDFviewer.My.MyProject.Forms.MainForm.Close())
         Global.SDFviewer.My.MyProject.Forms.MainForm = Nothing
     End Sub
+
+    ''' <summary>
+    ''' Runs the main window's handler of that name as its control would.
+    ''' </summary>
+    Public Sub RunHandler(ByVal main As Global.SDFviewer.MainForm, ByVal name As String)
+        GetType(Global.SDFviewer.MainForm).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).
+            Invoke(main, New Object() {main, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Runs action on a later tick of the UI thread once ready() holds (checked every 100 ms).
+    ''' </summary>
+    Public Sub WhenReady(ByVal ready As Func(Of Boolean), ByVal action As Action)
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   If ready() Then
+                                       timer.Stop()
+                                       timer.Dispose()
+                                       action()
+                                   End If
+                               End Sub
+        timer.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Mono's file dialogs are forms of their own: true when f is the one dialog shows.
+    ''' </summary>
+    Public Function IsFormOf(ByVal dialog As FileDialog, ByVal f As Form) As Boolean
+        Return f Is GetType(FileDialog).GetField("form", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)
+    End Function
+
+    ''' <summary>
+    ''' Types the file name into Mono's file dialog and presses its Open/Save button.
+    ''' </summary>
+    Public Sub ChooseFile(ByVal dialog As FileDialog, ByVal fileName As String)
+        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        DirectCast(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = fileName
+        DirectCast(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
+    End Sub
 End Module
