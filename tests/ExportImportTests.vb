@@ -86,6 +86,7 @@ Public Class ExportImportTests
         File.WriteAllLines(source, {"Id;Name", "1;Ann", "2;Bob"})
         Dim grid As List(Of String()) = Nothing
         WithMainForm(Sub(main)
+                         ImportFromFolder(source)
                          Answering(Sub() RunHandler(main, "ShowHelpDialog"),
                                    Sub(f)
                                        Dim import = TryCast(f, ImportForm)
@@ -106,6 +107,7 @@ Public Class ExportImportTests
         File.WriteAllText(source, "<people><person><Id>1</Id><Name>Ann</Name></person><person><Id>2</Id><Name>Bob</Name></person></people>")
         Dim grid As List(Of String()) = Nothing
         WithMainForm(Sub(main)
+                         ImportFromFolder(source)
                          Answering(Sub() RunHandler(main, "ShowNewItemDialog"),
                                    Sub(f)
                                        Dim import = TryCast(f, ImportForm)
@@ -127,6 +129,7 @@ Public Class ExportImportTests
         Dim seen As List(Of String) = Nothing
         Dim caption As String = Nothing
         WithMainForm(Sub(main)
+                         ImportFromFolder(source)
                          seen = Answering(Sub() RunHandler(main, "ShowDetailsDialog"),
                                           Sub(f)
                                               Dim import = TryCast(f, ImportForm)
@@ -265,16 +268,24 @@ Public Class ExportImportTests
         Assert.Empty(escaped)
     End Sub
 
-    ' Clicks that open further dialogs run after the answer returns, from the dialog's own loop, so
-    ' that Answering can see the dialogs they open; the dialog is closed afterwards in any case.
+    ' Clicks that open further dialogs run once the answer has returned and no other dialog (such
+    ' as a message of the form's Load) is open, so that Answering sees the dialogs they open; the
+    ' dialog is closed afterwards in any case.
     Private Shared Sub Later(ByVal dialog As Form, ByVal action As Action)
-        dialog.BeginInvoke(New Action(Sub()
-                                          Try
-                                              action()
-                                          Finally
-                                              If Not dialog.IsDisposed Then dialog.Close()
-                                          End Try
-                                      End Sub))
+        WhenReady(Function() Not Application.OpenForms.Cast(Of Form).Any(Function(o) o IsNot dialog AndAlso o.Modal AndAlso o.Visible),
+                  Sub()
+                      Try
+                          action()
+                      Finally
+                          If Not dialog.IsDisposed Then dialog.Close()
+                      End Try
+                  End Sub)
+    End Sub
+
+    ' The open dialog starts in the folder of the last import: the test's own folder, which Mono's
+    ' dialog lists at once (closing it while a large folder is still being listed hangs Mono).
+    Private Shared Sub ImportFromFolder(ByVal source As String)
+        Global.SDFviewer.My.MySettings.Default.ImportFilename = source
     End Sub
 
     Private Shared Sub FillGrid(ByVal main As MainForm)
