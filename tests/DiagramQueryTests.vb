@@ -28,9 +28,8 @@ Public Class DiagramQueryTests
                                                           opened = DirectCast(f, T)
                                                           f.BeginInvoke(New Action(Sub() steps(opened)))
                                                       ElseIf TypeOf dialog Is FileDialog Then
-                                                          DirectCast(GetType(FileDialog).GetField("fileNameComboBox", Flags).GetValue(dialog), ComboBox).Text = files(nextFile)
                                                           nextFile += 1
-                                                          DirectCast(GetType(FileDialog).GetField("openSaveButton", Flags).GetValue(dialog), Button).PerformClick()
+                                                          ChooseFile(DirectCast(dialog, FileDialog), files(nextFile - 1))
                                                       ElseIf TypeOf dialog Is PrintDialog Then
                                                           DirectCast(GetType(PrintDialog).GetField("accept_button", Flags).GetValue(dialog), Button).PerformClick()
                                                       Else
