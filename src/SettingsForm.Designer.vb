@@ -81,6 +81,7 @@ Partial Class SettingsForm
         'FontSelectionDialog
         '
         Me.FontSelectionDialog.Color = System.Drawing.SystemColors.ControlText
+        Me.FontSelectionDialog.FixedPitchOnly = True
         Me.FontSelectionDialog.Font = New System.Drawing.Font("Courier New", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         '
         'PathLabel

@@ -73,9 +73,9 @@ Partial Public NotInheritable Class SettingsForm
     Private Sub Sel_font(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FontButton.Click
         With FontSelectionDialog
             .MinSize = 4
-            ' No FixedPitchOnly: Mono's FontDialog finds no fixed-pitch font (its list comes out empty
-            ' and setting the property throws). A proportional choice is replaced by a monospaced
-            ' font when the main window next starts (MainForm OnFormLoad, IsFixedWidthFont).
+            ' Mono reads MaxSize 0 as MinSize, not as no limit: the range .NET offers.
+            .MaxSize = 72
+            .FixedPitchOnly = True
             ' The dialog opens on the current pending font, not the saved one.
             .Font = Me.FontLabel.Font
             If .ShowDialog = DialogResult.OK Then

@@ -81,7 +81,7 @@ Public Class DatabaseToolsTests
         For Each name In {"Autosize", "DateTimeFormat", "Font", "ClearParam", "DefaultDatabaseLoc"}
             saved(name) = SettingsAccess.Settings(name)
         Next
-        Dim chosenFont As New Font(FontFamily.GenericMonospace, 11.0F)
+        Dim fontLabelText As String = Nothing
         Try
             OnUi(Sub()
                      Dim main As MainForm = ShowMainForm()
@@ -94,11 +94,21 @@ Public Class DatabaseToolsTests
                                        dlg.DateFormatCombo.Text = "yyyy-MM-dd"
                                        dlg.ClearParamCheckBox.Checked = True
                                        dlg.DatabaseLocationBox.Text = Path.GetTempPath()
-                                       dlg.FontLabel.Font = chosenFont
+                                       ' Font... opens Mono's font dialog: size 11, OK.
+                                       Answering(Sub() dlg.FontButton.PerformClick(),
+                                                 Sub(fontForm)
+                                                     Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+                                                     Dim sizes = DirectCast(GetType(FontDialog).GetField("fontsizeListBox", flags).GetValue(dlg.FontSelectionDialog), ListBox)
+                                                     sizes.SelectedIndex = sizes.FindStringExact("11")
+                                                     DirectCast(GetType(FontDialog).GetField("okButton", flags).GetValue(dlg.FontSelectionDialog), Button).PerformClick()
+                                                 End Sub)
+                                       fontLabelText = dlg.FontLabel.Text
                                        dlg.SaveButton.PerformClick()
                                    End Sub)
+                         Assert.EndsWith("Size: 11", fontLabelText)
                          Assert.Equal(DataGridViewAutoSizeRowsMode.AllCells, main.GetRecordsGrid().AutoSizeRowsMode)
                          Assert.Equal(11.0F, main.QueryTextBox.Font.Size)
+                         Assert.Equal(11.0F, SettingsAccess.Settings.Font.Size)
                      Finally
                          CloseMainForm()
                      End Try
