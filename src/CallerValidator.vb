@@ -1,8 +1,9 @@
 ' The program's hidden strings are read through these six names by id. Their text is not part of
-' the source: every member answers the id itself in square brackets, the same for all six.
+' the source: every member answers the id itself in angle brackets, the same for all six, a text
+' that a regular expression, String.Format, Like or a type name reads only literally.
 Friend NotInheritable Class CallerValidator
     Public Shared Function brl(ByVal id As Integer) As String
-        Return "[" & id.ToString() & "]"
+        Return "<" & id.ToString() & ">"
     End Function
 
     Public Shared Function GetString(ByVal id As Integer) As String

@@ -247,7 +247,7 @@ Public Class DialogTests
                            shown = d.QueryBox.Text
                            d.CloseButton.PerformClick()
                        End Sub)
-        Assert.Equal("[319853771]" & AppHelpers.QuoteIdentifier("Orders") & "[319833486]", shown)
+        Assert.Equal("<319853771>" & AppHelpers.QuoteIdentifier("Orders") & "<319833486>", shown)
         Assert.Equal(shown, AppHelpers.LastError)
     End Sub
 

@@ -108,20 +108,46 @@ Public Class EditorTests
     End Sub
 
     <Fact>
-    Public Sub Autocomplete_OpensAfterTwoCharactersAndInsertsTheChosenWord()
+    Public Sub Typing_ThirtyLinesWithDigitsKeepsUpAndLeavesTheDigitsUncoloured()
         OnEditor(Sub(main, tb)
-                     tb.Text = "select "
-                     tb.Select(tb.TextLength, 0)
-                     TypeChar(tb, "["c)
+                     Dim watch As Stopwatch = Stopwatch.StartNew()
+                     For line As Integer = 1 To 30
+                         For Each c As Char In "select c" & line & " from t2" & vbLf
+                             TypeChar(tb, c)
+                         Next
+                     Next
+                     Assert.InRange(watch.Elapsed.TotalSeconds, 0, 10)
+                     Dim box As RichTextBox = tb
+                     box.Select(tb.Text.LastIndexOf("2"c), 1)
+                     Assert.Equal(tb.ForeColor.ToArgb(), box.SelectionColor.ToArgb())
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Autocomplete_OpensAfterTwoCharactersAndInsertsTheChosenWord()
+        OnUi(Sub()
+                 ' The word list is hidden: two plain words take its first places before the
+                 ' window loads it.
+                 Dim words = DirectCast(GetType(MainForm).GetField("_autocompleteWords", BindingFlags.NonPublic Or BindingFlags.Instance).
+                                        GetValue(Global.SDFviewer.My.MyProject.Forms.MainForm), String())
+                 words(0) = "select"
+                 words(1) = "selection"
+                 Dim main As MainForm = ShowMainForm()
+                 Try
+                     Dim tb = main.QueryTextBox
+                     tb.Text = String.Empty
+                     TypeChar(tb, "s"c)
                      Assert.Empty(main.Controls.OfType(Of ListBox)().Where(Function(l) l.Visible))
-                     TypeChar(tb, "3"c)
+                     TypeChar(tb, "e"c)
                      Dim list As ListBox = main.Controls.OfType(Of ListBox)().Single(Function(l) l.Visible)
-                     Dim second As String = list.Items(1).ToString()
                      PressKey(tb, Keys.Down)
                      PressKey(tb, Keys.Enter)
-                     Assert.Equal("select " & second, tb.Text)
+                     Assert.Equal("selection", tb.Text)
                      Assert.False(list.Visible)
-                 End Sub)
+                 Finally
+                     CloseMainForm()
+                 End Try
+             End Sub)
     End Sub
 
     <Fact>
@@ -145,10 +171,9 @@ Public Class EditorTests
     <Fact>
     Public Sub QuoteNamesPlanAndScriptFiles_EndInTheCodesOwnMessages()
         OnEditor(Sub(main, tb)
-                     ' Digits are left out: the hidden keyword pattern is a class of digits.
-                     tb.Text = "select a from t"
+                     tb.Text = "select 13 from t"
                      Assert.NotEmpty(Answering(Sub() main.MenuItem20.PerformClick()))
-                     Assert.Equal("select a from t", tb.Text)
+                     Assert.Equal("select 13 from t", tb.Text)
                      Assert.NotEmpty(Answering(Sub() main.RecentFile4Item.PerformClick()))
 
                      ' The file filters are hidden strings, which the dialogs refuse.

@@ -79,6 +79,38 @@ Public Class MainMenuTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub OpenOfANewDatabase_EndsInTheCodesOwnMessagesAndKeepsTheEnginePath()
+        Dim target As String = Path.Combine(Path.GetTempPath(), "open-" & Guid.NewGuid().ToString("N") & ".sdf")
+        Try
+            OnUi(Sub()
+                     Dim main As MainForm = ShowMainForm()
+                     Try
+                         ' Made by the engine as File > New database makes it.
+                         Dim engine As Object = AppHelpers.PrimaryAssembly.CreateInstance(Global.SDFviewer.My.Resources.DatabaseEngine)
+                         engine.ConnectionString = String.Format(Global.SDFviewer.My.Resources.SyntaxStringFormat1, target, AppHelpers.LastVersion, String.Empty)
+                         engine.CreateDatabase()
+                         Dim enginePath As String = SettingsAccess.Settings.asm40Loc
+                         Dim seen = Answering(Sub() main.MenuItem34.PerformClick(),
+                                              Sub(f)
+                                                  If Not IsFormOf(main.OpenFileDialog1, f) Then f.Close() : Return
+                                                  ChooseFile(main.OpenFileDialog1, target)
+                                                  ' The password prompt's Cancel shows this dialog again: cancelled.
+                                                  WhenReady(Function() f.Visible, Sub() f.Close())
+                                              End Sub)
+                         Assert.Contains(seen, Function(m) m = String.Empty)
+                         Assert.Equal(enginePath, SettingsAccess.Settings.asm40Loc)
+                         Assert.True(main.Visible)
+                     Finally
+                         CloseMainForm()
+                     End Try
+                 End Sub)
+        Finally
+            AppHelpers.DatabasePath = String.Empty
+            File.Delete(target)
+        End Try
+    End Sub
+
     ' The entries after the File menu's five fixed items.
     Private Shared Function RecentEntries(ByVal main As MainForm) As String()
         Return main.MenuItem35.DropDownItems.Cast(Of ToolStripItem)().Skip(5).Select(Function(i) i.Text).ToArray()

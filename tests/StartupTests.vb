@@ -38,4 +38,31 @@ Public Class StartupTests
                  End Try
              End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ExpiredTrial_RegistrationCancelShowsTheGoodbyeMessageAndTheWindowCloses()
+        Dim lastRun As String = SettingsAccess.Settings.LastErr
+        SettingsAccess.Settings.LastErr = CStr(Int(Now.ToOADate()) - 20123 - 20)
+        Dim seen As New List(Of String)
+        Try
+            OnUi(Sub()
+                     Try
+                         Dim main As MainForm = ShowMainForm(Sub(f)
+                                                                 seen.Add(MessageOf(f))
+                                                                 Dim registration = TryCast(f, RegistrationForm)
+                                                                 If registration Is Nothing Then f.Close() : Return
+                                                                 Answering(Sub() registration.CancelButton.PerformClick())
+                                                             End Sub)
+                         Assert.Equal(0, AppHelpers.LicenseState)
+                         Assert.StartsWith(String.Format(AppHelpers.Resources.GetString("1067"), Environment.NewLine), seen.Last())
+                         Assert.False(main.Visible)
+                     Finally
+                         CloseMainForm()
+                     End Try
+                 End Sub)
+        Finally
+            SettingsAccess.Settings.LastErr = lastRun
+            SettingsAccess.Settings.Save()
+        End Try
+    End Sub
 End Class

@@ -65,7 +65,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
-         Global.System.Configuration.DefaultSettingValueAttribute("")>
+         Global.System.Configuration.DefaultSettingValueAttribute("None")>
         Public Property AutoBackUp() As String
             Get
                 Return CType(Me("AutoBackUp"), String)
