@@ -146,6 +146,7 @@ Partial Class ExportForm
         'btnCancel
         '
         resources.ApplyResources(Me.btnCancel, "btnCancel")
+        Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.btnCancel.Name = "btnCancel"
         '
         'btnLoadRLP
@@ -203,6 +204,7 @@ Partial Class ExportForm
         'btnClose
         '
         resources.ApplyResources(Me.btnClose, "btnClose")
+        Me.btnClose.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.btnClose.Name = "btnClose"
         '
         'chkEvalDDFunctions
@@ -214,6 +216,7 @@ Partial Class ExportForm
         '
         resources.ApplyResources(Me, "$this")
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.CancelButton = Me.btnCancel
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.optDBTable)
         Me.Controls.Add(Me.optDbDatadict)

@@ -141,6 +141,8 @@ Public Class DiagramQueryTests
                  AppHelpers.CatalogObject = New SqliteCommand()
                  AppHelpers.TableObject = New SqliteDataAdapter()
                  Try
+                     ' The builder's menu item is enabled as a connected database leaves it.
+                     main.ResetView()
                      Answering(Sub() main.MenuEntry28.PerformClick(),
                                Sub(f)
                                    If TypeOf f Is QueryWizardForm Then

@@ -10,6 +10,8 @@ Public Class MainMenuTests
                  Dim main As MainForm = ShowMainForm()
                  Try
                      AppHelpers.DatabasePath = String.Empty
+                     ' The Database and Tools items below are enabled as a connected database leaves them.
+                     main.ResetView()
                      ' File, Database, Tools, Device and Help, one or two items each.
                      Dim items = New ToolStripMenuItem() {main.MenuEntry02, main.MenuEntry09, main.MenuEntry11, main.MenuEntry28,
                                                           main.MenuEntry35, main.MenuEntry41, main.MenuEntry43}
@@ -30,6 +32,29 @@ Public Class MainMenuTests
                      CloseMainForm()
                  End Try
              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TableReport_IsClosedByCancelAndByClose()
+        Dim stillOpen As New List(Of String)
+        OnUi(Sub()
+                 Dim main As MainForm = ShowMainForm()
+                 Try
+                     For Each name In {"btnCancel", "btnClose"}
+                         Answering(Sub() main.MenuEntry30.PerformClick(),
+                                   Sub(f)
+                                       DirectCast(f.Controls(name), Button).PerformClick()
+                                       ' Still open a tick later: the button did not close it.
+                                       WhenReady(Function() True, Sub()
+                                                                      If f.Visible Then stillOpen.Add(name) : f.Close()
+                                                                  End Sub)
+                                   End Sub)
+                     Next
+                 Finally
+                     CloseMainForm()
+                 End Try
+             End Sub)
+        Assert.Empty(stillOpen)
     End Sub
 
     <Fact>

@@ -38,4 +38,22 @@ Public Class StartupTests
                  End Try
              End Sub)
     End Sub
+
+    <Fact>
+    Public Sub EntriesThatNeedADatabaseStartGreyed_RunAndClearUntilTheEditorHoldsMoreThanFiveCharacters()
+        OnUi(Sub()
+                 Dim main As MainForm = ShowMainForm()
+                 Try
+                     Dim items = New ToolStripMenuItem() {main.MenuEntry06, main.MenuEntry07, main.MenuEntry08, main.MenuEntry09, main.MenuEntry11,
+                                                          main.MenuEntry18, main.MenuEntry19, main.MenuEntry20, main.MenuEntry26, main.MenuEntry28,
+                                                          main.MenuEntry29, main.MenuEntry32, main.RecentFile2Item}
+                     Assert.Empty(items.Where(Function(i) i.Enabled).Select(Function(i) i.Name))
+                     Assert.Equal({False, False}, {main.CancelButton.Enabled, main.RefreshButton.Enabled})
+                     main.QueryTextBox.Text = "select"
+                     Assert.Equal({True, True}, {main.CancelButton.Enabled, main.RefreshButton.Enabled})
+                 Finally
+                     CloseMainForm()
+                 End Try
+             End Sub)
+    End Sub
 End Class
