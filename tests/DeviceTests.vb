@@ -104,6 +104,46 @@ Public Class DeviceTests
     End Sub
 
     <Fact>
+    Public Sub CopyToDevice_IntoTheRootFolder_EndsInTheProgramsOwnMessage()
+        Dim device As String = MakeDevice()
+        Dim source As String = Path.Combine(Path.GetTempPath(), "toroot-" & Guid.NewGuid().ToString("N") & ".sdf")
+        Dim seen As List(Of String) = Nothing
+        Try
+            File.WriteAllBytes(source, New Byte() {5})
+            OnUi(Sub()
+                     Dim main As MainForm = ShowMainForm()
+                     Try
+                         AppHelpers.DatabasePath = source
+                         main.RecentFile2Item.Enabled = True
+                         seen = Answering(Sub() main.RecentFile2Item.PerformClick(),
+                                          Sub(f)
+                                              Dim browser = TryCast(f, DeviceFileBrowser)
+                                              If browser Is Nothing Then f.Close() : Return
+                                              Dim filled = Function() browser.FileTree.Nodes.Count > 0 AndAlso Not browser.ProgressBar.Visible
+                                              WhenReady(filled, Sub()
+                                                                    Dim root As TreeNode = browser.FileTree.Nodes(0)
+                                                                    GetType(DeviceFileBrowser).GetMethod("Selector", BindingFlags.NonPublic Or BindingFlags.Instance).
+                                                                        Invoke(browser, New Object() {browser.FileTree, New TreeNodeMouseClickEventArgs(root, MouseButtons.Left, 1, 0, 0)})
+                                                                    browser.UploadButton.PerformClick()
+                                                                    ' The failed copy fills the tree again; closed once that is done.
+                                                                    WhenReady(filled, Sub() browser.Close())
+                                                                End Sub)
+                                          End Sub)
+                     Finally
+                         AppHelpers.DatabasePath = String.Empty
+                         CloseMainForm()
+                     End Try
+                 End Sub)
+
+            Assert.Equal({"Copy database to device", AppHelpers.Resources.GetString("Msg_Write_File_Failed")}, seen.ToArray())
+        Finally
+            Environment.SetEnvironmentVariable(DeviceVariable, Nothing)
+            File.Delete(source)
+            Directory.Delete(device, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub WithoutDevice_BothScreensShowTheirNoDeviceMessage()
         Environment.SetEnvironmentVariable(DeviceVariable, Nothing)
         Dim openSeen As List(Of String) = Nothing

@@ -172,6 +172,35 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub SelectAll_TakesATextEndingInALineBreak()
+        OnEditor(Sub(main, tb)
+                     ' The caret ends after the line break, as when Return was the last key.
+                     tb.Text = "select 1" & vbLf
+                     tb.Select(tb.TextLength, 0)
+                     main.MenuItem28.PerformClick()
+                     main.MenuItem32.PerformClick()
+                     Assert.Equal("select 1" & vbLf, Clipboard.GetText())
+                     tb.Select(tb.TextLength, 0)
+                     PressKey(tb, Keys.Control Or Keys.A)
+                     Assert.Equal(tb.Text, tb.SelectedText)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DroppedText_IsInsertedAtTheDropPointAsOneUndoStep()
+        OnEditor(Sub(main, tb)
+                     tb.Text = "select  from t"
+                     Dim at As Point = tb.PointToScreen(tb.GetPositionFromCharIndex(7))
+                     Dim drop As New DragEventArgs(New DataObject(DataFormats.Text, "a"), 0, at.X + 1, at.Y + 1, DragDropEffects.All, DragDropEffects.None)
+                     Raise(tb, "OnDragEnter", drop)
+                     Raise(tb, "OnDragDrop", drop)
+                     Assert.Equal("select a from t", tb.Text)
+                     tb.Undo()
+                     Assert.Equal("select  from t", tb.Text)
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TriggerLines_AreFoundCaseSensitivelyAndRemovedAsOneUndoStep()
         OnEditor(Sub(main, tb)
                      tb.Text = "create or replace trigger t1" & vbLf & "select 1" & vbLf & "CREATE OR REPLACE TRIGGER t2"

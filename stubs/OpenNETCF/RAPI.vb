@@ -100,10 +100,15 @@ Namespace OpenNETCF.Desktop.Communication
             Return New FileList(found.ConvertAll(Function(entry) New FileInformation(entry)))
         End Function
 
-        ''' <summary>True when the device path names an existing file.</summary>
+        ''' <summary>True when the device path names an existing file; False for any other path,
+        ''' a folder path such as "\" included.</summary>
         Public Function DeviceFileExists(ByVal remoteFileName As String) As Boolean
             RequireDevice()
-            Return DeviceFolder.FindFile(root, remoteFileName) IsNot Nothing
+            Try
+                Return DeviceFolder.FindFile(root, remoteFileName) IsNot Nothing
+            Catch ex As ArgumentException
+                Return False
+            End Try
         End Function
 
         Public Sub DeleteDeviceFile(ByVal remoteFileName As String)

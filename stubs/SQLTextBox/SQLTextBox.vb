@@ -210,7 +210,7 @@ Namespace SQLTextBoxNS
 
         Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
             ' Handled here so the control's own undo never runs; Ctrl+F and Ctrl+H open the
-            ' find and replace dialogs, as in the editor this control stands for.
+            ' find and replace dialogs, as in the editor this control stands for; Ctrl+A selects all.
             MyBase.OnKeyDown(e)
             If e.Handled Then Return
             Select Case e.KeyData
@@ -222,6 +222,8 @@ Namespace SQLTextBoxNS
                     ShowFindDialog()
                 Case Keys.Control Or Keys.H
                     ShowReplaceDialog()
+                Case Keys.Control Or Keys.A
+                    SelectAll()
                 Case Else
                     Return
             End Select
@@ -244,6 +246,23 @@ Namespace SQLTextBoxNS
         ''' <summary>Pastes the clipboard as plain text over the selection.</summary>
         Public Shadows Sub Paste()
             If Clipboard.ContainsText() Then SelectedText = Clipboard.GetText().Replace(vbCrLf, vbLf)
+        End Sub
+
+        ''' <summary>Selects the whole text. Mono's own selects nothing when the text ends with a
+        ''' line break and the caret is at its end; a selection from 0 works once the caret has
+        ''' been moved (right after the text is set, it can keep the old text's selection).</summary>
+        Public Shadows Sub SelectAll()
+            [Select](TextLength, 0)
+            [Select](0, TextLength)
+        End Sub
+
+        ''' <summary>Inserts dropped text at the drop point, as one undo step, once the host's
+        ''' DragEnter has accepted it.</summary>
+        Protected Overrides Sub OnDragDrop(e As DragEventArgs)
+            MyBase.OnDragDrop(e)
+            If e.Effect = DragDropEffects.None OrElse Not e.Data.GetDataPresent(DataFormats.Text) Then Return
+            [Select](GetCharIndexFromPosition(PointToClient(New Point(e.X, e.Y))), 0)
+            SelectedText = CStr(e.Data.GetData(DataFormats.Text)).Replace(vbCrLf, vbLf)
         End Sub
 
         Public Sub GoHome()
