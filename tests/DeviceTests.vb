@@ -67,32 +67,10 @@ Public Class DeviceTests
         Dim folders As New List(Of String)
         Try
             File.WriteAllBytes(source, New Byte() {5, 6, 7})
-            OnUi(Sub()
-                     Dim main As MainForm = ShowMainForm()
-                     Try
-                         ' As the open of a 3.5 or 3.1 database leaves them.
-                         AppHelpers.DatabasePath = source
-                         main.RecentFile2Item.Enabled = True
-                         Answering(Sub() main.RecentFile2Item.PerformClick(),
-                                   Sub(f)
-                                       Dim browser = TryCast(f, DeviceFileBrowser)
-                                       If browser Is Nothing Then f.Close() : Return
-                                       ' The tree is filled off the UI thread; the progress bar hides when it is done.
-                                       WhenReady(Function() browser.FileTree.Nodes.Count > 0 AndAlso Not browser.ProgressBar.Visible,
-                                                 Sub()
-                                                     Dim root As TreeNode = browser.FileTree.Nodes(0)
-                                                     folders.AddRange(root.Nodes.Cast(Of TreeNode)().Where(Function(n) n.Nodes.Count > 0).Select(Function(n) n.Text))
-                                                     Dim chosen As TreeNode = root.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Sub")
-                                                     GetType(DeviceFileBrowser).GetMethod("Selector", BindingFlags.NonPublic Or BindingFlags.Instance).
-                                                         Invoke(browser, New Object() {browser.FileTree, New TreeNodeMouseClickEventArgs(chosen, MouseButtons.Left, 1, 0, 0)})
-                                                     browser.UploadButton.PerformClick()
-                                                 End Sub)
-                                   End Sub)
-                     Finally
-                         AppHelpers.DatabasePath = String.Empty
-                         CloseMainForm()
-                     End Try
-                 End Sub)
+            CopyToDevice(source, Function(root)
+                                     folders.AddRange(root.Nodes.Cast(Of TreeNode)().Where(Function(n) n.Nodes.Count > 0).Select(Function(n) n.Text))
+                                     Return root.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Sub")
+                                 End Function)
 
             Assert.Equal({"Sub"}, folders.ToArray())
             Assert.Equal(New Byte() {5, 6, 7}, File.ReadAllBytes(Path.Combine(device, "Sub", Path.GetFileName(source))))
@@ -107,33 +85,9 @@ Public Class DeviceTests
     Public Sub CopyToDevice_IntoTheRootFolder_EndsInTheProgramsOwnMessage()
         Dim device As String = MakeDevice()
         Dim source As String = Path.Combine(Path.GetTempPath(), "toroot-" & Guid.NewGuid().ToString("N") & ".sdf")
-        Dim seen As List(Of String) = Nothing
         Try
             File.WriteAllBytes(source, New Byte() {5})
-            OnUi(Sub()
-                     Dim main As MainForm = ShowMainForm()
-                     Try
-                         AppHelpers.DatabasePath = source
-                         main.RecentFile2Item.Enabled = True
-                         seen = Answering(Sub() main.RecentFile2Item.PerformClick(),
-                                          Sub(f)
-                                              Dim browser = TryCast(f, DeviceFileBrowser)
-                                              If browser Is Nothing Then f.Close() : Return
-                                              Dim filled = Function() browser.FileTree.Nodes.Count > 0 AndAlso Not browser.ProgressBar.Visible
-                                              WhenReady(filled, Sub()
-                                                                    Dim root As TreeNode = browser.FileTree.Nodes(0)
-                                                                    GetType(DeviceFileBrowser).GetMethod("Selector", BindingFlags.NonPublic Or BindingFlags.Instance).
-                                                                        Invoke(browser, New Object() {browser.FileTree, New TreeNodeMouseClickEventArgs(root, MouseButtons.Left, 1, 0, 0)})
-                                                                    browser.UploadButton.PerformClick()
-                                                                    ' The failed copy fills the tree again; closed once that is done.
-                                                                    WhenReady(filled, Sub() browser.Close())
-                                                                End Sub)
-                                          End Sub)
-                     Finally
-                         AppHelpers.DatabasePath = String.Empty
-                         CloseMainForm()
-                     End Try
-                 End Sub)
+            Dim seen = CopyToDevice(source, Function(root) root)
 
             Assert.Equal({"Copy database to device", AppHelpers.Resources.GetString("Msg_Write_File_Failed")}, seen.ToArray())
         Finally
@@ -142,6 +96,42 @@ Public Class DeviceTests
             Directory.Delete(device, True)
         End Try
     End Sub
+
+    ' Device > Copy to device with source as the open database: once the device tree is filled, the
+    ' folder pick chooses from its root node is selected and Copy here pressed. Returns what the
+    ' program showed.
+    Private Shared Function CopyToDevice(ByVal source As String, ByVal pick As Func(Of TreeNode, TreeNode)) As List(Of String)
+        Dim seen As List(Of String) = Nothing
+        OnUi(Sub()
+                 Dim main As MainForm = ShowMainForm()
+                 Try
+                     ' As the open of a 3.5 or 3.1 database leaves them.
+                     AppHelpers.DatabasePath = source
+                     main.RecentFile2Item.Enabled = True
+                     seen = Answering(Sub() main.RecentFile2Item.PerformClick(),
+                                      Sub(f)
+                                          Dim browser = TryCast(f, DeviceFileBrowser)
+                                          If browser Is Nothing Then f.Close() : Return
+                                          ' The tree is filled off the UI thread; the progress bar hides when it is done.
+                                          Dim filled = Function() browser.IsDisposed OrElse (browser.FileTree.Nodes.Count > 0 AndAlso Not browser.ProgressBar.Visible)
+                                          WhenReady(filled, Sub()
+                                                                Dim chosen As TreeNode = pick(browser.FileTree.Nodes(0))
+                                                                GetType(DeviceFileBrowser).GetMethod("Selector", BindingFlags.NonPublic Or BindingFlags.Instance).
+                                                                    Invoke(browser, New Object() {browser.FileTree, New TreeNodeMouseClickEventArgs(chosen, MouseButtons.Left, 1, 0, 0)})
+                                                                browser.UploadButton.PerformClick()
+                                                                ' A failed copy fills the tree again and leaves the screen open; closed once that is done.
+                                                                WhenReady(filled, Sub()
+                                                                                      If Not browser.IsDisposed Then browser.Close()
+                                                                                  End Sub)
+                                                            End Sub)
+                                      End Sub)
+                 Finally
+                     AppHelpers.DatabasePath = String.Empty
+                     CloseMainForm()
+                 End Try
+             End Sub)
+        Return seen
+    End Function
 
     <Fact>
     Public Sub WithoutDevice_BothScreensShowTheirNoDeviceMessage()
