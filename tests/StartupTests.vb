@@ -18,6 +18,30 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub FiveDaysLeft_TheStartShowsTheTrialReminderThenTheMainWindow()
+        Dim lastRun As String = SettingsAccess.Settings.LastErr
+        SettingsAccess.Settings.LastErr = CStr(Int(Now.ToOADate()) - 20123 - 9)
+        Dim reminder As String = Nothing
+        Try
+            OnUi(Sub()
+                     Dim main As MainForm = ShowMainForm(Sub(f)
+                                                             If TypeOf f Is AboutForm Then reminder = DirectCast(f, AboutForm).MessageLabel.Text
+                                                             f.Close()
+                                                         End Sub)
+                     Try
+                         Assert.Equal("<319823889>5<319824099>", reminder)
+                         Assert.Equal("<319823889>5<319824099> SDF View-er", main.Text)
+                     Finally
+                         CloseMainForm()
+                     End Try
+                 End Sub)
+        Finally
+            SettingsAccess.Settings.LastErr = lastRun
+            SettingsAccess.Settings.Save()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub WindowBoundsAndSplittersSurviveARestart()
         OnUi(Sub()
                  Dim main As MainForm = ShowMainForm()
