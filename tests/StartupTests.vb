@@ -19,22 +19,30 @@ Public Class StartupTests
 
     <Fact>
     Public Sub FiveDaysLeft_TheStartShowsTheTrialReminderThenTheMainWindow()
-        Dim lastRun As String = SettingsAccess.Settings.LastErr
-        SettingsAccess.Settings.LastErr = CStr(Int(Now.ToOADate()) - 20123 - 9)
         Dim reminder As String = Nothing
+        OnUiDaysIntoTheTrial(9, Sub()
+                                    Dim main As MainForm = ShowMainForm(Sub(f)
+                                                                            If TypeOf f Is AboutForm Then reminder = DirectCast(f, AboutForm).MessageLabel.Text
+                                                                            f.Close()
+                                                                        End Sub)
+                                    Try
+                                        Assert.Equal("<319823889>5<319824099>", reminder)
+                                        Assert.Equal("<319823889>5<319824099> SDF View-er", main.Text)
+                                    Finally
+                                        CloseMainForm()
+                                    End Try
+                                End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Runs the start on the UI thread with the trial begun that many days ago, then puts the
+    ''' trial start back.
+    ''' </summary>
+    Private Shared Sub OnUiDaysIntoTheTrial(ByVal days As Integer, ByVal start As Action)
+        Dim lastRun As String = SettingsAccess.Settings.LastErr
+        SettingsAccess.Settings.LastErr = CStr(Int(Now.ToOADate()) - 20123 - days)
         Try
-            OnUi(Sub()
-                     Dim main As MainForm = ShowMainForm(Sub(f)
-                                                             If TypeOf f Is AboutForm Then reminder = DirectCast(f, AboutForm).MessageLabel.Text
-                                                             f.Close()
-                                                         End Sub)
-                     Try
-                         Assert.Equal("<319823889>5<319824099>", reminder)
-                         Assert.Equal("<319823889>5<319824099> SDF View-er", main.Text)
-                     Finally
-                         CloseMainForm()
-                     End Try
-                 End Sub)
+            OnUi(start)
         Finally
             SettingsAccess.Settings.LastErr = lastRun
             SettingsAccess.Settings.Save()
@@ -65,29 +73,22 @@ Public Class StartupTests
 
     <Fact>
     Public Sub ExpiredTrial_RegistrationCancelShowsTheGoodbyeMessageAndTheWindowCloses()
-        Dim lastRun As String = SettingsAccess.Settings.LastErr
-        SettingsAccess.Settings.LastErr = CStr(Int(Now.ToOADate()) - 20123 - 20)
         Dim seen As New List(Of String)
-        Try
-            OnUi(Sub()
-                     Try
-                         Dim main As MainForm = ShowMainForm(Sub(f)
-                                                                 seen.Add(MessageOf(f))
-                                                                 Dim registration = TryCast(f, RegistrationForm)
-                                                                 If registration Is Nothing Then f.Close() : Return
-                                                                 Answering(Sub() registration.CancelButton.PerformClick())
-                                                             End Sub)
-                         Assert.Equal(0, AppHelpers.LicenseState)
-                         Assert.StartsWith(String.Format(AppHelpers.Resources.GetString("1067"), Environment.NewLine), seen.Last())
-                         Assert.False(main.Visible)
-                     Finally
-                         CloseMainForm()
-                     End Try
-                 End Sub)
-        Finally
-            SettingsAccess.Settings.LastErr = lastRun
-            SettingsAccess.Settings.Save()
-        End Try
+        OnUiDaysIntoTheTrial(20, Sub()
+                                     Try
+                                         Dim main As MainForm = ShowMainForm(Sub(f)
+                                                                                 seen.Add(MessageOf(f))
+                                                                                 Dim registration = TryCast(f, RegistrationForm)
+                                                                                 If registration Is Nothing Then f.Close() : Return
+                                                                                 Answering(Sub() registration.CancelButton.PerformClick())
+                                                                             End Sub)
+                                         Assert.Equal(0, AppHelpers.LicenseState)
+                                         Assert.StartsWith(String.Format(AppHelpers.Resources.GetString("1067"), Environment.NewLine), seen.Last())
+                                         Assert.False(main.Visible)
+                                     Finally
+                                         CloseMainForm()
+                                     End Try
+                                 End Sub)
     End Sub
 
     <Fact>
