@@ -111,7 +111,7 @@ Public Class AlterColumn
                 End If
                 If SqlAdd.Length > 0 Then SqlAdd &= StringTable.Lookup(-2055772254)
             Next
-            SqlAdd &= StringTable.Lookup(-2055774100) & AppState.QuoteName(tbn) & StringTable.Lookup(-2055774082) & AppState.QuoteName(ADD(cl)) & StringTable.Lookup(-2055774090)
+            SqlAdd &= StringTable.Lookup(-2055774100) & tbn & StringTable.Lookup(-2055774082) & AppState.QuoteName(ADD(cl)) & StringTable.Lookup(-2055774090)
         Next
         Sqoldpk = String.Empty
         nptable = String.Empty
@@ -215,7 +215,7 @@ Public Class AlterColumn
 
 
         If Sqoldpk.Length > 0 Then
-            stm = StringTable.Lookup(-2055771213) & AppState.QuoteName(tbn) & StringTable.Lookup(-2055771964) & AppState.QuoteName(Sqoldpk)
+            stm = StringTable.Lookup(-2055771213) & tbn & StringTable.Lookup(-2055771964) & AppState.QuoteName(Sqoldpk)
             DbLink.Manager().Engine().ExcNQ(stm)
         End If
         SQPK = StringTable.Lookup(-2055771213) & AppState.QuoteName(CBtableName.Text) & StringTable.Lookup(-2055771930) & AppState.QuoteName(TxtColName.Text)
