@@ -25,10 +25,10 @@ Public Class Clone
         For i As Integer = 0 To coldetails.GetUpperBound(0)
             qry.Append(coldetails(i) + ", ")
         Next
-        qry.Remove(qry.Length - 1, 1)
+        qry.Remove(qry.Length - 2, 2)
         qry.Append(");" + Environment.NewLine)
         If addData = True Then
-            Dim data() As String = GftDataBase.GetData(existingTableName, ", ", newTableName, String.Empty, String.Empty)
+            Dim data() As String = GftDataBase.GetData(existingTableName, ";" + Environment.NewLine, newTableName, String.Empty, String.Empty)
             If data.Length > 0 Then
                 For i As Integer = 0 To data.GetUpperBound(0)
                     qry.Append(data(i))
@@ -44,13 +44,13 @@ Public Class Clone
             For i As Integer = 0 To colName.GetUpperBound(0)
                 qry.Append(colName(i) + ", ")
             Next
-            qry.Remove(qry.Length - 1, 1)
-            qry.Append(");")
+            qry.Remove(qry.Length - 2, 2)
+            qry.Append(");" + Environment.NewLine)
         End If
 
         Try
             Dim str As String
-            Dim line() As String = Split(qry.ToString, "');" + Environment.NewLine)
+            Dim line() As String = Split(qry.ToString, ";" + Environment.NewLine)
             Me.Cursor = Cursors.WaitCursor
             ' Progress is checked before each statement, so setting it elsewhere stops the
             ' remaining statements from running.
@@ -60,7 +60,9 @@ Public Class Clone
                     Exit For
                 End If
                 str = line(I).Trim
-                GftDataBase.ExcNQ(str)
+                If str.Length > 0 Then
+                    GftDataBase.ExcNQ(str)
+                End If
             Next
             Frm_ToolStripStatusLabel.Invalidate()
 
