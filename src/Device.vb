@@ -76,7 +76,10 @@ Public Class Device
             If sOwner.Length > 0 Then
                 LabInst.Text = gr.GetString("DefaultOwner") & sOwner
             End If
+        Catch ExpSearch As Exception
+            MsgBox(ExpSearch.Message, MsgBoxStyle.OkOnly)
         Finally
+            Me.Cursor = Cursors.Default
             obRAPI.Disconnect()
         End Try
     End Sub
@@ -107,13 +110,19 @@ Public Class Device
                 Try
                     obRAPI.DevicePresent()
                     While Not (obRAPI.Connect())
-                        MessageBox.Show(gr.GetString("HH_DeviceNotConnected"), gr.GetString("ConnectingToDevice"), MessageBoxButtons.OK)
+                        If MessageBox.Show(gr.GetString("HH_DeviceNotConnected"), gr.GetString("ConnectingToDevice"), MessageBoxButtons.OKCancel) = DialogResult.Cancel Then
+                            obRAPI.Disconnect()
+                            FileLoc = String.Empty
+                            Exit Sub
+                        End If
                         Application.DoEvents()
                         obRAPI.DevicePresent()
                     End While
                 Catch ExpRAPI As Exception
                     MessageBox.Show(gr.GetString("HH_DeviceConnectionError") & ExpRAPI.Message, gr.GetString("INFO"))
                     Application.Exit()
+                    FileLoc = String.Empty
+                    Exit Sub
 
                 End Try
                 Dim ObFind As New ClsFindDevice
@@ -129,6 +138,8 @@ Public Class Device
                     Else
                         MsgBox(EXPSearch.Message, MsgBoxStyle.OkOnly)
                     End If
+                    FileLoc = String.Empty
+                    Exit Sub
                 Finally
                     obRAPI.Disconnect()
                 End Try
