@@ -3,6 +3,7 @@ Public NotInheritable Class DeviceFileBrowser
 
     Private ce As DeviceFileManager
     Private rootPath As String = AppHelpers.Resources.GetString("/")
+    Private deviceConnected As Boolean = False
 
     Public Sub New()
         InitializeComponent()
@@ -23,10 +24,15 @@ Public NotInheritable Class DeviceFileBrowser
 
     Private Sub TreeViewConnect(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Shown
         Call TreeViewConnecting()
+        If Not deviceConnected Then
+            Me.Cursor = Cursors.Default
+            Return
+        End If
         Call TreeViewConnected()
     End Sub
 
     Private Sub TreeViewConnecting()
+        deviceConnected = False
         Try
             AppHelpers.CachedResult = New OpenNETCF.Desktop.Communication.RAPI()
         Catch
@@ -68,6 +74,7 @@ Public NotInheritable Class DeviceFileBrowser
                 rootPath = temp.ToString()
             End If
         End If
+        deviceConnected = True
     End Sub
 
     Private Sub TreeViewConnected()
@@ -165,7 +172,7 @@ Public NotInheritable Class DeviceFileBrowser
         End If
 
         Dim myFullPath As String = e.Node.FullPath
-        If e.Node.Nodes.Count > 0 Then
+        If e.Node.ImageIndex <> 3 Then
             myFullPath = myFullPath + "//"
         End If
         RemotePathBox.Text = myFullPath
@@ -239,7 +246,7 @@ Public NotInheritable Class DeviceFileBrowser
         ' FullPath starts with the root node's text and one separator, so this strips both. Text
         ' shorter than rootPath plus one character throws here.
         destFilename = destFilename.Remove(0, rootPath.Length + 1)
-        ' Selector appends "//" only to nodes with children, so this ending marks a folder and the
+        ' Selector appends "//" only to folder nodes, so this ending marks a folder and the
         ' local file name is added to it.
         If destFilename.EndsWith("//") Then
             destFilename += System.IO.Path.GetFileName(dbPathTextBox.Text)
