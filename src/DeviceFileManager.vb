@@ -18,6 +18,7 @@ Public NotInheritable Class DeviceFileManager
             Me.deviceConnection = New RAPI
             Me.deviceConnection.Connect()
         Catch ex As Exception
+            If Not Me.deviceConnection Is Nothing Then Me.deviceConnection.Dispose()
             Throw New Exception("MsgRapiError")
         End Try
     End Sub
@@ -63,6 +64,8 @@ Public NotInheritable Class DeviceFileManager
             ' Adding "\*" lists the folder's contents. The bare path returns only the entry
             ' itself.
             Dim fileList As FileList = Device.EnumFiles(targetPath & "\*")
+
+            If fileList Is Nothing Then Return
 
             For Each fileInfo As OpenNETCF.Desktop.Communication.FileInformation In fileList
 
@@ -112,6 +115,8 @@ Public NotInheritable Class DeviceFileManager
     Public Sub ListDeviceFiles(ByVal directoryPath As String)
 
         Dim fileList As FileList = Device.EnumFiles(directoryPath)
+
+        If fileList Is Nothing Then Return
 
         For Each fileInfo As _
             OpenNETCF.Desktop.Communication.FileInformation In fileList
