@@ -112,15 +112,21 @@ Partial Public Class Diagram
             ' Name is its table name.
             For xControl As Integer = Me.Panel1.Controls.Count - 1 To 0 Step -1
 
-                If Not xSelectTables.Contains(Me.Panel1.Controls(xControl).Name) Then
+                If xSelectTables IsNot Nothing AndAlso Not xSelectTables.Contains(Me.Panel1.Controls(xControl).Name) Then
+                    Dim removedPanel As Control = Me.Panel1.Controls(xControl)
                     Me.Panel1.Controls.RemoveAt(xControl)
+                    removedPanel.Dispose()
                 End If
             Next
         End If
         ' Clears old link lines before the panels and links are redrawn.
         Me.Panel1.CreateGraphics.Clear(Color.White)
         ' Add tables to the form
-        xTable = 0
+        xTable = Me.Panel1.Controls.Count
+        ReDim panelList(xTable)
+        For xPanel As Integer = 1 To xTable
+            panelList(xPanel) = DirectCast(Me.Panel1.Controls(xPanel - 1), Panel)
+        Next xPanel
         If xSelectTables Is Nothing = False Then
             Dim vstrTable As String = String.Empty
 
@@ -255,6 +261,8 @@ Partial Public Class Diagram
                         g.DrawLine(pagePen, 0, pageCounter * printerYWorldPts, mintMaxHorizPages * printerXWorldPts, pageCounter * printerYWorldPts)
                     End If
                 Next
+                pagePen.Dispose()
+                g.Dispose()
             End If
         Catch e1 As Exception
 
@@ -284,9 +292,13 @@ Partial Public Class Diagram
             ' shifted by this amount, so the layout keeps positive coordinates.
             If panelToMove.Left < 0 Then
                 PanShiftX = Math.Abs(panelToMove.Left)
+            Else
+                PanShiftX = 0
             End If
             If panelToMove.Top < 0 Then
                 PanShiftY = Math.Abs(panelToMove.Top)
+            Else
+                PanShiftY = 0
             End If
 
         Catch
@@ -309,7 +321,7 @@ Partial Public Class Diagram
                 panelActual.Left += PanShiftX
                 panelActual.Top += PanShiftY
             Next
-            Me.Panel1.AutoScrollPosition = New System.Drawing.Point(Me.Panel1.AutoScrollPosition.X + PanShiftX, Me.Panel1.AutoScrollPosition.Y + PanShiftY)
+            Me.Panel1.AutoScrollPosition = New System.Drawing.Point(-Me.Panel1.AutoScrollPosition.X + PanShiftX, -Me.Panel1.AutoScrollPosition.Y + PanShiftY)
             PanShiftX = 0
             PanShiftY = 0
             Me.Panel1.ResumeLayout()
@@ -390,6 +402,12 @@ Partial Public Class Diagram
 
             'draw line under table and column names
             g.DrawLine(linePen, 0, 20, sender.Width - 1, 20)
+            linePenLight.Dispose()
+            linePen.Dispose()
+            titleBoxBrush.Dispose()
+            textBrush.Dispose()
+            myBrush.Dispose()
+            g.Dispose()
 
 
             DrawLinks()
@@ -426,6 +444,7 @@ Partial Public Class Diagram
                 If fkDescriptorList(lineCtr).leftRowLine = 0 Then
                     fkDescriptorList(lineCtr).leftRowLine = 10 + (Array.IndexOf(tblActual.getRows, fkDescriptorList(lineCtr).lftCols(0)) + 1) * 20
                 End If
+                iRowLeft = tblActual.Top + fkDescriptorList(lineCtr).leftRowLine
                 Dim iLeftWidth As Integer = tblActual.Width
 
                 Dim iTableRight As String = fkDescriptorList(lineCtr).rhtTbl
@@ -435,6 +454,7 @@ Partial Public Class Diagram
                 If fkDescriptorList(lineCtr).rightRowLine = 0 Then
                     fkDescriptorList(lineCtr).rightRowLine = 10 + (Array.IndexOf(tblActual.getRows, fkDescriptorList(lineCtr).rhtCols(0)) + 1) * 20
                 End If
+                iRowRight = tblActual.Top + fkDescriptorList(lineCtr).rightRowLine
 
                 Dim iRightWidth As Integer = tblActual.Width
 
@@ -553,12 +573,17 @@ Partial Public Class Diagram
             Next
 
         End If
+        linePen.Dispose()
+        g.Dispose()
     End Sub
     ''' <summary>
     ''' Removes every panel and forgets the selection. fkDescriptorList and panelList keep their
     ''' contents.
     ''' </summary>
     Private Sub ClearToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ClearToolStripMenuItem.Click
+        Do While Me.Panel1.Controls.Count > 0
+            Me.Panel1.Controls(0).Dispose()
+        Loop
         Me.Panel1.Controls.Clear()
         Me.Panel1.CreateGraphics.Clear(Color.White)
         xSelectTables = Nothing
@@ -896,6 +921,10 @@ Partial Public Class Diagram
     End Sub
 
 
+    Private Sub PrintDocument1_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.BeginPrint
+        mintCounter = 0
+    End Sub
+
     ''' <summary>
     ''' Takes the three link and key icons from ImageList1 by index and starts with no selection.
     ''' </summary>
@@ -929,6 +958,7 @@ Partial Public Class Diagram
                 retFKDescriptor(primaryTableCounter).lftTbl = CType(selectedTablesPrimary.Tables(0).Rows(primaryTableCounter)("pktable_name"), String)
                 retFKDescriptor(primaryTableCounter).rhtTbl = CType(selectedTablesPrimary.Tables(0).Rows(primaryTableCounter)("fktable_name"), String)
 
+                sourceFKColumns.Reset()
                 'retrieve the left source column
                 doDataDictionaryAccess.GetSelData("SELECT pkcolumn_name FROM admin_key_column_usage WHERE constraint_name ='" & _
                                                   Replace(retFKDescriptor(primaryTableCounter).fkName, "'", "''") & "' AND  table_name = '" & _
@@ -1038,6 +1068,9 @@ Partial Public Class Diagram
                             Exit Sub
                         End If
                     End If
+                    Do While Me.Panel1.Controls.Count > 0
+                        Me.Panel1.Controls(0).Dispose()
+                    Loop
                     Me.Panel1.Controls.Clear()
                     Dim strTables As String = String.Empty
                     ' remember current number - use to name new panels.
