@@ -91,7 +91,7 @@ Public NotInheritable Class DiagramForm
         ' Remove the tables that are no longer selected from the schema panel
         For masterIndex As Integer = CanvasPanel.Controls.Count - 1 To 0 Step -1
             ' Tables still selected keep their box and position. Only deselected ones are removed.
-            If Not AppHelpers.SelectedTables.Contains(CanvasPanel.Controls.Item(masterIndex).Name) Then
+            If AppHelpers.SelectedTables IsNot Nothing AndAlso Not AppHelpers.SelectedTables.Contains(CanvasPanel.Controls.Item(masterIndex).Name) Then
 
                 ' Add the table to the undo stack, remove it from the schema panel and clean the redo stack
 
@@ -244,6 +244,9 @@ Public NotInheritable Class DiagramForm
                     End If
                 Next
 
+                plotpen.Dispose()
+                plotpage.Dispose()
+
             End If
 
         Catch
@@ -297,6 +300,13 @@ Public NotInheritable Class DiagramForm
 
         ' Divisory line
         drawing.DrawLine(BorderPen, 0, 20, paintSender.Width - 1, 20)
+
+        BorderOthersPen.Dispose()
+        BorderPen.Dispose()
+        SwitchTitleBack.Dispose()
+        SwitchTitleFore.Dispose()
+        SwitchColor.Dispose()
+        drawing.Dispose()
 
         ' Painting any table clears the whole canvas and redraws every relation. The grid must be
         ' drawn after that, or the clear would erase it.
@@ -356,6 +366,9 @@ Public NotInheritable Class DiagramForm
                 End If
             Next
         End If
+
+        gpen.Dispose()
+        gridpage.Dispose()
 
     End Sub
 
@@ -477,9 +490,13 @@ Public NotInheritable Class DiagramForm
                 ' Remember how far the table went out of the panel
                 If mousex.Left < 0 Then
                     panelHorizontalShift = Math.Abs(mousex.Left)
+                Else
+                    panelHorizontalShift = 0
                 End If
                 If mousex.Top < 0 Then
                     panelVerticalShift = Math.Abs(mousex.Top)
+                Else
+                    panelVerticalShift = 0
                 End If
             Catch
 
@@ -614,6 +631,11 @@ Public NotInheritable Class DiagramForm
             PrintDocument1.Print()
         End If
 
+    End Sub
+
+    Private Sub PrintDocument1_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.BeginPrint
+        ' Every print or preview run starts from the first page.
+        drawing_pagesJob = 0
     End Sub
 
     Private Sub TableLayoutPrepare(ByVal masterSender As Object, ByVal Linee As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
@@ -897,7 +919,7 @@ Public NotInheritable Class DiagramForm
             Dim builder As StringBuilder
 
             ' Set the values used by the dialog box
-            Dim DefaultPath As String = If(String.IsNullOrEmpty(SettingsAccess.Settings.DiagramFilename), Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "SDFViewer"), SettingsAccess.Settings.DiagramFilename)
+            Dim DefaultPath As String = If(String.IsNullOrEmpty(SettingsAccess.Settings.DiagramFilename), Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "SDFViewer"), Path.GetDirectoryName(SettingsAccess.Settings.DiagramFilename))
             SaveFileDialogForm.FileName = String.Empty
             SaveFileDialogForm.InitialDirectory = DefaultPath
             SaveFileDialogForm.Title = AppHelpers.Resources.GetString("DiagramSave")
@@ -974,7 +996,7 @@ Public NotInheritable Class DiagramForm
             OpenFileDialogForm = Me.OpenDialog
 
             ' Establish the default values for the dialog
-            defaultPath = If(String.IsNullOrEmpty(SettingsAccess.Settings.DiagramFilename), Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "SDFViewer"), SettingsAccess.Settings.DiagramFilename)
+            defaultPath = If(String.IsNullOrEmpty(SettingsAccess.Settings.DiagramFilename), Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "SDFViewer"), Path.GetDirectoryName(SettingsAccess.Settings.DiagramFilename))
             OpenFileDialogForm.FileName = String.Empty
             OpenFileDialogForm.InitialDirectory = defaultPath
             OpenFileDialogForm.Title = AppHelpers.Resources.GetString("DiagramOpen")
@@ -991,6 +1013,8 @@ Public NotInheritable Class DiagramForm
                 End If
 
                 Me.CanvasPanel.Controls.Clear()
+                UndoStack.Clear()
+                RedoStack.Clear()
                 panelindex = 0
                 panels = New Panel(0) {}
                 seed = New StringBuilder
@@ -1025,7 +1049,7 @@ Public NotInheritable Class DiagramForm
                     panelUndoStack.Width = Math.Max(TextRenderer.MeasureText(panelUndoStack.GetTitle(), TableTitleFont).Width + 2, contentTableWidth)
                     ' Same height rule as AddTable: title row, one row per field, one spare row
                     ' and 3 px.
-                    panelUndoStack.Height = 20 * (fieldCount + 2) + 3
+                    panelUndoStack.Height = 20 * (fieldCount + 3) + 3
 
                     AddHandler panelUndoStack.Paint, AddressOf DrawTableOnActivation
                     AddHandler panelUndoStack.MouseDown, AddressOf SchemaControl_MouseDown
@@ -1277,7 +1301,11 @@ Public NotInheritable Class DiagramForm
             Select Case newdrawing.Title
                 Case "Add"
                     If newdrawing.Source Is Nothing Then
+                        Dim pendingRedo As ItemInfo() = RedoStack.ToArray()
                         AddTable(newdrawing.Description)
+                        ' AddTable records its own entry; the popped entry is pushed below instead
+                        UndoStack.Pop()
+                        RedoStack = New Stack(Of ItemInfo)(Enumerable.Reverse(pendingRedo))
                     End If
                 Case "Remove"
                     Dim MaskedControl As Control = CanvasPanel.Controls.Item(newdrawing.Description)
