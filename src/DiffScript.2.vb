@@ -145,7 +145,7 @@ Partial Public Class DiffScript
                 daNew.Fill(dstubeNew)
                 intDimensionNew = dstubeNew.Tables(0).Rows.Count
                 For intPositionNewDatabase = 0 To intDimensionNew - 1
-                    If IsDBNull(dstubeNew.Tables(0).Rows(0)("extra")) Then
+                    If IsDBNull(dstubeNew.Tables(0).Rows(intPositionNewDatabase)("extra")) Then
                         strText = "DROP INDEX " & Common.ReplaceSigns(alTables(intCounterTable)) & "__" & Common.ReplaceSigns(CStr(dstubeNew.Tables(0).Rows(intPositionNewDatabase)("Element"))) & strScriptCurrent
                     Else
                         strText = "ALTER TABLE " & Common.ReplaceSigns(alTables(intCounterTable)) & " DROP CONSTRAINT " & Common.ReplaceSigns(CStr(dstubeNew.Tables(0).Rows(intPositionNewDatabase)("Element"))) & strScriptCurrent
@@ -377,8 +377,8 @@ Partial Public Class DiffScript
                 CreateTableParemeters(sqlcOLD, dstubeOLD)
                 intDimensionNew = dstubeNew.Tables(0).Rows.Count
                 intDimensionOLD = dstubeOLD.Tables(0).Rows.Count
-                Dim strKeyNew(intDimensionNew) As String
-                Dim strKeyOLD(intDimensionOLD) As String
+                Dim strKeyNew(intDimensionNew - 1) As String
+                Dim strKeyOLD(intDimensionOLD - 1) As String
                 For intPositionNewDatabase = 0 To intDimensionNew - 1
                     strKeyNew(intPositionNewDatabase) = CStr(dstubeNew.Tables(0).Rows(intPositionNewDatabase)("Element"))
                 Next
@@ -580,9 +580,9 @@ Partial Public Class DiffScript
                         daOLD.Fill(dstubeOLD)
                         ' The limit is the old column count minus the number of old-only columns.
                         ' With 5 old columns, 2 of them old-only, it is 4 - 2 + 1 = 3. An old-only
-                        ' column at position 1 or 2 then forces a rebuild instead of an ADD, which
+                        ' column at position 1, 2 or 3 then forces a rebuild instead of an ADD, which
                         ' places the column after the existing ones.
-                        If dstubeOLD.Tables(0).Rows(0)("ORDINAL_POSITION") < intDimensionOLD - enumColumnsOLD.Count() + 1 Then
+                        If dstubeOLD.Tables(0).Rows(0)("ORDINAL_POSITION") <= intDimensionOLD - enumColumnsOLD.Count() + 1 Then
                             blnRecreate = True
                         ElseIf dstubeOLD.Tables(0).Rows(0)("IS_NULLABLE") = "NO" Then
                             blnRecreate = True
@@ -596,7 +596,7 @@ Partial Public Class DiffScript
                                 strColumnScript &= " IDENTITY (" & dstubeOLD.Tables(0).Rows(0)("AUTOINC_SEED") & ", " & dstubeOLD.Tables(0).Rows(0)("AUTOINC_INCREMENT") & ")"
                             End If
                             If strDataType = "nvarchar" OrElse strDataType = "nchar" OrElse strDataType = "binary" OrElse strDataType = "varbinary" Then
-                                strDataType &= " (" & dstubeOLD.Tables(0).Rows(0)("CHARACTER_MAXIMUM_LENGTH") & ")"
+                                strColumnScript &= " (" & dstubeOLD.Tables(0).Rows(0)("CHARACTER_MAXIMUM_LENGTH") & ")"
                             End If
                             If strDataType = "numeric" Then
                                 strColumnScript &= " (" & dstubeOLD.Tables(0).Rows(0)("NUMERIC_PRECISION") & ", " & dstubeOLD.Tables(0).Rows(0)("NUMERIC_SCALE") & ")"
@@ -1017,7 +1017,7 @@ Partial Public Class DiffScript
                                         strLayoutsAlter &= "ALTER TABLE " & Common.ReplaceSigns(arrTablesShared(0, intCounterTable)) & " ALTER COLUMN " & Common.ReplaceSigns(strIdentityColumn) & " IDENTITY (" & dstubeOLD.Tables(0).Rows(intPositionOldDatabase)(strIdentityColumn) & ", 1)" & strScriptCurrent
                                     End If
                                     strStatement = "INSERT INTO " & Common.ReplaceSigns(arrTablesShared(0, intCounterTable)) & " ("
-                                    For intColumn As Integer = 0 To intColumnsOLD
+                                    For intColumn As Integer = 0 To arrColumnNames.GetUpperBound(0)
                                         If arrColumnNames(intColumn) <> strIdentityColumn Then
                                             strStatement = strStatement & Common.ReplaceSigns(arrColumnNames(intColumn)) & ", "
                                             strValues = strValues & Common.FormatSqlValue(dstubeOLD.Tables(0).Rows(intPositionOldDatabase)(arrColumnNames(intColumn))) & ", "
@@ -1045,7 +1045,7 @@ Partial Public Class DiffScript
                                             ' column.
                                             If dstubeOLD.Tables(0).Rows(intPositionOldDatabase)(intColumn).GetType().ToString() = "System.Byte[]" Then
                                                 If IsDBNull(dstubeNew.Tables(0).Rows(intPositionNewDatabase)(intColumn)) OrElse IsDBNull(dstubeOLD.Tables(0).Rows(intPositionOldDatabase)(intColumn)) OrElse ConvertByteArrayToText(CType(dstubeNew.Tables(0).Rows(intPositionNewDatabase)(intColumn), Byte())) <> ConvertByteArrayToText(CType(dstubeOLD.Tables(0).Rows(intPositionOldDatabase)(intColumn), Byte())) Then
-                                                    strStatement = strStatement & Common.ReplaceSigns(arrColumnNames(intColumn)) & " = " & Common.FormatSqlValue(dstubeOLD.Tables(0).Rows(intPositionOldDatabase)(arrColumnNames(intColumn))) & ", "
+                                                    strStatement = strStatement & Common.ReplaceSigns(dstubeOLD.Tables(0).Columns(intColumn).ColumnName) & " = " & Common.FormatSqlValue(dstubeOLD.Tables(0).Rows(intPositionOldDatabase)(intColumn)) & ", "
                                                 End If
                                             ElseIf dstubeNew.Tables(0).Rows(intPositionNewDatabase)(intColumn).ToString() <> dstubeOLD.Tables(0).Rows(intPositionOldDatabase)(intColumn).ToString() Then
                                                 strStatement = strStatement & Common.ReplaceSigns(dstubeOLD.Tables(0).Columns(intColumn).ColumnName) & " = " & Common.FormatSqlValue(dstubeOLD.Tables(0).Rows(intPositionOldDatabase)(intColumn)) & ", "
@@ -1054,9 +1054,9 @@ Partial Public Class DiffScript
                                         strStatement = Mid(strStatement, 1, Len(strStatement) - 2)
                                         strStatement &= " WHERE "
                                         For intKey As Integer = 0 To arrKeyColumns.GetUpperBound(0)
-                                            strStatement = strStatement & Common.ReplaceSigns(arrKeyColumns(intKey)) & " = " & Common.FormatSqlValue(dstubeOLD.Tables(0).Rows(intPositionOldDatabase)(arrKeyColumns(intKey))) & ", "
+                                            strStatement = strStatement & Common.ReplaceSigns(arrKeyColumns(intKey)) & " = " & Common.FormatSqlValue(dstubeOLD.Tables(0).Rows(intPositionOldDatabase)(arrKeyColumns(intKey))) & " AND "
                                         Next intKey
-                                        strStatement = Mid(strStatement, 1, Len(strStatement) - 2)
+                                        strStatement = Mid(strStatement, 1, Len(strStatement) - 5)
                                         strDataUpdateScripts &= strStatement & strScriptCurrent
                                     End If
                                     intPositionNewDatabase += 1
