@@ -58,12 +58,12 @@ Partial Public Class DiffScript
                 _updateString &= dv(CStr(_oDs.Tables(0).Rows(i)("DisplayName"))) & sList2ndRs & ")"
 
                 If _oDs.Tables(0).Rows(i)("Description") <> String.Empty Then
-                    _updateString &= " CAPTION '" & _oDs.Tables(0).Rows(i)("Description")
+                    _updateString &= " CAPTION '" & _oDs.Tables(0).Rows(i)("Description") & "'"
                 Else
                     _updateString &= " CAPTION 'UNKNOWN'"
                 End If
                 If _oDs.Tables(0).Rows(i)("Vocabulary") <> String.Empty Then
-                    _updateString &= " VALIDPROC '" & _oDs.Tables(0).Rows(i)("Vocabulary")
+                    _updateString &= " VALIDPROC '" & _oDs.Tables(0).Rows(i)("Vocabulary") & "'"
                 Else
                     _updateString &= " VALIDPROC 'UNKNOWN'"
                 End If
@@ -171,7 +171,7 @@ Partial Public Class DiffScript
         For rowID As Integer = 0 To data.Tables(0).Rows.Count - 1
             statements(rowID) = sInsert
             For col = 0 To columnTypes.GetUpperBound(0)
-                If col <> keyIndex Then
+                If col <> keyIndex AndAlso columnTypes(col) <> n.nd(-2055768479) Then
                     statements(rowID) &= dr(data.Tables(0).Rows(rowID)(col)) & n.nd(-2055771896)
                 End If
             Next
