@@ -187,7 +187,7 @@ Partial Public Class DiffScript
                                 Dim relIndex As Integer = Me.aryRel.GetUpperBound(1) + 1
                                 ReDim Preserve Me.aryRel(2, relIndex)
                                 Me.aryRel(0, relIndex) = CStr(ds1.Tables(0).Rows(rowIndex).Item("<column3>"))
-                                Me.aryRel(1, relIndex) = CStr(ds2.Tables(0).Rows(rowIndex).Item("<column4>"))
+                                Me.aryRel(1, relIndex) = CStr(ds2.Tables(0).Rows(rowIndex).Item("<column3>"))
                                 aryTable = RemoveFromArray(aryTable, CStr(ds1.Tables(0).Rows(rowIndex).Item("<column3>")))
                                 aryView = RemoveFromArray(aryView, CStr(ds2.Tables(0).Rows(rowIndex).Item("<column3>")))
                             End If
@@ -257,7 +257,7 @@ Partial Public Class DiffScript
                             tmpArray(1, tmpIndex) = aryView(j)
                             ' The ratio is kept as text in the third row so that it travels with
                             ' its pair through the sort.
-                            tmpArray(2, tmpIndex) = CStr(matchCount / rel)
+                            tmpArray(2, tmpIndex) = (matchCount / rel).ToString(System.Globalization.CultureInfo.InvariantCulture)
                         End If
 
                     Next
@@ -382,7 +382,7 @@ Partial Public Class DiffScript
         Else
             Dim sBuilder As New StringBuilder(input.Length * 4)
             For Each by As Byte In input
-                sBuilder.Append(by.ToString())
+                sBuilder.Append(by.ToString()).Append(","c)
             Next
             sBuilder.Length -= 1
             Return sBuilder.ToString()
