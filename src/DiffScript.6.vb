@@ -34,7 +34,7 @@ Partial Public Class DiffScript
                     End If
                     sColName += cSDFviewer.MakeSQLName(ds.Tables(0).Rows(i)("tablename")) & " Drop Constraint " & cSDFviewer.MakeSQLName(TableName) & " " & vbCrLf
                 Else
-                    sColName = Mid(sColName, 1, Len(sColName) - 4)
+                    sColName = Mid(sColName, 1, Len(sColName) - 2)
                     sColName += " Add  "
                 End If
                 sColName += cSDFviewer.MakeSQLName(ds.Tables(0).Rows(i)("name")) & " "
@@ -77,9 +77,14 @@ Partial Public Class DiffScript
             Using reader As Object = cmd.ExecuteReader
                 ds.Tables(0).Load(reader)
             End Using
-            cmd.connection.close()
         Catch ex As Exception
 
+        Finally
+            Try
+                cmd.connection.close()
+            Catch ex As Exception
+
+            End Try
         End Try
     End Sub
 
