@@ -76,6 +76,7 @@ Public NotInheritable Class ExportForm2
                 Me.FilePathBox.Text = InputBox(AppHelpers.Resources.GetString(""), Path.GetFileName(Me.FilePathLabel.Text), String.Empty, -1, -1)
             Else
                 MessageBox.Show(ex.Message, AppHelpers.Resources.GetString(""), MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                Return
             End If
         End Try
 
