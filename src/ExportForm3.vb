@@ -158,7 +158,11 @@ Public Class ExportForm3
     Private Sub txtFilename_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles PathTextBox.TextChanged
         ' Save stays disabled while the path names a directory, as the default Documents path
         ' does.
-        btnSave.Enabled = Directory.Exists(Path.GetDirectoryName(PathTextBox.Text)) AndAlso Not Directory.Exists(PathTextBox.Text)
+        Try
+            btnSave.Enabled = Directory.Exists(Path.GetDirectoryName(PathTextBox.Text)) AndAlso Not Directory.Exists(PathTextBox.Text)
+        Catch ex As ArgumentException
+            btnSave.Enabled = False
+        End Try
     End Sub
 
     Private Sub DetailCheck_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles DetailCheck.CheckedChanged
