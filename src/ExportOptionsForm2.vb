@@ -126,7 +126,7 @@ Public NotInheritable Class ExportOptionsForm2
             .AddExtension = True
             .DefaultExt = My.Resources.DatabaseFileExtention
             .Filter = My.Resources.SDBFileFilter
-            .InitialDirectory = AppHelpers.DatabasePath
+            .InitialDirectory = If(String.IsNullOrEmpty(AppHelpers.DatabasePath), AppHelpers.DatabasePath, Path.GetDirectoryName(AppHelpers.DatabasePath))
             .Title = AppHelpers.Resources.GetString("SaveDatabaseDialog")
             ' With no overwrite prompt, an existing file is caught by the check below and rejected
             ' instead of being overwritten.
