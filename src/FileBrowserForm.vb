@@ -20,8 +20,10 @@ Partial Public NotInheritable Class FileBrowserForm
             Exit Sub
         End Try
 
+        Dim connected As Boolean = False
         Try
             AppHelpers.CachedResult.Connect(False, 60)
+            connected = True
             ' OK keeps polling and Cancel disconnects and leaves. DoEvents keeps the window
             ' painting between prompts.
             While Not AppHelpers.CachedResult.DevicePresent
@@ -33,6 +35,7 @@ Partial Public NotInheritable Class FileBrowserForm
             End While
         Catch ex As Exception
             MessageBox.Show(AppHelpers.Resources.GetString("NOREPLYFROMDEVICE") & ex.Message, AppHelpers.Resources.GetString("ERROR"), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If connected Then AppHelpers.CachedResult.Disconnect()
             Exit Sub
         End Try
 
@@ -89,9 +92,14 @@ Partial Public NotInheritable Class FileBrowserForm
 
         Me.ResultsList.Items.Clear()
 
-        Me.BuildOpenFromDevice()
-
-        Me.LoadButton.Enabled = True
+        Try
+            Me.BuildOpenFromDevice()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, AppHelpers.Resources.GetString("ERROR"), MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            Me.Cursor = Cursors.Default
+            Me.LoadButton.Enabled = True
+        End Try
     End Sub
 
 
@@ -133,19 +141,25 @@ Partial Public NotInheritable Class FileBrowserForm
                 ' 2. Ensure the device is connected
                 ' ------------------------------------------------------------------------------
                 Try
-                    AppHelpers.CachedResult.Connect()
+                    AppHelpers.CachedResult.Connect(False, 60)
 
-                    ' This prompt offers only OK, so the loop ends only when the device appears or
-                    ' Connect throws.
+                    ' Cancel disconnects and leaves; otherwise the loop ends only when the device
+                    ' appears or Connect throws.
                     While Not AppHelpers.CachedResult.DevicePresent
-                        MessageBox.Show(AppHelpers.Resources.GetString("IFCONNECT_YOURPDA"), AppHelpers.Resources.GetString("WAITCONNECT"), MessageBoxButtons.OK)
+                        If MessageBox.Show(AppHelpers.Resources.GetString("IFCONNECT_YOURPDA"), AppHelpers.Resources.GetString("WAITCONNECT"), MessageBoxButtons.OKCancel) = System.Windows.Forms.DialogResult.Cancel Then
+                            AppHelpers.CachedResult.Disconnect()
+                            AppHelpers.DatabasePath = String.Empty
+                            Return
+                        End If
                         Application.DoEvents()
-                        AppHelpers.CachedResult.Connect()
+                        AppHelpers.CachedResult.Connect(False, 60)
                     End While
 
                 Catch ex As Exception
                     MessageBox.Show(AppHelpers.Resources.GetString("NOREPLYFROMDEVICE") & ex.Message, AppHelpers.Resources.GetString("ERROR"))
                     Application.[Exit]()
+                    AppHelpers.DatabasePath = String.Empty
+                    Return
                 End Try
 
                 Dim mainSDFViewer As New DeviceFileManager
@@ -168,6 +182,8 @@ Partial Public NotInheritable Class FileBrowserForm
                     Else
                         MessageBox.Show(ex.Message, String.Empty, MessageBoxButtons.OK)
                     End If
+                    AppHelpers.DatabasePath = String.Empty
+                    Return
                 Finally
                     AppHelpers.CachedResult.Disconnect()
                 End Try
@@ -175,8 +191,8 @@ Partial Public NotInheritable Class FileBrowserForm
 
                 'cloture
                 Settings.SourceFileName = macroPath
-                ' Reached even when the copy failed, so the source path is saved and the form
-                ' closes either way.
+                ' Reached only after a successful copy, so the source path is saved and the form
+                ' closes.
                 Settings.Save()
                 Me.Close()
 
