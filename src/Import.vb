@@ -24,7 +24,7 @@ Public Class Import
     Private Sub ButBrowse_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButBrowse.Click
         FName = My.Settings.ImportFilename
         ' With no previous file, the dialog opens in the user's documents folder.
-        If FName = String.Empty Then FName = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+        If FName = String.Empty Then FName = Environment.GetFolderPath(Environment.SpecialFolder.Personal) & IO.Path.DirectorySeparatorChar
         OpenFD.InitialDirectory = IO.Path.GetDirectoryName(FName)
         OpenFD.FileName = String.Empty
 
@@ -67,6 +67,7 @@ Public Class Import
                 CBsheet.Visible = True
 
                 TempFix = IO.Path.GetTempFileName
+                IO.File.Delete(TempFix)
                 ' The temp copy keeps the source extension so Excel opens it in the right format.
                 ' It is deleted on form close.
                 TempFix = TempFix.Replace(".tmp", System.IO.Path.GetExtension(FName))
@@ -74,12 +75,17 @@ Public Class Import
                 ' Fills the sheet list first, because the data load below reads the sheet named in
                 ' CBsheet.Text.
                 FillSheets(TempFix)
+                If CBsheet.Items.Count = 0 Then
+                    Me.Cursor = Cursors.Default
+                    ButBrowse.Enabled = True
+                    Exit Sub
+                End If
 
                 Sheets = GetDataFromExcel(TempFix, CBsheet.Text)
 
                 FillGrid()
 
-            Case ".mdb", ".accdb"
+            Case ".csv", ".txt"
 
                 Me.Cursor = Cursors.WaitCursor
 
@@ -114,6 +120,8 @@ Public Class Import
         Dim xlsBook As Object
 
         Try
+            OKFlag = True
+            CBsheet.Items.Clear()
 
             xlsApp = CreateObject("Excel.Application", "")
             xlsBook = xlsApp.workbooks
@@ -139,8 +147,11 @@ Public Class Import
             System.Runtime.InteropServices.Marshal.ReleaseComObject(xlsBook)
             System.Runtime.InteropServices.Marshal.ReleaseComObject(xlsApp)
 
-        Catch
-
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Cres.GetString("ErrorInImport"), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            OKFlag = True
+            CBsheet.Items.Clear()
+            If xlsApp IsNot Nothing Then xlsApp.Quit()
 
         Finally
 
@@ -171,13 +182,21 @@ Public Class Import
             xlsBook = GetObject(FileName)
 
 
-            xlsSheet = xlsBook.Worksheets(Sheet)
+            Try
+                xlsSheet = xlsBook.Worksheets(Sheet)
 
-            If CLng(xlsSheet.UsedRange.Columns.Count) > 0 Then
-                Return xlsSheet.UsedRange.value
-            Else
-                Return Nothing
-            End If
+                If CLng(xlsSheet.UsedRange.Columns.Count) > 0 Then
+                    Return xlsSheet.UsedRange.value
+                Else
+                    Return Nothing
+                End If
+            Finally
+                xlsBook.Close(False)
+                xlsApp.Quit()
+                If xlsSheet IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(xlsSheet)
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(xlsBook)
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(xlsApp)
+            End Try
 
 
         Catch ex As Exception
@@ -282,6 +301,7 @@ Public Class Import
 
             Return St
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Cres.GetString("ErrorInImport"), MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return Nothing
         End Try
     End Function
@@ -339,8 +359,8 @@ Public Class Import
 
             ButImport.Enabled = True
 
-        Catch
-
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Cres.GetString("ErrorInImport"), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         Me.Cursor = Cursors.Default
@@ -351,7 +371,7 @@ Public Class Import
         ' OKFlag stays True until FillGrid has run, so setup changes are ignored.
         If OKFlag Then Exit Sub
 
-        Sheets = GetDataFromExcel(FName, CBsheet.Text)
+        Sheets = GetDataFromExcel(TempFix, CBsheet.Text)
         FillGrid()
 
     End Sub
