@@ -76,6 +76,7 @@ Public Class ImportAccess
             FieldIgnoreCount = -1
             autogenfieldname = String.Empty
             _pk = -1
+            mainForm.TableAction = String.Empty
             tb = ChkLB.Items(Item).ToString
             Label1.Text = tb
             Label1.Refresh()
@@ -104,7 +105,7 @@ Public Class ImportAccess
                 ' Columns are sorted by ORDINAL_POSITION so they are created in source order. The
                 ' INSERT column list and the reader values below rely on that same order.
                 dtColumns = SortByCol(dbConnection.GetOleDbSchemaTable(OleDbSchemaGuid.Columns, New Object() {Nothing, Nothing, ChkLB.Items(Item).ToString, Nothing}), "ORDINAL_POSITION")
-                dtIndex = SortByCol(dbConnection.GetOleDbSchemaTable(OleDbSchemaGuid.Primary_Keys, New Object() {Nothing, Nothing, ChkLB.Items(Item).ToString}), "COLUMN_NAME")
+                dtIndex = SortByCol(dbConnection.GetOleDbSchemaTable(OleDbSchemaGuid.Primary_Keys, New Object() {Nothing, Nothing, ChkLB.Items(Item).ToString}), "ORDINAL")
 
 
                 ' Every schema read opens and closes dbConnection, so it is closed between steps
@@ -118,9 +119,9 @@ Public Class ImportAccess
                     colDefault = dtColumns.Rows(row)("COLUMN_DEFAULT").ToString
                     If colDefault.Length > 0 Then
                         Dim ColdefaultTest As String = colDefault.ToLower
-                        If colDefault.StartsWith("(") Then colDefault = Mid(colDefault, 2, (Len(colDefault) - 1))
+                        If colDefault.StartsWith("(") AndAlso colDefault.EndsWith(")") Then colDefault = Mid(colDefault, 2, (Len(colDefault) - 2))
                         If colsyscoltype = 7 Then
-                            If ColdefaultTest = "getdate()" OrElse ColdefaultTest = "(Now())" Then colDefault = "NOW"
+                            If ColdefaultTest = "getdate()" OrElse ColdefaultTest = "(now())" Then colDefault = "NOW"
                             If colDefault.StartsWith("'") AndAlso colDefault.EndsWith("'") Then colDefault = """" + colDefault + """"
                         End If
                         ' A quoted text default is switched to double quotes, for example 'abc'
@@ -147,7 +148,7 @@ Public Class ImportAccess
 
                     ' The autoincrement flag comes from the ADOX catalog on aconSrc, looked up by
                     ' source table name. That column is later left out of the INSERT lists.
-                    If CBool(cat.Tables(ChkLB.Items(Item).ToString).Columns(colName).Properties("AUTOINCREMENT_INCREMENT").Value) Then
+                    If CBool(cat.Tables(ChkLB.Items(Item).ToString).Columns(colName).Properties("Autoincrement").Value) Then
                         autogen = row
                         sb.Append(" AUTOINCREMENT ")
                         autogenfieldname = colName
@@ -189,8 +190,8 @@ Public Class ImportAccess
                 If mainForm.TableAction = String.Empty OrElse mainForm.TableAction = "Rename" Then
                     My.Forms.ViewerForm.ExcNQ(sb.ToString)
                     If mainForm.ErrorOccurred Then Exit For
-                    sb.Length = 0
                 End If
+                sb.Length = 0
 
 
                 'Insert Statements
@@ -306,7 +307,7 @@ Public Class ImportAccess
                         For idx As Integer = 0 To dtIndex2.Rows.Count - 1
                             CurIndex = dtIndex2.Rows(idx)("INDEX_NAME").ToString
 
-                            If dtIndex2.Rows(idx)("SORT_BOOKMARKS") = 2 Then
+                            If dtIndex2.Rows(idx)("COLLATION") = 2 Then
                                 pr_3Index = " desc "
                             Else
                                 pr_3Index = " asc "
@@ -529,6 +530,8 @@ Public Class ImportAccess
             Else
                 MsgBox(ex.Message.ToString + Environment.NewLine + mainForm.resources.GetString("MkingSureAllDLLarePresent"))
             End If
+            If dbConnection IsNot Nothing Then dbConnection.Close()
+            Exit Sub
         End Try
 
         dbConnection.Close()
