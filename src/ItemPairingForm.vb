@@ -166,8 +166,8 @@ Public NotInheritable Class ItemPairingForm
             ListContextMenu.Show(CType(sender, Control), e.Location)
         Else
             If index <> -1 Then
-                LeftListBox.DoDragDrop(index.ToString, DragDropEffects.Move)
                 LeftListBox.AllowDrop = True : RightListBox.AllowDrop = False
+                LeftListBox.DoDragDrop(index.ToString, DragDropEffects.Move)
             End If
         End If
     End Sub
@@ -184,8 +184,8 @@ Public NotInheritable Class ItemPairingForm
             ListContextMenu.Show(CType(sender, Control), e.Location)
         Else
             If index <> -1 Then
-                RightListBox.DoDragDrop(index.ToString, DragDropEffects.Move)
                 RightListBox.AllowDrop = True : LeftListBox.AllowDrop = False
+                RightListBox.DoDragDrop(index.ToString, DragDropEffects.Move)
             End If
         End If
     End Sub
