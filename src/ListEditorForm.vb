@@ -14,7 +14,8 @@ Partial Public NotInheritable Class ListEditorForm
         Dim tmpTag As String
         If e.Data.GetDataPresent(DataFormats.Text) Then
             ' The drag data is the source index as text, set in the MouseDown handler.
-            Dim index As Integer = Convert.ToInt32(e.Data.GetData(DataFormats.Text))
+            Dim index As Integer
+            If Not Integer.TryParse(CStr(e.Data.GetData(DataFormats.Text)), index) OrElse index < 0 OrElse index >= ItemList.Items.Count Then Exit Sub
             'Determine the index of the item at the point the item was dropped
             index1 = ItemList.IndexFromPoint(ItemList.PointToClient(New Point(e.X, e.Y)))
             ' A drop below the last item gives NoMatches and is ignored.
@@ -178,7 +179,7 @@ Partial Public NotInheritable Class ListEditorForm
             For u = 1 To iFlagValue
                 sb.Append(LeftArray(u) & ", ")
             Next
-            AppHelpers.RemoveLast(sb, ", ").Append(")")
+            AppHelpers.RemoveLast(sb, ", ").Append("})")
         End If
 
         sb.Append(")")
