@@ -449,9 +449,9 @@ Partial Public NotInheritable Class MainForm
                         Vwrite.WriteStartElement("SQLTable")
                         ' For query results, the query text is kept as an XML comment inside the
                         ' root element.
-                        Vwrite.WriteComment(QueryTextBox.Text)
+                        Vwrite.WriteComment(QueryTextBox.Text.Replace("-", "- "))
                     Case Else
-                        Vwrite.WriteStartElement("sdfviewtable" + SanitizeElementName(CurrentFileName))
+                        Vwrite.WriteStartElement(SanitizeElementName("sdfviewtable" + CurrentFileName))
                 End Select
 
                 Cursor = Cursors.WaitCursor
@@ -514,10 +514,11 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Only spaces are replaced, for example "Order Date" becomes "Order_Date".
+    ''' Spaces are replaced, for example "Order Date" becomes "Order_Date", and other characters
+    ''' not allowed in an XML name are encoded.
     ''' </summary>
     Private Function SanitizeElementName(ByVal Vnst As String) As String
-        Return Vnst.Replace(" "c, "_"c)
+        Return XmlConvert.EncodeLocalName(Vnst.Replace(" "c, "_"c))
     End Function
 
     Private Sub ShowAboutDialog(sender As Object, e As EventArgs) Handles MenuEntry44.Click
