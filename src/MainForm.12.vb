@@ -112,6 +112,7 @@ Partial Public NotInheritable Class MainForm
             ' treated as a boundary.
             GenerateInsertScripts = VirtualHeader.ToString.Split(New String() {columnprefix}, StringSplitOptions.RemoveEmptyEntries).Select(Function(s) s & columnprefix).ToArray()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, AppHelpers.Resources.GetString(CallerValidator.brl(319861627)), MessageBoxButtons.OK)
             GenerateInsertScripts = Nothing
         End Try
 
@@ -241,7 +242,9 @@ Partial Public NotInheritable Class MainForm
         Try
             Dim savescript As SaveFileDialog = GetExportDialog()
             savescript.FileName = String.Empty
+            savescript.OverwritePrompt = True
             Dim savedirectory As String = SettingsAccess.Settings.ScriptFilename
+            If savedirectory <> String.Empty Then savedirectory = IO.Path.GetDirectoryName(savedirectory)
             If savedirectory = String.Empty Then savedirectory = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), CallerValidator.brl(319863903))
 
             savescript.InitialDirectory = savedirectory
@@ -261,8 +264,7 @@ Partial Public NotInheritable Class MainForm
 
             End If
             ' This clears only the local variable. The dialog object is shared with the export, so
-            ' settings left by one use carry into the next; for example, OverwritePrompt stays
-            ' False after an export.
+            ' settings left by one use carry into the next.
             savescript = Nothing
 
         Catch ex As Exception
@@ -355,14 +357,15 @@ Partial Public NotInheritable Class MainForm
         Try
             While importstream.Peek <> -1
                 Do
-                    ' ReadLine strips the line break and lines are joined with nothing between
-                    ' them. Text on adjacent lines of one statement runs together.
+                    ' ReadLine strips the line break, so a line break is put back between the
+                    ' lines of one statement.
+                    If str.Length > 0 Then str.AppendLine()
                     str.Append(importstream.ReadLine)
                 Loop Until str.ToString.EndsWith(CallerValidator.brl(319857878)) OrElse importstream.Peek = -1
 
                 If str.ToString.StartsWith(CallerValidator.brl(319868436)) Then str.Remove(0, 1)
 
-                str.Replace(str.ToString, str.ToString.Trim)
+                If str.Length > 0 Then str.Replace(str.ToString, str.ToString.Trim)
 
                 If str.Length > 0 Then
                     ' Statements with this prefix replace the grid's contents, so only the last
@@ -522,8 +525,8 @@ Partial Public NotInheritable Class MainForm
 
         ' quote all fields that contain quotes, the specified delimiter, or a line break character
         inputstring = inputstring.Replace(quote, CallerValidator.brl(319846827))
-        ' Only Environment.NewLine (CR LF) is checked, so a lone CR or LF does not cause quoting.
-        If inputstring.Contains(quote) OrElse inputstring.Contains(delimiter) OrElse inputstring.Contains(System.Environment.NewLine) Then
+        ' Any CR or LF, alone or as a pair, causes quoting.
+        If inputstring.Contains(quote) OrElse inputstring.Contains(delimiter) OrElse inputstring.Contains(ControlChars.Cr) OrElse inputstring.Contains(ControlChars.Lf) Then
             inputstring = quote & inputstring & quote
         End If
         ' The result always ends with the delimiter. Callers remove the final one per line.
