@@ -58,6 +58,7 @@ Partial Public NotInheritable Class MainForm
         SaveChangesIfModified()
         Dim dialog As New ExportOptionsForm2
         dialog.ShowDialog()
+        dialog.Dispose()
 
         If AppHelpers.DatabasePath <> String.Empty AndAlso File.Exists(AppHelpers.DatabasePath) Then
             Try
@@ -71,7 +72,8 @@ Partial Public NotInheritable Class MainForm
                 SettingsAccess.Settings.filename = AppHelpers.DatabasePath
                 SettingsAccess.Settings.Save()
                 Me.AddRecentFile(AppHelpers.DatabasePath)
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
     End Sub
