@@ -33,10 +33,10 @@ Partial Public NotInheritable Class MainForm
         ds = New DataSet
         FillDataSet("select * from " & sourceName & " where 1=2;", ds)
 
-        ' With no rows this declares arytabs(-1), an empty array, and the loops below do nothing.
-        Dim arytabs(ds.Tables(0).Rows.Count - 1) As String
-        For i = 0 To ds.Tables(0).Rows.Count - 1
-            arytabs(i) = ds.Tables(0).Rows(i).Item(CallerValidator.brl(319857672))
+        ' With no columns this declares arytabs(-1), an empty array, and the loops below do nothing.
+        Dim arytabs(ds.Tables(0).Columns.Count - 1) As String
+        For i = 0 To ds.Tables(0).Columns.Count - 1
+            arytabs(i) = ds.Tables(0).Columns(i).ColumnName
         Next
 
         Dim aryFKSperTable(arytabs.GetUpperBound(0)) As String
@@ -168,10 +168,9 @@ Partial Public NotInheritable Class MainForm
                     alterColumn.Append("(10),")
                 End If
 
-                If newTableCode.Length > 0 Then newTableCode.AppendLine()
-
             Next
 
+            If newTableCode.Length > 0 Then newTableCode.AppendLine()
             newTableCode.Append("ALTER TABLE " & AppHelpers.QuoteIdentifier(sourceName) & " ADD " & AppHelpers.QuoteIdentifier(badcols2(z)) & ";")
         Next
 
@@ -290,7 +289,7 @@ Partial Public NotInheritable Class MainForm
 
         Dim ds As New DataSet
         FillDataSet(String.Format("select * from all_ind_columns where table_name = '{0}'" _
-                                      & " and index_owner = sys_context('uservenv', 'current_schema')" _
+                                      & " and index_owner = sys_context('userenv', 'current_schema')" _
                                       & " and index_name in" _
                                       & " (select constraint_name from all_constraints where table_name = '{0}'" _
                                       & " and constraint_type = 'R')", tableName, tableName), ds)
