@@ -67,7 +67,13 @@ Partial Public NotInheritable Class MainForm
     Private Sub ShowOptionsForm(sender As Object, e As EventArgs) Handles MenuEntry27.Click
         Dim diagram As New DiagramForm
         diagram.ShowDialog()
+        diagram.Dispose()
     End Sub
+
+    Private Function EscapeQuoted(ByVal name As String) As String
+        Dim q As String = CallerValidator.Decrypt(319861375)
+        Return name.Replace(q, q + q)
+    End Function
     Private Sub ShowToolForm(sender As Object, e As EventArgs) Handles MenuEntry28.Click
         Dim wizard As New QueryWizardForm
         wizard.ShowDialog()
@@ -97,14 +103,14 @@ Partial Public NotInheritable Class MainForm
                 Dim ColumnCount As Integer = 0
                 AppHelpers.Command.Connection = AppHelpers.Connection
                 AppHelpers.Command.CommandType = CommandType.Text
-                AppHelpers.Command.CommandText = CallerValidator.Decrypt(319833470) + CurrentFileName + CallerValidator.Decrypt(319861375)
+                AppHelpers.Command.CommandText = CallerValidator.Decrypt(319833470) + EscapeQuoted(CurrentFileName) + CallerValidator.Decrypt(319861375)
                 ' Open throws on a connection that is already open, so it is opened only when
                 ' needed.
                 If AppHelpers.Connection.State <> ConnectionState.Open Then
                     AppHelpers.Connection.Open()
                 End If
                 Using rdr = AppHelpers.Command.ExecuteReader()
-                    If rdr.HasRows Then
+                    If rdr.Read() Then
                         PrimaryKey = rdr(CallerValidator.Decrypt(319852874)).ToString()
                         ColumnCount = Convert.ToInt32(rdr(CallerValidator.Decrypt(319852898)))
                     End If
@@ -321,12 +327,12 @@ Partial Public NotInheritable Class MainForm
         Select Case GetFolderTree().SelectedNode.Level
             Case 2
                 If GetFolderTree().SelectedNode.Parent.Text = AppHelpers.Resources.GetString(CallerValidator.Decrypt(319827335)) Then
-                    toClipboard += (CallerValidator.Decrypt(319861375) + GetFolderTree().SelectedNode.Text + CallerValidator.Decrypt(319861375))
+                    toClipboard += (CallerValidator.Decrypt(319861375) + EscapeQuoted(GetFolderTree().SelectedNode.Text) + CallerValidator.Decrypt(319861375))
                 Else
-                    toClipboard &= (CallerValidator.Decrypt(319861375) & GetFolderTree().SelectedNode.Tag & CallerValidator.Decrypt(319873040) & GetFolderTree().SelectedNode.Text & CallerValidator.Decrypt(319861375))
+                    toClipboard &= (CallerValidator.Decrypt(319861375) & EscapeQuoted(Convert.ToString(GetFolderTree().SelectedNode.Tag)) & CallerValidator.Decrypt(319873040) & EscapeQuoted(GetFolderTree().SelectedNode.Text) & CallerValidator.Decrypt(319861375))
                 End If
             Case 3
-                toClipboard += (CallerValidator.Decrypt(319861375) + GetFolderTree().SelectedNode.Parent.Text + CallerValidator.Decrypt(319861375))
+                toClipboard += (CallerValidator.Decrypt(319861375) + EscapeQuoted(GetFolderTree().SelectedNode.Parent.Text) + CallerValidator.Decrypt(319861375))
         End Select
         ' Offers to save pending edits before the grid is reloaded with the new query.
         SaveChangesIfModified()
@@ -387,7 +393,10 @@ Partial Public NotInheritable Class MainForm
             GetRecordsGrid().Visible = True
             GetRecordsGrid().Refresh()
             GetViewTabs().SelectedIndex = 0
-        Catch
+        Catch ex As Exception
+            GetRecordsGrid().ResumeLayout()
+            GetRecordsGrid().Visible = True
+            MessageBox.Show(ex.Message, String.Empty, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
 
             ' Runs on success and failure alike, so the wait cursor never stays on.
