@@ -11,38 +11,45 @@ Partial Public NotInheritable Class MainForm
 
     Friend Function ExistsByName(ByVal name As String) As Boolean
 
-        Dim strSQL As String = CallerValidator.brl(319841438) & name & CallerValidator.brl(319841623)
+        Dim strSQL As String = CallerValidator.brl(319841438) & Replace(name, "'", "''") & CallerValidator.brl(319841623)
 
         AppHelpers.Command.Connection = AppHelpers.Connection
         AppHelpers.Command.CommandType = CommandType.Text
         AppHelpers.Command.CommandText = strSQL
 
-        If AppHelpers.Connection.State <> ConnectionState.Open Then
-            AppHelpers.Connection.Open()
-        End If
+        Dim result As Integer
+        Try
+            If AppHelpers.Connection.State <> ConnectionState.Open Then
+                AppHelpers.Connection.Open()
+            End If
 
-        'Execute the command, and return results
-        Dim result As Integer = CInt(AppHelpers.Command.ExecuteScalar())
-
-        AppHelpers.Connection.Close()
+            'Execute the command, and return results
+            result = CInt(AppHelpers.Command.ExecuteScalar())
+        Finally
+            AppHelpers.Connection.Close()
+        End Try
         Return (result = 1)
 
     End Function
 
     Friend Function ExistsByKey(ByVal key As String) As Boolean
 
-        Dim strSQL As String = CallerValidator.brl(319841438) & key & CallerValidator.brl(319841566)
+        Dim strSQL As String = CallerValidator.brl(319841438) & Replace(key, "'", "''") & CallerValidator.brl(319841566)
 
         AppHelpers.Command.Connection = AppHelpers.Connection
         AppHelpers.Command.CommandType = CommandType.Text
         AppHelpers.Command.CommandText = strSQL
 
-        If AppHelpers.Connection.State <> ConnectionState.Open Then
-            AppHelpers.Connection.Open()
-        End If
+        Dim result As Integer
+        Try
+            If AppHelpers.Connection.State <> ConnectionState.Open Then
+                AppHelpers.Connection.Open()
+            End If
 
-        Dim result As Integer = CInt(AppHelpers.Command.ExecuteScalar())
-        AppHelpers.Connection.Close()
+            result = CInt(AppHelpers.Command.ExecuteScalar())
+        Finally
+            AppHelpers.Connection.Close()
+        End Try
         Return (result = 1)
 
     End Function
@@ -55,14 +62,17 @@ Partial Public NotInheritable Class MainForm
         AppHelpers.Command.CommandType = CommandType.Text
         AppHelpers.Command.CommandText = strSQL
 
-        If AppHelpers.Connection.State <> ConnectionState.Open Then
-            AppHelpers.Connection.Open()
-        End If
+        Dim result As Integer
+        Try
+            If AppHelpers.Connection.State <> ConnectionState.Open Then
+                AppHelpers.Connection.Open()
+            End If
 
-        'Execute the command, and return results
-        Dim result As Integer = CInt(AppHelpers.Command.ExecuteScalar())
-
-        AppHelpers.Connection.Close()
+            'Execute the command, and return results
+            result = CInt(AppHelpers.Command.ExecuteScalar())
+        Finally
+            AppHelpers.Connection.Close()
+        End Try
         Return result
 
     End Function
@@ -75,14 +85,17 @@ Partial Public NotInheritable Class MainForm
         AppHelpers.Command.CommandType = CommandType.Text
         AppHelpers.Command.CommandText = strSQL
 
-        If AppHelpers.Connection.State <> ConnectionState.Open Then
-            AppHelpers.Connection.Open()
-        End If
+        Dim result As String
+        Try
+            If AppHelpers.Connection.State <> ConnectionState.Open Then
+                AppHelpers.Connection.Open()
+            End If
 
-        'Execute the command, and return results
-        Dim result As String = CStr(AppHelpers.Command.ExecuteScalar())
-
-        AppHelpers.Connection.Close()
+            'Execute the command, and return results
+            result = CStr(AppHelpers.Command.ExecuteScalar())
+        Finally
+            AppHelpers.Connection.Close()
+        End Try
         Return result
 
     End Function
@@ -95,14 +108,17 @@ Partial Public NotInheritable Class MainForm
         AppHelpers.Command.CommandType = CommandType.Text
         AppHelpers.Command.CommandText = strSQL
 
-        If AppHelpers.Connection.State <> ConnectionState.Open Then
-            AppHelpers.Connection.Open()
-        End If
+        Dim result As Integer
+        Try
+            If AppHelpers.Connection.State <> ConnectionState.Open Then
+                AppHelpers.Connection.Open()
+            End If
 
-        'Execute the command, and return results
-        Dim result As Integer = CInt(AppHelpers.Command.ExecuteScalar())
-
-        AppHelpers.Connection.Close()
+            'Execute the command, and return results
+            result = CInt(AppHelpers.Command.ExecuteScalar())
+        Finally
+            AppHelpers.Connection.Close()
+        End Try
 
         Return (result = 1)
 
@@ -205,18 +221,22 @@ Partial Public NotInheritable Class MainForm
 
     Public Function HasRecord(ByVal sTemp As String) As Boolean
 
-        Dim eTemp As String = CallerValidator.brl(319843325) & sTemp & CallerValidator.brl(319861375)
+        Dim eTemp As String = CallerValidator.brl(319843325) & Replace(sTemp, "'", "''") & CallerValidator.brl(319861375)
 
         AppHelpers.Command.Connection = AppHelpers.Connection
         AppHelpers.Command.CommandType = CommandType.Text
         AppHelpers.Command.CommandText = eTemp
 
-        If AppHelpers.Connection.State <> ConnectionState.Open Then
-            AppHelpers.Connection.Open()
-        End If
+        Dim iCount As Integer
+        Try
+            If AppHelpers.Connection.State <> ConnectionState.Open Then
+                AppHelpers.Connection.Open()
+            End If
 
-        Dim iCount As Integer = CInt(AppHelpers.Command.ExecuteScalar())
-        AppHelpers.Connection.Close()
+            iCount = CInt(AppHelpers.Command.ExecuteScalar())
+        Finally
+            AppHelpers.Connection.Close()
+        End Try
         Return (iCount = 1)
 
     End Function
