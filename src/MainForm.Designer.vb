@@ -398,7 +398,7 @@ Partial Class MainForm
         Me.QueryTextBox.AllowDrop = True
         Me.QueryTextBox.BackBrush = Nothing
         Me.QueryTextBox.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.QueryTextBox.Cursor = System.Windows.Forms.Cursors.WaitCursor
+        Me.QueryTextBox.Cursor = System.Windows.Forms.Cursors.IBeam
         Me.QueryTextBox.DisabledColor = System.Drawing.Color.FromArgb(CType(CType(100, Byte), Integer), CType(CType(180, Byte), Integer), CType(CType(180, Byte), Integer), CType(CType(180, Byte), Integer))
         Me.QueryTextBox.HighlightingRangeType = SQLTextBoxNS.HighlightingRangeType.VisibleRange
         Me.QueryTextBox.Name = "QueryTextBox"
