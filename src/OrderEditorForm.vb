@@ -119,10 +119,11 @@ Public NotInheritable Class OrderEditorForm
 
                             ' A name already wrapped in brackets gets a second pair before it is
                             ' quoted.
-                            If arrField.StartsWith("[") AndAlso arrField.EndsWith("]") Then arrField = "[" & arrField & "]"
+                            Dim fieldName As String = arrField
+                            If arrField.StartsWith("[") AndAlso arrField.EndsWith("]") Then fieldName = "[" & arrField & "]"
 
                             sSql &= "SELECT " & AppHelpers.QuoteIdentifier(CStr(ds.Tables(0).Rows(intCounter + 1).Item("DBASE_NAME"))) & "." & _
-                                    AppHelpers.QuoteIdentifier(arrField) & _
+                                    AppHelpers.QuoteIdentifier(fieldName) & _
                                     " INTO "
 
                             table = CStr(ds.Tables(0).Rows(intCounter + 1).Item("DBASE_NAME"))
@@ -159,7 +160,7 @@ Public NotInheritable Class OrderEditorForm
                             End If
 
                             arrSqlFooter &= "SELECT " & AppHelpers.QuoteIdentifier(CStr(ds.Tables(0).Rows(intCounter + 1).Item("DBASE_NAME"))) & " FROM " & _
-                                            AppHelpers.QuoteIdentifier(arrField) & ";"
+                                            AppHelpers.QuoteIdentifier(fieldName) & ";"
                         End If
 
                     Next
@@ -351,11 +352,12 @@ Public NotInheritable Class OrderEditorForm
         If e.Data.GetDataPresent(DataFormats.Text) Then
 
             ' The data is the source index as text, set by DoDragDrop in MouseDown.
-            Dim draggedIndex As Integer = Convert.ToInt32(e.Data.GetData(DataFormats.Text))
+            Dim draggedIndex As Integer
+            Dim isIndex As Boolean = Integer.TryParse(Convert.ToString(e.Data.GetData(DataFormats.Text)), draggedIndex)
             ' Obtain the item that is located at the specified location.
             Dim point As Point = ItemList.PointToClient(New Point(e.X, e.Y))
             Dim targetIndex As Integer = ItemList.IndexFromPoint(point)
-            If targetIndex <> ListBox.NoMatches Then
+            If targetIndex <> ListBox.NoMatches AndAlso isIndex AndAlso draggedIndex >= 0 AndAlso draggedIndex < ItemList.Items.Count Then
 
                 Dim item As Object = ItemList.Items(draggedIndex)
                 ' Take the item out, then put it in at the index under the cursor.
