@@ -49,7 +49,7 @@ Public Class ParamsForm
             bs.DataSource = dt
             ' Rows of other params are only hidden, not removed, and are written back with the
             ' rest on OK.
-            bs.Filter = "param = '" + GetFilter() + "'"
+            bs.Filter = "param = '" + If(GetFilter(), String.Empty).Replace("'", "''") + "'"
             ParamsGrid.DataSource = bs
             ParamsGrid.Columns("param").ReadOnly = True
             ParamsGrid.Columns("param").Visible = False
