@@ -93,10 +93,11 @@ Public Class Plan
                     Settings.Instance.XMLfilename = .FileName
                     Settings.Instance.Save()
                     Try
-                        Dim SW As New StreamWriter(SFD.FileName)
-                        ' Saves the original text, not the indented text shown in the box.
-                        SW.Write(XMLtext)
-                        SW.Close()
+                        Using SW As New StreamWriter(SFD.FileName)
+                            ' Saves the original text, not the indented text shown in the box.
+                            SW.Write(XMLtext)
+                            SW.Close()
+                        End Using
                     Catch ex As Exception
                         MsgBox(ex.Message)
                     End Try
