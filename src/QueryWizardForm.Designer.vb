@@ -259,7 +259,7 @@ Partial Class QueryWizardForm
         resources.ApplyResources(Me.SqlEditor, "sqlUpdate")
         Me.SqlEditor.BackBrush = Nothing
         Me.SqlEditor.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.SqlEditor.Cursor = System.Windows.Forms.Cursors.WaitCursor
+        Me.SqlEditor.Cursor = System.Windows.Forms.Cursors.IBeam
         Me.SqlEditor.DisabledColor = System.Drawing.Color.FromArgb(CType(CType(100, Byte), Integer), CType(CType(180, Byte), Integer), CType(CType(180, Byte), Integer), CType(CType(180, Byte), Integer))
         Me.SqlEditor.HighlightingRangeType = SQLTextBoxNS.HighlightingRangeType.VisibleRange
         Me.SqlEditor.Name = "sqlUpdate"
