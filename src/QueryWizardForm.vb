@@ -116,7 +116,7 @@ Public NotInheritable Class QueryWizardForm
         Dim basicFont As Font = SettingsAccess.Settings.Font
         If Not AppHelpers.IsFixedWidthFont(Graphics.FromHwnd(Me.Handle), basicFont) Then
             basicFont = New Font(FontFamily.GenericMonospace, 12)
-            SettingsAccess.Settings.Font = SqlEditor.Font
+            SettingsAccess.Settings.Font = basicFont
             SettingsAccess.Settings.Save()
         End If
     End Sub
@@ -162,9 +162,11 @@ Public NotInheritable Class QueryWizardForm
         End If
 
         'Clear Panels
-        DiagramPanel.CreateGraphics().Clear(Color.White)
+        Using clearGraphics As Graphics = DiagramPanel.CreateGraphics()
+            clearGraphics.Clear(Color.White)
+        End Using
 
-        panelCount = DiagramPanel.Controls.Count
+        panelCount = If(panelRange Is Nothing OrElse DiagramPanel.Controls.Count = 0, 0, panelRange.GetUpperBound(0))
 
         If AppHelpers.SelectedTables IsNot Nothing Then
             Dim tableList As New StringBuilder
@@ -561,13 +563,14 @@ Public NotInheritable Class QueryWizardForm
         boxBrush.Dispose()
         textBrush.Dispose()
         joinFont.Dispose()
+        g.Dispose()
     End Sub
 #End Region
 
 #Region " Clear views "
     Private Sub eraseTableFieldSQL(ByVal sender As Object, ByVal e As EventArgs) Handles ClearMenuItem.Click
         DiagramPanel.Controls.Clear()
-        AppHelpers.TableInfos = New AppHelpers.TableInfo() {}
+        AppHelpers.TableInfos = New AppHelpers.TableInfo(0) {}
         DiagramPanel.Invalidate()
         JoinGrid.Rows.Clear()
         SqlPreviewBox.Clear()
@@ -617,7 +620,7 @@ Public NotInheritable Class QueryWizardForm
                 movedPanel.Left += xPanelRelocation
                 movedPanel.Top += yPanelRelocation
             Next
-            DiagramPanel.AutoScrollPosition = New Point(DiagramPanel.AutoScrollPosition.X + xPanelRelocation, CInt(DiagramPanel.AutoScrollPosition.Y = yPanelRelocation))
+            DiagramPanel.AutoScrollPosition = New Point(DiagramPanel.AutoScrollPosition.X + xPanelRelocation, CInt(DiagramPanel.AutoScrollPosition.Y + yPanelRelocation))
             xPanelRelocation = 0
             yPanelRelocation = 0
             DiagramPanel.ResumeLayout()
@@ -813,12 +816,14 @@ Public NotInheritable Class QueryWizardForm
                 For j = 0 To columnData.Tables(0).Rows.Count - 1
                     relations(i).ColumnNames(j) = CStr(columnData.Tables(0).Rows(j)("COLUMN_NAME"))
                 Next
+                columnData.Reset()
             Next
 
             RefreshDesign = relations
         Catch ex As Exception
-            ' Any failing query makes the whole result Nothing.
-            RefreshDesign = Nothing
+            ' Any failing query is reported and gives no relations.
+            MessageBox.Show(ex.Message, String.Empty, MessageBoxButtons.OK)
+            RefreshDesign = New TableInfo() {}
         End Try
     End Function
 #End Region
@@ -835,7 +840,7 @@ Public NotInheritable Class QueryWizardForm
         For i = 0 To AppHelpers.TableInfos.GetUpperBound(0)
             ' Hit test against the symbol center that drawTableJoins stored in Flags and Id; the
             ' diamond reaches 15 px each way. Positions exist only after a draw.
-            If Not AppHelpers.TableInfos(i).IsNullable AndAlso Math.Abs(e.X - AppHelpers.TableInfos(i).Flags) < 15 AndAlso Math.Abs(e.Y - AppHelpers.TableInfos(i).Id) < 15 Then
+            If AppHelpers.TableInfos(i).Description IsNot Nothing AndAlso Not AppHelpers.TableInfos(i).IsNullable AndAlso Math.Abs(e.X - AppHelpers.TableInfos(i).Flags) < 15 AndAlso Math.Abs(e.Y - AppHelpers.TableInfos(i).Id) < 15 Then
                 joinEditor = New QueryJoin()
                 joinEditor.ButDelete.Visible = True
                 joinEditor.LoadTables()
@@ -1097,7 +1102,7 @@ Public NotInheritable Class QueryWizardForm
                     ds = New DataSet
                     HostModule.DatabaseAccess.Current.FillDataSet(SqlPreviewBox.Text, ds)
 
-                    If ds IsNot Nothing Then
+                    If ds.Tables.Count > 0 Then
                         resultForm.DataGrid.DataSource = ds.Tables(0)
                         resultForm.Text = AppHelpers.Resources.GetString("QueryResult") + "  " + CStr(ds.Tables(0).Rows.Count) + " rows"
                     Else
@@ -1440,10 +1445,15 @@ Public NotInheritable Class QueryWizardForm
     'Set the alias of the table
     Private Sub OnRenameAlias(ByVal sender As Object, ByVal e As EventArgs) Handles RenameMenuItem.Click
         ' The alias is stored quoted and copied to every grid row of this table.
-        panelBeingDragged.SetNote(AppHelpers.QuoteIdentifier(InputBox("Table alias:", "Alias", If(panelBeingDragged.GetNote(), String.Empty))))
+        Dim newAlias As String = InputBox("Table alias:", "Alias", If(panelBeingDragged.GetNote(), String.Empty))
+        If newAlias.Length = 0 Then
+            panelBeingDragged.SetNote(Nothing)
+        ElseIf newAlias <> If(panelBeingDragged.GetNote(), String.Empty) Then
+            panelBeingDragged.SetNote(AppHelpers.QuoteIdentifier(newAlias))
+        End If
         For i As Integer = 0 To JoinGrid.RowCount - 1
             If JoinGrid.Rows(i).Cells("dataGridViewTextBoxColumn4").Value = panelBeingDragged.GetTitle() Then
-                JoinGrid.Rows(i).Cells("dataGridViewTextBoxColumn3").Value = panelBeingDragged.GetNote()
+                JoinGrid.Rows(i).Cells("dataGridViewTextBoxColumn3").Value = If(panelBeingDragged.GetNote(), String.Empty)
             End If
         Next
         rebuildSQLStatement()
@@ -1681,8 +1691,8 @@ Public NotInheritable Class QueryWizardForm
 
 #Region " Options and buttons "
     Private Sub OnLimitChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TopRowsUpDown.ValueChanged, TopCheckBox.CheckedChanged, DistinctCheckBox.CheckedChanged
-        ' sender.Checked is late-bound; the two other senders are CheckBoxes.
-        If TypeOf sender Is NumericUpDown OrElse sender.Checked Then
+        ' The two other senders are CheckBoxes.
+        If TypeOf sender Is NumericUpDown OrElse TypeOf sender Is CheckBox Then
             Try
                 rebuildSQLStatement()
                 TopRowsUpDown.Enabled = TopCheckBox.Checked
