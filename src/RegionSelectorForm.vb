@@ -71,16 +71,17 @@ Public NotInheritable Class RegionSelectorForm
             End Select
             Try
                 ' This opens under the old locale id, LastVersion, not the one just picked.
-                objCommand.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Persist Security Info=False;Data Source=" & AppHelpers.DatabasePath & ";Jet OLEDB:Database Password=" & AppHelpers.Message & ";Locale Identifier=" & AppHelpers.LastVersion & ";Connect TimeOut=15"
-                If objCommand.State = ConnectionState.Closed Then objCommand.Open()
-                objCommand.Execute()
+                objConnection.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Persist Security Info=False;Data Source=" & AppHelpers.DatabasePath & ";Jet OLEDB:Database Password=" & AppHelpers.Message & ";Locale Identifier=" & AppHelpers.LastVersion & ";Connect TimeOut=15"
+                If objConnection.State = ConnectionState.Closed Then objConnection.Open()
+                objCommand.ActiveConnection = objConnection
             Catch ex As Exception
+                If objConnection IsNot Nothing AndAlso objConnection.State <> ConnectionState.Closed Then objConnection.Close()
                 MessageBox.Show(ex.Message, AppHelpers.Resources.GetString("apError"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 ' On failure the form stays open, but the setting is already saved.
                 Return
             End Try
             Dim SQL As String = "Provider=Microsoft.ACE.OLEDB.12.0;Persist Security Info=False;Data Source=" & AppHelpers.DatabasePath & ";Jet OLEDB:Database Password=" & AppHelpers.Message & ";Mode=Share Exclusive;Locale Identifier=" & AppHelpers.LastVersion & ";Connect TimeOut=15"
-            objConnection.CommandText = SQL
+            objCommand.CommandText = SQL
 
             Try
                 If AppHelpers.Message.Length = 0 Then
@@ -91,7 +92,9 @@ Public NotInheritable Class RegionSelectorForm
                 ' LastVersion changes only if Execute did not throw, so a failed rebuild leaves
                 ' the old id as current.
                 AppHelpers.LastVersion = _LCID
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, AppHelpers.Resources.GetString("apError"), MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return
             Finally
                 ' Runs whether Execute succeeded or not.
                 objConnection.Close()
