@@ -92,10 +92,12 @@ Partial Public Class SDFviewer
     ''' Major.Minor.Build. Any download, parse or file error ends up in the message box.
     ''' </summary>
     Private Sub frmObjectExplorer_CheckForUpdates(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim client As WebClient = Nothing
+        Dim strTempFile As String = String.Empty
         Try
             Me.Cursor = Windows.Forms.Cursors.WaitCursor
-            Dim client As New WebClient()
-            Dim strTempFile As String = System.IO.Path.GetTempFileName
+            client = New WebClient()
+            strTempFile = System.IO.Path.GetTempFileName
             ' Both ServicePointManager settings are process-wide, so they also apply to every
             ' later web request from this program.
             ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
@@ -127,6 +129,12 @@ Partial Public Class SDFviewer
             File.Delete(strTempFile)
         Catch ex As Exception
             MsgBox(ex.Message.ToString)
+        Finally
+            If client IsNot Nothing Then client.Dispose()
+            Try
+                If strTempFile.Length > 0 Then File.Delete(strTempFile)
+            Catch
+            End Try
         End Try
         ' Reached after both success and failure, so the cursor is always restored.
         Me.Cursor = Windows.Forms.Cursors.Default
