@@ -55,7 +55,8 @@ Partial Public Class SDFviewer
             sysConf.eh.Save()
             RecentFile(g.strDB)
 
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
         End Try
     End Sub
 
@@ -128,7 +129,7 @@ Partial Public Class SDFviewer
                     Else
 
                         ' Here we remove the last comma
-                        checks = Mid(checks, 1, Len(checks) - 2)
+                        If Len(checks) >= 2 Then checks = Mid(checks, 1, Len(checks) - 2)
                         checks &= ", "
                     End If
 
@@ -146,7 +147,7 @@ Partial Public Class SDFviewer
                     End If
                     If query.Length > 0 Then query &= vbCrLf
                 Next c
-                query = query & "Delete from dbo.edm_fields where tblid = '" & g.dv(tbl) & "' and refid = '" & g.dv(fld(t)) & ");"
+                query = query & "Delete from dbo.edm_fields where tblid = '" & g.dv(tbl) & "' and refid = '" & g.dv(fld(t)) & "';"
             Next t
 
             ' Setup Update table
@@ -242,7 +243,7 @@ Partial Public Class SDFviewer
                         concat_key = String.Empty
 
                         If getdata.Length > 0 Then getdata &= vbCrLf
-                        getdata = getdata & "Update dbo.edm_bf set keyname = '" & g.dv(dsExisting.Tables(0).Rows(c + 1).Item("linktable")) & "' where bfid ='" & tmp & ");"
+                        getdata = getdata & "Update dbo.edm_bf set keyname = '" & g.dv(dsExisting.Tables(0).Rows(c + 1).Item("linktable")) & "' where bfid ='" & tmp & "';"
                     End If
                 Next c
             Next t
@@ -264,7 +265,7 @@ Partial Public Class SDFviewer
             Next
 
             If bfid.Length > 0 Then
-                q = "Update dbo.edm_bf set keyname = '" & g.dv(tbl) & "' where bfid ='" & g.dv(bfid)
+                q = "Update dbo.edm_bf set keyname = '" & g.dv(tbl) & "' where bfid ='" & g.dv(bfid) & "'"
                 ExcNQ(q)
             End If
 
@@ -299,7 +300,7 @@ Partial Public Class SDFviewer
             If dsExisting.Tables(0).Rows(0).Item("defaultvalue").ToString = String.Empty Then
                 str = String.Empty
             Else
-                str = ", " & sysConf.vbFalse
+                str = ", " & dsExisting.Tables(0).Rows(0).Item("defaultvalue").ToString
             End If
 
             ' Remove Lookup
