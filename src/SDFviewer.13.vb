@@ -148,7 +148,7 @@ Partial Public Class SDFviewer
                 If CN.State <> ConnectionState.Open Then
                     CN.Open()
                 End If
-                Dim cmdstr As String = sqlDirectCmd.ExecuteNonQuery
+                Dim cmdstr As String = Convert.ToString(sqlDirectCmd.ExecuteScalar)
                 CN.Close()
                 '-------------------------------------------------------------------
                 If cmdstr.Length > 0 Then
@@ -207,7 +207,7 @@ Partial Public Class SDFviewer
                 p = m + 1
             Loop Until m = ori.LastIndexOf(kw(k), StringComparison.CurrentCultureIgnoreCase)
         Next
-        Dim allcols() As String = Nothing
+        Dim allcols() As String = New String() {}
         Dim tblcolnames() As String = GetTblcolNames()
         Dim i As Integer
         For i = 0 To tblcolnames.GetUpperBound(0) - 1
@@ -324,9 +324,9 @@ Partial Public Class SDFviewer
         src.Append("DELETE FROM " & db(tblname) & " WHERE ")
         For i As Integer = 0 To cols.GetUpperBound(0)
             ' Numbered placeholders give a template that the user edits in the SQL dialog.
-            src.Append(db(cols(i)) & "=" & CStr(i + 1) & ", ")
+            src.Append(db(cols(i)) & "=" & CStr(i + 1) & " AND ")
         Next
-        src.Remove(src.Length - 2, 2)
+        src.Remove(src.Length - 5, 5)
         src.Append(";")
         ' The SQL dialog takes its starting text from qstr.
         qstr = src.ToString
@@ -421,7 +421,7 @@ Partial Public Class SDFviewer
                     ' Single quotes in the name are doubled so it stays inside the string literal.
                     cmdstr = cmdstr & "'" & Replace(treeContent.SelectedNode.Text, "'", "''") & "'"
                 Else
-                    cmdstr = cmdstr & ("'" & treeContent.SelectedNode.Tag & ", '" & Replace(treeContent.SelectedNode.Text, "'", "''") & "'")
+                    cmdstr = cmdstr & (treeContent.SelectedNode.Tag & ", '" & Replace(treeContent.SelectedNode.Text, "'", "''") & "'")
                 End If
             Case 3 'column
                 cmdstr = cmdstr & "'" & Replace(treeContent.SelectedNode.Parent.Text, "'", "''") & "'"
