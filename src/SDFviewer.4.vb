@@ -137,6 +137,7 @@ Partial Public Class SDFviewer
 
         Me.tvExplorer.BeginUpdate()
         Cursor = Cursors.WaitCursor
+        Try
         e.Node.Nodes.RemoveAt(0)
 
         For indexCol As Integer = 0 To arColName.GetUpperBound(0)
@@ -157,8 +158,10 @@ Partial Public Class SDFviewer
 
 
         Next indexCol
+        Finally
         Me.tvExplorer.EndUpdate()
         Cursor = Cursors.Default
+        End Try
         ' The comma is always appended, so szQryTerm is never empty here and the last character of
         ' the column list is always trimmed.
         szQryTerm += TVLabels.szComma + sbEnum.ToString
