@@ -82,10 +82,12 @@ Partial Public Class SDFviewer
 
                 File.Delete(Path.GetDirectoryName(filename) & "" & Path.GetFileNameWithoutExtension(filename) & "")
                 dbVersion = mtype
-                ' A failure while creating or opening is swallowed. The writer is still closed,
-                ' and the steps after the Try run anyway.
+                ' A failure while creating or opening is reported. The writer is still closed,
+                ' and the steps after the Try are skipped.
                 OpenDatabase(filename)
             Catch ex As Exception
+                MessageBox.Show(ex.Message, dl.GetString(""), MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                Exit Sub
             Finally
 
                 objWriter.Close()
@@ -220,6 +222,10 @@ Partial Public Class SDFviewer
                 LoadKeyCon()
             End If
         Catch ex As Exception
+            If dbConnection IsNot Nothing AndAlso CallByName(dbConnection, "", CallType.Get) = ConnectionState.Open Then
+                CallByName(dbConnection, "", CallType.Method)
+            End If
+            ProgressBar1.Visible = False
             MessageBox.Show(ex.Message, dl.GetString(""), MessageBoxButtons.OK, MessageBoxIcon.Hand)
         End Try
 
@@ -286,6 +292,8 @@ Partial Public Class SDFviewer
                     Exit Sub
                 End If
                 dgvData.CurrentCell.Value = Nothing
+                SetDirty()
+                Exit Sub
             End If
 
             ConfigData.PicFileName = dlg.FileName
@@ -427,7 +435,7 @@ Partial Public Class SDFviewer
                             ' that row ends the whole paste, and any remaining clipboard lines are
                             ' dropped.
                             If r + startRow >= dgvData.Rows.Count - 1 Then
-                                Exit Sub
+                                Exit For
                             End If
                             ' An empty line writes nothing but still moves on one row, so blank
                             ' lines in the clipboard leave a row untouched.
