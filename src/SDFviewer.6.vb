@@ -69,7 +69,7 @@ Partial Public Class SDFviewer
         dt_Add_Index()
     End Sub
 
-    Private Sub dt_DataGrid_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles MyBase.Load
+    Private Sub dt_DataGrid_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs)
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Try
 
