@@ -51,6 +51,7 @@ Partial Public Class SDFviewer
         ' Versions below 9 are refused before the save dialog opens.
         If Val(xlBook.Application.Version) < 9 Then
             MsgBox(LangRes.GetString(LoadString(-2055792869)), MsgBoxStyle.Exclamation, LangRes.GetString(LoadString(-2055771863)))
+            QuitExcel(xlApp, xlBook, xlSheet)
             Return
         Else
             If version < 12 Then
@@ -62,7 +63,10 @@ Partial Public Class SDFviewer
             End If
         End If
         SaveFileDialog1.OverwritePrompt = False
-        If SaveFileDialog1.ShowDialog() = DialogResult.Cancel Then Return
+        If SaveFileDialog1.ShowDialog() = DialogResult.Cancel Then
+            QuitExcel(xlApp, xlBook, xlSheet)
+            Return
+        End If
 
         My.Settings.ExpFilename = SaveFileDialog1.FileName
         My.Settings.Save()
@@ -245,24 +249,29 @@ Partial Public Class SDFviewer
 
             If TextBox1.Text = LangRes.GetString(LoadString(-2055795890)) Then
                 writer.WriteStartElement(LoadString(-2055745815))
-                writer.WriteComment(TextBox2.Text)
+                Dim comment As String = TextBox2.Text
+                Do While comment.Contains("--")
+                    comment = comment.Replace("--", "- -")
+                Loop
+                If comment.EndsWith("-") Then comment &= " "
+                writer.WriteComment(comment)
             Else
-                writer.WriteStartElement(LoadString(-2055745808) & ReplaceSpaces(bdr))
+                writer.WriteStartElement(XmlConvert.EncodeLocalName(LoadString(-2055745808) & ReplaceSpaces(bdr)))
             End If
 
             Cursor = Cursors.WaitCursor
             ProgressBar1.Visible = True
             ' Rows run to RowCount - 2, so the last grid row is never written. The bar maximum
             ' matches that last index.
-            ProgressBar1.Maximum = DataGridView1.RowCount - 2
+            ProgressBar1.Maximum = Math.Max(0, DataGridView1.RowCount - 2)
             For row As Integer = 0 To DataGridView1.RowCount - 2
                 ProgressBar1.Value = row
                 writer.WriteStartElement(LoadString(-2055746024))
                 For col As Integer = 0 To DataGridView1.ColumnCount - 1
                     If DataGridView1.Rows(0).Cells(col).FormattedValueType.ToString <> LoadString(-2055748701) Then
                         ' Element names come from the headers with spaces turned into underscores;
-                        ' nothing else in the header is changed.
-                        writer.WriteStartElement(ReplaceSpaces(DataGridView1.Columns(col).HeaderText))
+                        ' characters not allowed in an XML name are encoded.
+                        writer.WriteStartElement(XmlConvert.EncodeLocalName(ReplaceSpaces(DataGridView1.Columns(col).HeaderText)))
                         Try
                             ' A missing or unconvertible value becomes an empty element, so every
                             ' row keeps the same child elements.
@@ -301,6 +310,20 @@ Partial Public Class SDFviewer
         Dim result As String = text.Replace(" "c, "_"c)
         Return result
     End Function
+
+
+    Private Sub QuitExcel(ByVal xlApp As Object, ByVal xlBook As Object, ByVal xlSheet As Object)
+        Try
+            xlBook.Close(SaveChanges:=False)
+            xlApp.Quit()
+            Runtime.InteropServices.Marshal.ReleaseComObject(xlSheet)
+            Runtime.InteropServices.Marshal.ReleaseComObject(xlBook)
+            Runtime.InteropServices.Marshal.ReleaseComObject(xlApp)
+        Catch
+        End Try
+        EndExcelSession()
+        GC.Collect()
+    End Sub
 
 
     Private Sub SetLanguage_Click(ByVal sender As Object, ByVal e As EventArgs) '' set language
