@@ -180,9 +180,9 @@ Partial Public Class SDFviewer
                     mtpDatatype = mtpDatatype & ("(" & bdx.Tables(0).Rows(mtpCount).Item("NUMERIC_PRECISION") & "," & bdx.Tables(0).Rows(mtpCount).Item("NUMERIC_SCALE") & ")")
                 End If
                 If bdx.Tables(0).Rows(mtpCount).Item("IS_NULLABLE") = "YES" Then
-                    strID = "Null "
+                    strID = " Null "
                 Else
-                    strID = "Not Null"
+                    strID = " Not Null"
                 End If
 
                 ' The text after "Identity(" comes straight from the SeedIncr column. Nothing is
@@ -221,6 +221,9 @@ Partial Public Class SDFviewer
             Dim strDatatype As String = CStr(bdx.Tables(0).Rows(0).Item("DATA_TYPE"))
             If strDatatype = "nvarchar" OrElse strDatatype = "varchar" OrElse strDatatype = "ntext" OrElse strDatatype = "text" Then
                 strDatatype = strDatatype & ("(" & bdx.Tables(0).Rows(0).Item("CHARACTER_MAXIMUM_LENGTH") & ")")
+            End If
+            If strDatatype = "decimal" Then
+                strDatatype = strDatatype & ("(" & bdx.Tables(0).Rows(0).Item("NUMERIC_PRECISION") & "," & bdx.Tables(0).Rows(0).Item("NUMERIC_SCALE") & ")")
             End If
             If bdx.Tables(0).Rows(0).Item("IDENTITYY") = True Then
                 strDefault = " Identity(" & bdx.Tables(0).Rows(0).Item("SeedIncr")
@@ -374,9 +377,9 @@ Partial Public Class SDFviewer
             For mtpPI = 0 To mtpDataSet.Tables(0).Rows.Count - 1
                 mtpRows(mtpPI) = mtpResultString
                 For mtpCountColumns As Integer = 0 To mtpTypes.GetUpperBound(0)
-                    ' Values are read by column position from the Select * result, and the
-                    ' identity column position is skipped.
-                    If mtpCountColumns <> mtpIdentityPosition Then mtpRows(mtpPI) &= getTextInQuotesSqlQry(mtpDataSet.Tables(0).Rows(mtpPI).Item(mtpCountColumns)) & ","
+                    ' Values are read by column name from the Select * result, and the
+                    ' identity and timestamp columns are skipped.
+                    If mtpCountColumns <> mtpIdentityPosition AndAlso mtpTypes(mtpCountColumns) <> "timestamp" Then mtpRows(mtpPI) &= getTextInQuotesSqlQry(mtpDataSet.Tables(0).Rows(mtpPI).Item(CStr(bdx.Tables(0).Rows(mtpCountColumns).Item("COLUMN_NAME")))) & ","
                 Next
                 mtpRows(mtpPI) = Mid(mtpRows(mtpPI), 1, Len(mtpRows(mtpPI)) - 1)
 
@@ -386,7 +389,7 @@ Partial Public Class SDFviewer
                 If mtpIdentityPosition > -1 Then
                     mtpColName = CStr(bdx.Tables(0).Rows(mtpIdentityPosition).Item("COLUMN_NAME"))
                     If mtpColName = oldColName Then mtpColName = newColName
-                    mtpRows(mtpPI) = "Alter Table " & QuoteCheck(optNewTableName) & " Alter Column [" & mtpColName & "] IDENTITY (" & mtpDataSet.Tables(0).Rows(mtpPI).Item(mtpIdentityPosition) & ",1)" & mSeperator & mtpRows(mtpPI)
+                    mtpRows(mtpPI) = "Alter Table " & QuoteCheck(optNewTableName) & " Alter Column [" & mtpColName & "] IDENTITY (" & mtpDataSet.Tables(0).Rows(mtpPI).Item(CStr(bdx.Tables(0).Rows(mtpIdentityPosition).Item("COLUMN_NAME"))) & ",1)" & mSeperator & mtpRows(mtpPI)
                 End If
             Next
             GetData = mtpRows
