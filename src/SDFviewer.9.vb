@@ -209,7 +209,7 @@ Partial Public Class SDFviewer
 
                 CopyRTFToEditor()
                 ' Line feeds are rewritten to Environment.NewLine before the UTF-8 write.
-                TextEditor1.Text = TextEditor1.Text.Replace(vbLf, Environment.NewLine)
+                TextEditor1.Text = TextEditor1.Text.Replace(vbCrLf, vbLf).Replace(vbLf, Environment.NewLine)
                 TextEditor1.SaveToFile(mFileDialog.FileName, System.Text.Encoding.UTF8)
             End If
 
@@ -257,7 +257,7 @@ Partial Public Class SDFviewer
                 Me.Cursor = Cursors.WaitCursor
 
                 Dim sb As New System.Text.StringBuilder
-                sb.Append(Replace(File.ReadAllText(mFileDialog.FileName, System.Text.Encoding.UTF8), vbLf, vbCrLf))
+                sb.Append(Replace(File.ReadAllText(mFileDialog.FileName, System.Text.Encoding.UTF8), vbCrLf, vbLf))
                 sb.EnsureCapacity(sb.Length + 50)
                 sb.Replace(vbLf, vbCrLf)
                 ' The editor stays disabled while the large text is assigned.
@@ -313,8 +313,11 @@ contread:
                 ' read the file line by line until ';' is found 
                 ' it means sql has ended
 
+                If mSQL <> String.Empty Then
+                    mSQL += vbCrLf
+                End If
                 mSQL += s.ReadLine()
-                ' Lines are joined without any separator until one ends with SEMI_COLON or the
+                ' Lines are joined with a line break until one ends with SEMI_COLON or the
                 ' file runs out. The last statement is still run even if it has no terminator.
                 If Not mSQL.EndsWith(SEMI_COLON) AndAlso (s.Peek() <> -1) Then
                     GoTo contread
@@ -370,6 +373,8 @@ contread:
         Catch ex As Exception
             MessageBox.Show(ex.Message, RM.GetString("msgError"), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
+
+        s.Close()
 
         gProgressBar.Visible = False
 
