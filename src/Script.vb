@@ -59,7 +59,7 @@ Public Class Script
             For j = 0 To CreateDetails.GetUpperBound(0)
                 MySB.Append(CreateDetails(j) & ", ")
             Next
-            MySB.Remove(MySB.Length - 1, 1)
+            MySB.Remove(MySB.Length - 2, 2)
             MySB.Append(")")
             MySB.Append(Sep)
 
@@ -75,11 +75,11 @@ Public Class Script
             If ChkPK.Checked Then
                 KeyDetails = SDFTools.GetkeyDetails(Tables(i))
                 If KeyDetails.Length > 0 Then
-                    MySB.Append("ALTER TABLE [" & Tables(i) & "] ADD CONSTRAINT PK_" & Tables(i) & " PRIMARY KEY (")
+                    MySB.Append("ALTER TABLE [" & FixIdentifier(Tables(i)) & "] ADD CONSTRAINT [PK_" & FixIdentifier(Tables(i)) & "] PRIMARY KEY (")
                     For j = 0 To KeyDetails.GetUpperBound(0)
                         MySB.Append(KeyDetails(j) & ", ")
                     Next
-                    MySB.Remove(MySB.Length - 1, 1)
+                    MySB.Remove(MySB.Length - 2, 2)
                     MySB.Append(")")
                     MySB.Append(Sep)
                 End If
@@ -135,11 +135,11 @@ Public Class Script
             CListTables.Items.Add(Tables(i), True)
         Next i
 
+        If RegEd.ScriptFilename <> String.Empty Then ScriptDir = Path.GetDirectoryName(RegEd.ScriptFilename)
         If ScriptDir = String.Empty Then ScriptDir = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
 
         'defaults..
-        ScriptDir = RegEd.ScriptFilename
-        TxtScriptFile.Text = ScriptDir
+        TxtScriptFile.Text = RegEd.ScriptFilename
     End Sub
 
     Private Sub ButSelect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButSelect.Click
