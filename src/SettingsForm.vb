@@ -48,7 +48,11 @@ Partial Public NotInheritable Class SettingsForm
         AutoSizeBox()
 
         If Not String.IsNullOrEmpty(AppHelpers.Separator) Then
-            Me.DateSampleLabel.Text = Format(Now, AppHelpers.Separator)
+            Try
+                Me.DateSampleLabel.Text = Format(Now, AppHelpers.Separator)
+            Catch ex As FormatException
+                Me.DateSampleLabel.Text = String.Empty
+            End Try
             Me.DateFormatCombo.Text = AppHelpers.Separator
         Else
             Me.DateSampleLabel.Text = String.Empty
