@@ -15,7 +15,9 @@ Public NotInheritable Class SqlCopyForm
     End Sub
 
     Private Sub CopyButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyButton.Click
-        Windows.Forms.Clipboard.SetText(Me.QueryBox.Text)
+        If Not String.IsNullOrEmpty(Me.QueryBox.Text) Then
+            Windows.Forms.Clipboard.SetText(Me.QueryBox.Text)
+        End If
     End Sub
 
     ''' <summary>
