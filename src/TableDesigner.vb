@@ -23,7 +23,7 @@ Public Class TableDesigner
         Dim tempc As String
         If e.Data.GetDataPresent(DataFormats.Text) Then
             ' MouseDown starts the drag with the item index as text.
-            i = CInt(e.Data.GetData(DataFormats.Text))   ' the index of the item being dragged
+            If Not Integer.TryParse(CStr(e.Data.GetData(DataFormats.Text)), i) OrElse i < 0 OrElse i >= ListCols.Items.Count Then Exit Sub   ' the index of the item being dragged
 
             ' The mouse locations are relative to the screen, so they must be
             ' converted to client coordinates.
@@ -167,7 +167,7 @@ Public Class TableDesigner
         If Not colArrayIndex Is Nothing Then
             ' An upper bound above 0 means at least one key column, since slot 0 is unused.
             If colArrayIndex.GetUpperBound(0) > 0 Then
-                tablesql = tablesql & ", ID"
+                tablesql = tablesql & ", PRIMARY KEY ("
                 ArrayCount = colArrayIndex.GetUpperBound(0)
                 IndexCount = 1
                 Do While IndexCount <= ArrayCount
@@ -175,7 +175,7 @@ Public Class TableDesigner
                     IndexCount = IndexCount + 1
                 Loop
                 ' This drops the trailing ", ". With key columns A and B, the tail becomes ",
-                ' ID[A], [B])" before the final ")".
+                ' PRIMARY KEY ([A], [B])" before the final ")".
                 tablesql = Mid(tablesql, 1, Len(tablesql) - 2) & ")"
             End If
         End If
