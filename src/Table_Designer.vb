@@ -21,9 +21,8 @@ Public Class Table_Designer
         Dim temp As String, obj As Object
 
         ' The drag data is the source item's index as text, set in listCols_MouseDown.
-        If e.Data.GetDataPresent(DataFormats.Text) Then
+        If e.Data.GetDataPresent(DataFormats.Text) AndAlso Integer.TryParse(CStr(e.Data.GetData(DataFormats.Text)), oldIndex) AndAlso oldIndex >= 0 AndAlso oldIndex < ListCols.Items.Count Then
             ' The Data from the drag source is moved to the target. 
-            oldIndex = CInt(e.Data.GetData(DataFormats.Text))
             ' Determine the index of the item the data is to be moved to. 
             newIndex = ListCols.IndexFromPoint(ListCols.PointToClient(New Point(e.X, e.Y)))
 
