@@ -72,7 +72,7 @@ Public Class frmSQLServer
                 sqlConnection.Open()
                 Dim command As New System.Data.SqlClient.SqlCommand
                 Dim reader As SqlClient.SqlDataReader
-                command.CommandText = "SELECT @@VERSION"
+                command.CommandText = "SELECT SERVERPROPERTY('ProductVersion')"
                 command.CommandType = Data.CommandType.Text
                 command.Connection = sqlConnection
                 ' SLanguage keeps the first three characters of the version text. Val of it picks
@@ -299,11 +299,12 @@ Public Class frmSQLServer
     ''' <summary>
     ''' Runs four passes in order: tables and optional data for each checked table, then indexes,
     ''' then foreign keys, then logins. A StopProcessing check after an executed statement leaves
-    ''' only the innermost For loop, and the later passes still run.
+    ''' one enclosing loop only, and the later passes still run.
     ''' </summary>
     Private Sub ButImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButImport.Click
         ' Both stay disabled for the whole run because DoEvents below can pump further clicks.
-        ' They are re-enabled here only when the save dialog is cancelled.
+        ' They are re-enabled here only when the save dialog is cancelled or the script file
+        ' cannot be prepared.
         ChkScript.Enabled = False
         ButImport.Enabled = False
         ' Reset before the run so a stop request from an earlier import does not end this one.
@@ -339,6 +340,9 @@ Public Class frmSQLServer
                 SaveDG = Nothing
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
+                ChkScript.Enabled = True
+                ButImport.Enabled = True
+                Exit Sub
             End Try
         End If
         Dim strInsert As New System.Text.StringBuilder
@@ -360,7 +364,7 @@ Public Class frmSQLServer
                 Dim IdentityCol As Integer = -1
                 Dim RecordCol As Integer = -1
                 Dim IdentityStr As String = String.Empty
-                objCommand.CommandText = "select column_name,data_type,ordinal_position,character_maximum_length,numeric_precision, numeric_scale,DateTime_Precision from information_schema.columns where table_name =  '" & FieldRename(CLtables.Items(iIdx).ToString) & "'order by ordinal_position asc"
+                objCommand.CommandText = "select column_name,data_type,is_nullable,character_maximum_length,numeric_precision, numeric_scale,DateTime_Precision,ordinal_position,columnproperty(object_id(quotename(table_schema) + '.' + quotename(table_name)),column_name,'IsIdentity'),ident_seed(quotename(table_schema) + '.' + quotename(table_name)),ident_incr(quotename(table_schema) + '.' + quotename(table_name)) from information_schema.columns where table_schema + '.' + table_name =  '" & FieldRename(CLtables.Items(iIdx).ToString) & "'order by ordinal_position asc"
                 Me.Status.Text = Mg.GetString("strReadingTable") & CLtables.Items(iIdx).ToString
                 Application.DoEvents()
                 strTable = FieldRename(CLtables.Items(iIdx).ToString)
@@ -408,22 +412,22 @@ Public Class frmSQLServer
                         If Not IsDBNull(objReader(4)) AndAlso objReader(4) > 0 Then
                             If SType = "char" OrElse SType = "varchar" OrElse SType = "nchar" Then
                                 If SType = "nchar" Then SType = "char"
-                                strInsert.AppendFormat("{0} {1}{2} {3},", objReader(0), SType, If(objReader(2) = "YES", String.Empty, " not null"), If(IsDBNull(objReader(3)), String.Empty, "(" & objReader(3)))
+                                strInsert.AppendFormat("{0} {1}{2} {3},", objReader(0), SType, If(objReader(2) = "YES", String.Empty, " not null"), If(IsDBNull(objReader(3)), String.Empty, "(" & objReader(3) & ")"))
                             Else
                                 If SType = "numeric" Then SType = "decimal"
                                 If SType = "money" Then SType = "numeric"
                                 If SType = "smallmoney" Then SType = "numeric"
                                 If SType = "blob" Then
-                                    strInsert.AppendFormat("{0} {1}{2} {3},", objReader(0), SType, If(objReader(2) = "YES", String.Empty, " not null"), If(IsDBNull(objReader(3)), String.Empty, "(" & objReader(3)), objReader(5), objReader(6))
+                                    strInsert.AppendFormat("{0} {1}{2} {3},", objReader(0), SType, If(objReader(2) = "YES", String.Empty, " not null"), If(IsDBNull(objReader(3)), String.Empty, "(" & objReader(3) & ")"), objReader(5), objReader(6))
                                 Else
-                                    strInsert.AppendFormat("{0} {1}({2}){3} {4},", objReader(0), SType, objReader(4), If(objReader(2) = "YES", String.Empty, " not null"), If(IsDBNull(objReader(3)), String.Empty, "(" & objReader(3)))
+                                    strInsert.AppendFormat("{0} {1}({2}){3} {4},", objReader(0), SType, objReader(4), If(objReader(2) = "YES", String.Empty, " not null"), If(IsDBNull(objReader(3)), String.Empty, "(" & objReader(3) & ")"))
                                 End If
                             End If
                         ElseIf Not IsDBNull(objReader(4)) AndAlso objReader(4) = -1 Then
                             If SType = "xml" Then
-                                strInsert.AppendFormat("{0} {1}{2} {3},", objReader(0), "varchar", If(objReader(2) = "YES", String.Empty, " not null"), If(IsDBNull(objReader(3)), String.Empty, "(" & objReader(3)))
+                                strInsert.AppendFormat("{0} {1}{2} {3},", objReader(0), "varchar", If(objReader(2) = "YES", String.Empty, " not null"), If(IsDBNull(objReader(3)), String.Empty, "(" & objReader(3) & ")"))
                             Else
-                                strInsert.AppendFormat("{0} {1}{2} {3},", objReader(0), "char", If(objReader(2) = "YES", String.Empty, " not null"), If(IsDBNull(objReader(3)), String.Empty, "(" & objReader(3)))
+                                strInsert.AppendFormat("{0} {1}{2} {3},", objReader(0), "char", If(objReader(2) = "YES", String.Empty, " not null"), If(IsDBNull(objReader(3)), String.Empty, "(" & objReader(3) & ")"))
                             End If
                         Else
                             If SType = "numeric" Then SType = "decimal"
@@ -435,16 +439,16 @@ Public Class frmSQLServer
                             If SType = "smalldatetime" Then SType = "datetime"
                             If SType = "timestamp" Then SType = "char"
                             If SType = "blob" Then
-                                strInsert.AppendFormat("{0} {1}{2} {3},", objReader(0), SType, If(objReader(2) = "YES", String.Empty, " not null"), If(IsDBNull(objReader(3)), String.Empty, "(" & objReader(3)), objReader(5), objReader(6))
+                                strInsert.AppendFormat("{0} {1}{2} {3},", objReader(0), SType, If(objReader(2) = "YES", String.Empty, " not null"), If(IsDBNull(objReader(3)), String.Empty, "(" & objReader(3) & ")"), objReader(5), objReader(6))
                             ElseIf objReader(8) = 1 Then
                                 If SType = "int" OrElse SType = "integer" Then
                                     SType = "integer"
                                 End If
-                                strInsert.AppendFormat("{0} {1}{2} not null default {3} default {4},", objReader(0), SType, If(objReader(2) = "YES", String.Empty, " not null"), If(IsDBNull(objReader(3)), String.Empty, "(" & objReader(3)), If(IsDBNull(objReader(9)), 1, objReader(9)), If(IsDBNull(objReader(10)), 1, objReader(10)))
+                                strInsert.AppendFormat("{0} {1}{2} not null default {3} default {4},", objReader(0), SType, If(objReader(2) = "YES", String.Empty, " not null"), If(IsDBNull(objReader(3)), String.Empty, "(" & objReader(3) & ")"), If(IsDBNull(objReader(9)), 1, objReader(9)), If(IsDBNull(objReader(10)), 1, objReader(10)))
                                 IdentityCol = objReader(7) - 1
                                 IdentityStr = objReader(0)
                             Else
-                                strInsert.AppendFormat("{0} {1}{2} {3},", objReader(0), SType, If(objReader(2) = "YES", String.Empty, " not null"), If(IsDBNull(objReader(3)), String.Empty, "(" & objReader(3)))
+                                strInsert.AppendFormat("{0} {1}{2} {3},", objReader(0), SType, If(objReader(2) = "YES", String.Empty, " not null"), If(IsDBNull(objReader(3)), String.Empty, "(" & objReader(3) & ")"))
                             End If
                         End If
 
@@ -479,12 +483,12 @@ Public Class frmSQLServer
                         Dim strColumns As String = "insert into " & strTable & "("
                         Dim ColCount As Integer = 0
                         Dim Cols(ColCount) As String
-                        objCommand.CommandText = "select column_name from information_schema.columns where table_name =  '" & FieldRename(CLtables.Items(iIdx).ToString) & "'order by ordinal_position asc"
+                        objCommand.CommandText = "select column_name from information_schema.columns where table_schema + '.' + table_name =  '" & FieldRename(CLtables.Items(iIdx).ToString) & "'order by ordinal_position asc"
                         objConnection.Open()
                         objReader = objCommand.ExecuteReader()
                         While objReader.Read()
                             ReDim Cols(ColCount)
-                            Cols(ColCount) = objReader(1)
+                            Cols(ColCount) = objReader(0)
                             ' ColCount counts from 0 like IdentityCol and RecordCol, so the
                             ' columns skipped here are the same ones skipped in the value loop.
                             If ColCount <> RecordCol AndAlso ColCount <> IdentityCol Then
@@ -512,13 +516,13 @@ Public Class frmSQLServer
                             ' Grows by one statement per row and keeps every row of the table in
                             ' memory until the next table replaces it.
                             ReDim Preserve strCol(rowIdx)
-                            strCol(rowIdx) = strColumns
+                            strCol(rowIdx) = strColumns & " values("
                             For c = 0 To ColCount - 1
                                 If c <> RecordCol AndAlso c <> IdentityCol Then
                                     strCol(rowIdx) &= ConvAndCheck(objReader(c)) & ", "
                                 End If
                             Next c
-                            strCol(rowIdx) = Mid(strCol(rowIdx), 1, Len(strCol(rowIdx)) - 1) & ");"
+                            strCol(rowIdx) = Mid(strCol(rowIdx), 1, Len(strCol(rowIdx)) - 2) & ");"
                             If SQLScript Then
                                 ' These text rewrites apply only to the script and act on the
                                 ' whole statement, table and column names included.
@@ -571,7 +575,7 @@ Public Class frmSQLServer
                 End If
             Next iIdx
             TSProgress.Visible = False
-            If CDbl(SLanguage) > 8 Then
+            If Val(SLanguage) > 8 Then
                 objCommand.CommandText = "SELECT name, object_name(object_id)as tbname , COL_NAME(object_id,column_id) AS COlname,is_unique FROM sys.index_columns "
             Else
                 objCommand.CommandText = "select sysindexes.name as ixname, Object_name(sysindexes.id) as tbname, col_name(sysindexkeys.id,sysindexkeys.colid) as colname, is_unique = indexproperty(sysindexkeys.id,sysindexes.name,'IsUnique') FROM sysindexes INNER JOIN sysindexkeys ON sysindexes.id = sysindexkeys.id and sysindexes.indid = sysindexkeys.indid"
@@ -583,8 +587,8 @@ Public Class frmSQLServer
                 Dim indName As String = objReader(0)
                 Dim tName As String = objReader(1)
                 Dim colName As String = objReader(2)
-                uniqueState = objReader(4)
-                Dim keystr As String = objReader(5) & ""
+                uniqueState = objReader(3) & ""
+                Dim keystr As String = objReader(2) & ""
                 ' Index rows are matched against the checked entries of the foreign key list,
                 ' CLFkeys.
                 For Each fkIdx As Object In CLFkeys.CheckedIndices
@@ -633,13 +637,13 @@ Public Class frmSQLServer
             objConnection.Close()
             ' Walks every table in the list, checked or not.
             For iIdx = 0 To CLtables.Items.Count - 1
-                objCommand.CommandText = "select object_name(f.parent_object_id)AS TABLENAME,COL_NAME(fc.parent_object_id, fc.parent_column_id)AS ColName, delete_Referential_action, constraint_column_id, COL_NAME(fc.referenced_object_id,fc.referenced_column_id)as REF_ColName,Object_Name(f.referenced_object_id) as ref_tblName,name as conName, update_referential_action FROM sys.foreign_keys AS f INNER JOIN sys.foreign_key_columns AS fc ON f.OBJECT_ID = fc.constraint_object_id where object_name(f.parent_object_id) = '" & LiteDB(CLtables.Items(iIdx).ToString) & "'order by ordinal_position asc"
+                objCommand.CommandText = "select object_name(f.parent_object_id)AS TABLENAME,COL_NAME(fc.parent_object_id, fc.parent_column_id)AS ColName, delete_Referential_action, constraint_column_id, COL_NAME(fc.referenced_object_id,fc.referenced_column_id)as REF_ColName,Object_Name(f.referenced_object_id) as ref_tblName,name as conName, update_referential_action FROM sys.foreign_keys AS f INNER JOIN sys.foreign_key_columns AS fc ON f.OBJECT_ID = fc.constraint_object_id where object_name(f.parent_object_id) = '" & LiteDB(CLtables.Items(iIdx).ToString) & "'order by constraint_column_id asc"
                 objConnection.Open()
                 objReader = objCommand.ExecuteReader()
                 While objReader.Read()
                     Dim Tablename As String = objReader(0)
                     Dim Colname As String = objReader(1)
-                    Dim refColname As String = objReader(2)
+                    Dim refColname As String = objReader(4)
                     For Each ixIdx As Object In CLindexes.CheckedIndices
                         ' Foreign key rows are matched against the checked entries of CLindexes by
                         ' table name.
@@ -655,7 +659,7 @@ Public Class frmSQLServer
                                     If StopProcessing Then
                                         objReader.Close()
                                         objConnection.Close()
-                                        Exit For
+                                        Exit While
                                     End If
                                 End If
                                 Continue For
@@ -678,7 +682,7 @@ Public Class frmSQLServer
                                     If StopProcessing Then
                                         objReader.Close()
                                         objConnection.Close()
-                                        Exit For
+                                        Exit While
                                     End If
                                 End If
                             End If
