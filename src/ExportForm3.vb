@@ -5,7 +5,7 @@ Public Class ExportForm3
 
     Private Sub btnExport_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BrowseButton.Click
         With SaveDialog
-            .InitialDirectory = msPath
+            .InitialDirectory = If(Directory.Exists(msPath), msPath, Path.GetDirectoryName(msPath))
             .DefaultExt = "txt"
             .Filter = AppHelpers.Resources.GetString("TXTFILTER")
             .OverwritePrompt = True

@@ -534,6 +534,8 @@ Partial Public NotInheritable Class MainForm
                 Dim strFolder As String = SettingsAccess.Settings.ScriptFilename
                 If strFolder = String.Empty Then
                     strFolder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), My.Resources.strRes319863903)
+                Else
+                    strFolder = Path.GetDirectoryName(strFolder)
                 End If
                 .InitialDirectory = strFolder
                 .Title = AppHelpers.Resources.GetString(My.Resources.strRes319828285)

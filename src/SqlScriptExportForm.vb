@@ -397,6 +397,8 @@ Partial Public Class SqlScriptExportForm
                 Dim valDird As String = My.Settings.ScriptFilename
                 If String.IsNullOrEmpty(valDird) Then
                     valDird = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "SDFViewer")
+                Else
+                    valDird = Path.GetDirectoryName(valDird)
                 End If
 
                 saveFileDialog1.InitialDirectory = valDird
