@@ -426,6 +426,8 @@ Partial Public Class SqlScriptExportForm
                 saveFileDialog1 = Nothing
             Catch Ex As Exception
                 MessageBox.Show(Ex.Message)
+                AppHelpers.SetEnabled(True, New Control() {Me.SaveToFileCheck, Me.ExportButton})
+                Return
             End Try
         End If
 
