@@ -34,7 +34,11 @@ Public Class Options
         LabFont.Font = GetSettings.Font
         TxtLocation.Text = DefaultDBloc
         If DateTime <> String.Empty Then
-            LabDateTime.Text = Format(Now, DateTime)
+            Try
+                LabDateTime.Text = Format(Now, DateTime)
+            Catch
+                LabDateTime.Text = String.Empty
+            End Try
             CBdateTime.Text = DateTime
         Else
             LabDateTime.Text = String.Empty
