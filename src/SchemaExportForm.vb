@@ -166,6 +166,9 @@ Partial Public NotInheritable Class SchemaExportForm
             ' This field holds the name of the identity column in a table.
             Me.identityColumnName = String.Empty
 
+            ' Reset the name clash choice with every table, so it applies to that table only.
+            AppHelpers.ServerVersion = String.Empty
+
             ' Get the selected table.
             strTable = Me.TablesList.Items.Item(CInt(vItemChecked)).ToString
 
@@ -200,8 +203,6 @@ Partial Public NotInheritable Class SchemaExportForm
             ' A simple string to SQL CE table name converter.
             Dim sdfTableName As String = AppHelpers.QuoteIdentifier(strTable)
 
-            ' This code does not reset ServerVersion between tables, so a value left by an earlier
-            ' dialog still applies to later tables.
             If AppHelpers.ServerVersion <> "Skip" Then
                 ' Append and combine all Access CREATE TABLE statements.
 
@@ -950,6 +951,10 @@ Partial Public NotInheritable Class SchemaExportForm
             Else
                 MessageBox.Show(ex.Message & Environment.NewLine & AppHelpers.Resources.GetString("CheckDatabaseFile"), String.Empty, MessageBoxButtons.OK)
             End If
+
+            ' A failed connection leaves the export controls disabled.
+            If Me.oleDBConn IsNot Nothing Then Me.oleDBConn.Close()
+            Return
 
         End Try
 
