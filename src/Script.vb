@@ -163,11 +163,11 @@ Public Class Script
     Private Sub TxtScriptFile_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtScriptFile.TextChanged
 
         ' Only the folder must exist, because the export creates the file.
-        If Directory.Exists(Path.GetDirectoryName(TxtScriptFile.Text)) Then
-            ButOK.Enabled = True
-        Else
+        Try
+            ButOK.Enabled = Directory.Exists(Path.GetDirectoryName(TxtScriptFile.Text))
+        Catch ex As ArgumentException
             ButOK.Enabled = False
-        End If
+        End Try
 
     End Sub
 End Class
