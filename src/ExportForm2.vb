@@ -219,7 +219,7 @@ Public NotInheritable Class ExportForm2
             .AddExtension = True
             .DefaultExt = ""
             .Filter = AppHelpers.Resources.GetString("")
-            .InitialDirectory = AppHelpers.DatabasePath
+            .InitialDirectory = If(String.IsNullOrEmpty(AppHelpers.DatabasePath), AppHelpers.DatabasePath, Path.GetDirectoryName(AppHelpers.DatabasePath))
             .Title = AppHelpers.Resources.GetString("")
             .OverwritePrompt = True
         End With
