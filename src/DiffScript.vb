@@ -262,7 +262,7 @@ Partial Public Class DiffScript
             ' Clearing FileName keeps the designer value "OpenFD" or an earlier pick from showing
             ' as a preselected file.
             .FileName = String.Empty
-            .InitialDirectory = localFilename
+            .InitialDirectory = If(IO.File.Exists(localFilename), IO.Path.GetDirectoryName(localFilename), localFilename)
             .Filter = AppHelpers.Resources.GetString("Load_Database_Files")
             .DefaultExt = "sdp"
 
