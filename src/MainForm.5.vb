@@ -463,23 +463,26 @@ Partial Public NotInheritable Class MainForm
                 Dim columnNames As New StringBuilder()
                 GetFolderTree().BeginUpdate()
                 Me.Cursor = Cursors.WaitCursor
-                e.Node.Nodes.RemoveAt(0)
-                ' columnValues and rowLines are read by the same index, so rowLines needs at least
-                ' as many entries.
-                For i As Integer = 0 To columnValues.GetUpperBound(0)
-                    columnNames.Append(CallerValidator.DecodeString(319841909) & columnValues(i) & CallerValidator.DecodeString(319841870))
-                    ' Image 7 marks columns for which HasRecord returns True, and image 6 marks
-                    ' the others.
-                    If HasRecord(tableName, columnValues(i)) Then
-                        Dim keyNode As New TreeNode(rowLines(i), 7, 7) With {.Tag = columnValues(i)}
-                        e.Node.Nodes.Add(keyNode)
-                    Else
-                        Dim columnNode As New TreeNode(rowLines(i), 6, 6) With {.Tag = columnValues(i)}
-                        e.Node.Nodes.Add(columnNode)
-                    End If
-                Next
-                GetFolderTree().EndUpdate()
-                Me.Cursor = Cursors.Default
+                Try
+                    e.Node.Nodes.RemoveAt(0)
+                    ' columnValues and rowLines are read by the same index, so rowLines needs at least
+                    ' as many entries.
+                    For i As Integer = 0 To columnValues.GetUpperBound(0)
+                        columnNames.Append(CallerValidator.DecodeString(319841909) & columnValues(i) & CallerValidator.DecodeString(319841870))
+                        ' Image 7 marks columns for which HasRecord returns True, and image 6 marks
+                        ' the others.
+                        If HasRecord(tableName, columnValues(i)) Then
+                            Dim keyNode As New TreeNode(rowLines(i), 7, 7) With {.Tag = columnValues(i)}
+                            e.Node.Nodes.Add(keyNode)
+                        Else
+                            Dim columnNode As New TreeNode(rowLines(i), 6, 6) With {.Tag = columnValues(i)}
+                            e.Node.Nodes.Add(columnNode)
+                        End If
+                    Next
+                Finally
+                    GetFolderTree().EndUpdate()
+                    Me.Cursor = Cursors.Default
+                End Try
                 ' The column names are joined onto the existing list with "|". The separator is
                 ' skipped when the list is empty.
                 Dim allNames As New StringBuilder(_currentFileName)
