@@ -456,9 +456,9 @@ Partial Public NotInheritable Class MainForm
 
                 Cursor = Cursors.WaitCursor
                 ProgressBar1.Visible = True
-                ' The last grid row is not exported; both the progress maximum and the loop stop
-                ' at RowCount - 2.
-                ProgressBar1.Maximum = GetRecordsGrid.RowCount - 2
+                ' The last grid row is not exported; both the progress maximum (never below 0) and
+                ' the loop stop at RowCount - 2.
+                ProgressBar1.Maximum = Math.Max(0, GetRecordsGrid.RowCount - 2)
 
                 For IRow = 0 To GetRecordsGrid.RowCount - 2
                     ProgressBar1.Value = IRow
