@@ -186,6 +186,9 @@ Partial Public NotInheritable Class MainForm
         If Val(Vwbk.Application.Version) < 9 Then
             MessageBox.Show(AppHelpers.Resources.GetString("1083"), AppHelpers.Resources.GetString("1086"), MessageBoxButtons.OK,
                             MessageBoxIcon.Exclamation)
+            Vwbk.Close(SaveChanges:=False)
+            Call VApp.Quit()
+            AppHelpers.RestoreCulture()
             Exit Sub
         End If
 
