@@ -129,6 +129,8 @@ Partial Public NotInheritable Class MainForm
             End If
 
         Catch ex As Exception
+            If AppHelpers.Connection IsNot Nothing AndAlso AppHelpers.Connection.State = ConnectionState.Open Then AppHelpers.Connection.Close()
+            GetProgressBar().Visible = False
             MessageBox.Show(ex.Message, AppHelpers.Resources.GetString(CallerValidator.DecodeString(319861627)), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         ' These lines run after success and after a caught error alike, so the cursor always
@@ -195,12 +197,12 @@ Partial Public NotInheritable Class MainForm
             'handle situation that DB is currently empty (default value) for picture when we open this form
             ' and user clicks on Cancel in Dialog.
             If ofd.ShowDialog() = DialogResult.Cancel Then
-                ' Answering Yes clears the cell, and the method then carries on with an empty
-                ' FileName. Saving that empty name makes the next browse start in Pictures, and
-                ' opening the empty path throws into the silent Catch. The edit actions are still
-                ' enabled.
+                ' Answering Yes clears the cell, enables the edit actions and stops, so the saved
+                ' picture folder is kept.
                 If MessageBox.Show(AppHelpers.Resources.GetString(CallerValidator.DecodeString(319828049)), AppHelpers.Resources.GetString(CallerValidator.DecodeString(319828013)), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                     GetRecordsGrid().CurrentCell.Value = Nothing
+                    Me.EnableEditActions()
+                    Exit Sub
                 Else
                     Exit Sub
                 End If
@@ -351,10 +353,10 @@ Partial Public NotInheritable Class MainForm
                         Dim rows As String() = Regex.Split(s, Environment.NewLine)
                         ' Pasting stops once the target row reaches Rows.Count - 1. Example: in 10
                         ' rows with anchor row 7, lines go to rows 7 and 8, and the third line
-                        ' ends the paste. Exit Sub also skips EnableEditActions.
+                        ' ends the paste; the rows already pasted are still marked as changed.
                         For i As Integer = 0 To rows.GetUpperBound(0)
                             If i + rowActive >= GetRecordsGrid().Rows.Count - 1 Then
-                                Exit Sub
+                                Exit For
                             End If
                             ' Empty lines are skipped, such as the one left after a trailing line
                             ' break.
