@@ -341,14 +341,15 @@ Partial Public NotInheritable Class MainForm
                 ' DatabaseType changes only when upgrade and repair finish without throwing.
                 AppHelpers.DatabaseType = Type
                 AppHelpers.ConnectToDatabase(AppHelpers.DatabasePath)
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, AppHelpers.Resources.GetString("Error message text"), MessageBoxButtons.OK)
+                Exit Sub
             Finally
                 cnConnSDF.Dispose()
                 Me.Cursor = Cursors.Default
             End Try
 
-            ' These steps run even if the upgrade failed, so the path shown and remembered is
-            ' always the copy.
+            ' These steps run only after a successful upgrade; a failure is reported above.
             Windows.Forms.Application.DoEvents()
             StatusStrip1.Items(CallerValidator.brl(319821103)).Text = AppHelpers.DatabasePath
             UpdateFileSizeLabel()
