@@ -507,9 +507,13 @@ Partial Public NotInheritable Class MainForm
         AppHelpers.Command.Connection = AppHelpers.Connection
         AppHelpers.Command.CommandType = CommandType.Text
         CallByName(AppHelpers.Command, CallerValidator.DecodeString(319873259), CallType.Let, query)
-        If AppHelpers.Connection.State <> ConnectionState.Open Then AppHelpers.Connection.Open()
-        Dim count As Integer = CInt(CallByName(AppHelpers.Command, CallerValidator.DecodeString(319879228), CallType.Get))
-        AppHelpers.Connection.Close()
+        Dim count As Integer
+        Try
+            If AppHelpers.Connection.State <> ConnectionState.Open Then AppHelpers.Connection.Open()
+            count = CInt(CallByName(AppHelpers.Command, CallerValidator.DecodeString(319879228), CallType.Get))
+        Finally
+            AppHelpers.Connection.Close()
+        End Try
         Return count = 1
     End Function
 
@@ -521,9 +525,13 @@ Partial Public NotInheritable Class MainForm
         AppHelpers.Command.Connection = AppHelpers.Connection
         AppHelpers.Command.CommandType = CommandType.Text
         CallByName(AppHelpers.Command, CallerValidator.DecodeString(319873259), CallType.Let, query)
-        If AppHelpers.Connection.State <> ConnectionState.Open Then AppHelpers.Connection.Open()
-        Dim count As Integer = CInt(CallByName(AppHelpers.Command, CallerValidator.DecodeString(319879228), CallType.Get))
-        AppHelpers.Connection.Close()
+        Dim count As Integer
+        Try
+            If AppHelpers.Connection.State <> ConnectionState.Open Then AppHelpers.Connection.Open()
+            count = CInt(CallByName(AppHelpers.Command, CallerValidator.DecodeString(319879228), CallType.Get))
+        Finally
+            AppHelpers.Connection.Close()
+        End Try
         Return count = 1
     End Function
 
@@ -535,9 +543,13 @@ Partial Public NotInheritable Class MainForm
         AppHelpers.Command.Connection = AppHelpers.Connection
         AppHelpers.Command.CommandType = CommandType.Text
         CallByName(AppHelpers.Command, CallerValidator.DecodeString(319873259), CallType.Let, query)
-        If AppHelpers.Connection.State <> ConnectionState.Open Then AppHelpers.Connection.Open()
-        Dim count As Integer = CInt(CallByName(AppHelpers.Command, CallerValidator.DecodeString(319879228), CallType.Get))
-        AppHelpers.Connection.Close()
+        Dim count As Integer
+        Try
+            If AppHelpers.Connection.State <> ConnectionState.Open Then AppHelpers.Connection.Open()
+            count = CInt(CallByName(AppHelpers.Command, CallerValidator.DecodeString(319879228), CallType.Get))
+        Finally
+            AppHelpers.Connection.Close()
+        End Try
         Return count = 1
     End Function
 
@@ -549,9 +561,13 @@ Partial Public NotInheritable Class MainForm
         AppHelpers.Command.Connection = AppHelpers.Connection
         AppHelpers.Command.CommandType = CommandType.Text
         CallByName(AppHelpers.Command, CallerValidator.DecodeString(319873259), CallType.Let, query)
-        If AppHelpers.Connection.State <> ConnectionState.Open Then AppHelpers.Connection.Open()
-        Dim count As Integer = CInt(CallByName(AppHelpers.Command, CallerValidator.DecodeString(319879228), CallType.Get))
-        AppHelpers.Connection.Close()
+        Dim count As Integer
+        Try
+            If AppHelpers.Connection.State <> ConnectionState.Open Then AppHelpers.Connection.Open()
+            count = CInt(CallByName(AppHelpers.Command, CallerValidator.DecodeString(319879228), CallType.Get))
+        Finally
+            AppHelpers.Connection.Close()
+        End Try
         Return count = 1
     End Function
 
