@@ -189,9 +189,13 @@ Partial Public Class SDFviewer
     sqlDirectCmd.CommandText = SQL_is_unique_constr
     ' The connection is opened only if needed but is always closed afterwards, so callers cannot
     ' rely on it staying open.
-    If AppDataState.SQLCONNECT.State <> ConnectionState.Open Then AppDataState.SQLCONNECT.Open()
-    Dim iCount As Integer = CInt(sqlDirectCmd.ExecuteScalar)
-    If AppDataState.SQLCONNECT.State = ConnectionState.Open Then AppDataState.SQLCONNECT.Close()
+    Dim iCount As Integer
+    Try
+      If AppDataState.SQLCONNECT.State <> ConnectionState.Open Then AppDataState.SQLCONNECT.Open()
+      iCount = CInt(sqlDirectCmd.ExecuteScalar)
+    Finally
+      If AppDataState.SQLCONNECT.State = ConnectionState.Open Then AppDataState.SQLCONNECT.Close()
+    End Try
     ' True only when the count is exactly 1. The CC2 join adds one row per column of each matching
     ' unique constraint, so a two-column unique constraint gives 2 and a column in two
     ' single-column unique constraints also gives 2; both return False.
@@ -208,9 +212,13 @@ Partial Public Class SDFviewer
     sqlDirectCmd.Connection = AppDataState.SQLCONNECT
     sqlDirectCmd.CommandType = CommandType.Text
     sqlDirectCmd.CommandText = SQL_is_primary_key
-    If AppDataState.SQLCONNECT.State <> ConnectionState.Open Then AppDataState.SQLCONNECT.Open()
-    Dim iCount As Integer = CInt(sqlDirectCmd.ExecuteScalar)
-    If AppDataState.SQLCONNECT.State = ConnectionState.Open Then AppDataState.SQLCONNECT.Close()
+    Dim iCount As Integer
+    Try
+      If AppDataState.SQLCONNECT.State <> ConnectionState.Open Then AppDataState.SQLCONNECT.Open()
+      iCount = CInt(sqlDirectCmd.ExecuteScalar)
+    Finally
+      If AppDataState.SQLCONNECT.State = ConnectionState.Open Then AppDataState.SQLCONNECT.Close()
+    End Try
     ' True when exactly one primary-key row for this column joins, so a column that is part of a
     ' composite key also counts.
     Return iCount = 1
@@ -319,9 +327,13 @@ Partial Public Class SDFviewer
     sqlDirectCmd.Connection = AppDataState.SQLCONNECT
     sqlDirectCmd.CommandType = CommandType.Text
     sqlDirectCmd.CommandText = SQL_is_unique_constr
-    If AppDataState.SQLCONNECT.State <> ConnectionState.Open Then AppDataState.SQLCONNECT.Open()
-    Dim iCount As Integer = CInt(sqlDirectCmd.ExecuteScalar)
-    If AppDataState.SQLCONNECT.State = ConnectionState.Open Then AppDataState.SQLCONNECT.Close()
+    Dim iCount As Integer
+    Try
+      If AppDataState.SQLCONNECT.State <> ConnectionState.Open Then AppDataState.SQLCONNECT.Open()
+      iCount = CInt(sqlDirectCmd.ExecuteScalar)
+    Finally
+      If AppDataState.SQLCONNECT.State = ConnectionState.Open Then AppDataState.SQLCONNECT.Close()
+    End Try
     Return iCount = 1
   End Function
 
