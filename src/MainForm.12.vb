@@ -373,7 +373,7 @@ Partial Public NotInheritable Class MainForm
                     If str.ToString.StartsWith(CallerValidator.brl(319843530), StringComparison.OrdinalIgnoreCase) Then
                         _resultDataSet = New DataSet
                         FillDataSetByQuery(str.ToString, _resultDataSet)
-                        If _resultDataSet IsNot Nothing Then
+                        If _resultDataSet.Tables.Count > 0 Then
                             GetRecordsGrid().DataSource = _resultDataSet.Tables(0)
                             GetRecordsGrid().Refresh()
                             GetTimeLabel().Text = AppHelpers.Resources.GetString(CallerValidator.brl(319827419)) & _resultDataSet.Tables(0).Rows.Count

@@ -81,7 +81,7 @@ Partial Public NotInheritable Class MainForm
                 If sql.StartsWith(CallerValidator.DecodeString(319843530), StringComparison.CurrentCultureIgnoreCase) Then
                     _resultDataSet = New DataSet
                     Me.FillDataSetByQuery(sql, _resultDataSet)
-                    If _resultDataSet IsNot Nothing Then
+                    If _resultDataSet.Tables.Count > 0 Then
                         GetRecordsGrid().DataSource = _resultDataSet.Tables(0)
 
                         GetRecordsGrid().Refresh()
