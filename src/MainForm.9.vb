@@ -46,7 +46,7 @@ Partial Public NotInheritable Class MainForm
                 HostModule.Forms.ParamsForm.ShowDialog()
 
                 For Each s As String In columns
-                    Dim selectStr As String = "param='" & tableName & "' AND paramkey='" & s & "'"
+                    Dim selectStr As String = "param='" & tableName.Replace("'", "''") & "' AND paramkey='" & s & "'"
                     ' Select(...)(0) throws when no row matches a token. The outer Catch then
                     ' shows the message and no statement runs.
                     Dim name As String = CStr(AppHelpers.SchemaSet.Tables(CallerValidator.DecodeString(319867660)).Select(selectStr)(0)(CallerValidator.DecodeString(319843552)))
