@@ -276,6 +276,7 @@ Partial Public NotInheritable Class MainForm
             Dim loadscript As OpenFileDialog = OpenFileDialog1
             loadscript.FileName = String.Empty
             Dim loaddirectory As String = SettingsAccess.Settings.ScriptFilename
+            If loaddirectory <> String.Empty Then loaddirectory = IO.Path.GetDirectoryName(loaddirectory)
             If loaddirectory = String.Empty Then loaddirectory = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), CallerValidator.brl(319863903))
 
             loadscript.InitialDirectory = loaddirectory
