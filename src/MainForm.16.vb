@@ -343,7 +343,7 @@ Partial Public NotInheritable Class MainForm
     Private Sub CopyBracketedName(sender As Object, e As EventArgs) Handles OptionsItem.Click
         Dim TableName As String = GetFolderTree().SelectedNode.Text
         Dim ColumnOwner As String = CType(GetFolderTree().SelectedNode.Tag, String)
-        Dim toClipboard As String = CallerValidator.Decrypt(319834667) + ColumnOwner + CallerValidator.Decrypt(319873040) + TableName + CallerValidator.Decrypt(319861375)
+        Dim toClipboard As String = CallerValidator.Decrypt(319834667) + ColumnOwner + CallerValidator.Decrypt(319873040) + EscapeQuoted(TableName) + CallerValidator.Decrypt(319861375)
         SaveChangesIfModified()
         LoadQueryResults(toClipboard)
     End Sub
@@ -351,7 +351,7 @@ Partial Public NotInheritable Class MainForm
     Private Sub CopyQuotedName(sender As Object, e As EventArgs) Handles ExitItem.Click
         Dim TableName As String = GetFolderTree().SelectedNode.Text
         Dim ColumnOwner As String = CType(GetFolderTree().SelectedNode.Tag, String)
-        Dim toClipboard As String = CallerValidator.Decrypt(319834638) + ColumnOwner + CallerValidator.Decrypt(319873040) + TableName + CallerValidator.Decrypt(319861375)
+        Dim toClipboard As String = CallerValidator.Decrypt(319834638) + ColumnOwner + CallerValidator.Decrypt(319873040) + EscapeQuoted(TableName) + CallerValidator.Decrypt(319861375)
         SaveChangesIfModified()
 
         LoadQueryResults(toClipboard)
