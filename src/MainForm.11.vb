@@ -496,6 +496,7 @@ Partial Public NotInheritable Class MainForm
             ' per statement. Empty pieces are dropped.
             result = script.ToString().Split(New String() {prefix}, StringSplitOptions.RemoveEmptyEntries).Select(Function(part) prefix & part).ToArray()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, AppHelpers.Resources.GetString(CallerValidator.GetText(319861627)), MessageBoxButtons.OK)
             result = Nothing
         End Try
         Return result
