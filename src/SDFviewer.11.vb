@@ -40,6 +40,7 @@ Partial Public Class SDFviewer
         DetachDB()
         Dim newfrm As New NewDatabase
         newfrm.ShowDialog()
+        newfrm.Dispose()
         If g.strDB = String.Empty Then Exit Sub
         If Not File.Exists(g.strDB) Then Exit Sub
         Try

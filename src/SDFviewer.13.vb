@@ -119,6 +119,7 @@ Partial Public Class SDFviewer
     Private Sub ERDdiagram_MenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim f As New Diagram
         f.ShowDialog()
+        f.Dispose()
     End Sub
     Private Sub QBE_MenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim f As New QueryWiz

@@ -402,7 +402,7 @@ Partial Public Class SDFviewer
         ' BackBrush is left as Nothing, so no brush is assigned.
         Me.SQLTextBox1.BackBrush = Nothing
         Me.SQLTextBox1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.SQLTextBox1.Cursor = System.Windows.Forms.Cursors.WaitCursor
+        Me.SQLTextBox1.Cursor = System.Windows.Forms.Cursors.IBeam
         ' The alpha is 100 out of 255, about 39 percent, so the grey is drawn part see-through
         ' over the disabled editor's content.
         Me.SQLTextBox1.DisabledColor = System.Drawing.Color.FromArgb(100, 180, 180, 180)

@@ -334,7 +334,7 @@ Partial Public Class SDFviewer
 
     ''' <summary>
     ''' Builds one insert statement per data row, ending with mSeperator. The target table name and
-    ''' one column name can be swapped for new names. Any error returns Nothing without a message.
+    ''' one column name can be swapped for new names. Any error is shown and returns Nothing.
     ''' </summary>
     Public Function GetData(ByVal mTableName As String, ByVal mSeperator As String, Optional ByVal optNewTableName As String = "", Optional ByVal oldColName As String = "", Optional ByVal newColName As String = "") As String()
         If optNewTableName = String.Empty Then optNewTableName = mTableName
@@ -395,6 +395,7 @@ Partial Public Class SDFviewer
             GetData = mtpRows
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly)
             GetData = Nothing
         End Try
     End Function

@@ -192,9 +192,12 @@ Partial Public Class SDFviewer
             Dim mFileDialog As SaveFileDialog = SaveFileDialog1
 
             mFileDialog.FileName = String.Empty
+            mFileDialog.OverwritePrompt = True
             Dim mInitialDirectory As String = Options1.ScriptFilename
             If mInitialDirectory = String.Empty Then
                 mInitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\"
+            Else
+                mInitialDirectory = IO.Path.GetDirectoryName(mInitialDirectory)
             End If
 
             mFileDialog.InitialDirectory = mInitialDirectory
@@ -231,6 +234,8 @@ Partial Public Class SDFviewer
             Dim mInitialDirectory As String = Options1.ScriptFilename
             If mInitialDirectory = String.Empty Then
                 mInitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\"
+            Else
+                mInitialDirectory = IO.Path.GetDirectoryName(mInitialDirectory)
             End If
 
             mFileDialog.InitialDirectory = mInitialDirectory
@@ -517,7 +522,7 @@ contread:
         mPassText = mPassText.Replace(mTextQuote, mTextQuoteReplacement)
         ' Quotes are doubled first and then checked, so any text that had a quote also gets
         ' wrapped. For example, ab"c becomes "ab""c" followed by the separator.
-        If mPassText.Contains(mTextQuote) OrElse mPassText.Contains(mSeparator) OrElse mPassText.Contains(vbCrLf) Then
+        If mPassText.Contains(mTextQuote) OrElse mPassText.Contains(mSeparator) OrElse mPassText.Contains(vbCr) OrElse mPassText.Contains(vbLf) Then
             mPassText = mTextQuote + mPassText + mTextQuote
         End If
         Return mPassText + mSeparator
