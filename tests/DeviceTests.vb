@@ -61,6 +61,43 @@ Public Class DeviceTests
     End Sub
 
     <Fact>
+    Public Sub OpenFromDevice_OnADeviceWithNoFiles_ListsNothing()
+        Dim device As String = MakeDevice()
+        ' Emptied, so the device holds no files at all.
+        Directory.Delete(device, True)
+        Directory.CreateDirectory(device)
+        Dim listed As New List(Of String)
+        Dim seen As List(Of String) = Nothing
+        Try
+            OnUi(Sub()
+                     Dim main As MainForm = ShowMainForm()
+                     Try
+                         seen = Answering(Sub() main.MenuEntry35.PerformClick(),
+                                          Sub(f)
+                                              Dim browser = TryCast(f, FileBrowserForm)
+                                              If browser Is Nothing Then f.Close() : Return
+                                              ' Deferred: a failed load opens a message box, answered on a later tick.
+                                              WhenReady(Function() True, Sub()
+                                                                             browser.LoadButton.PerformClick()
+                                                                             listed.AddRange(browser.ResultsList.Items.Cast(Of String)())
+                                                                             browser.Close()
+                                                                         End Sub)
+                                          End Sub)
+                     Finally
+                         CloseMainForm()
+                     End Try
+                 End Sub)
+
+            ' The empty listing still gives its one empty entry, and no error box.
+            Assert.Equal({String.Empty}, listed.ToArray())
+            Assert.DoesNotContain(seen, Function(s) s.StartsWith("Object reference not set"))
+        Finally
+            Environment.SetEnvironmentVariable(DeviceVariable, Nothing)
+            Directory.Delete(device, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CopyToDevice_ListsTheFolders_AndCopiesTheDatabaseIntoTheChosenOne()
         Dim device As String = MakeDevice()
         Dim source As String = Path.Combine(Path.GetTempPath(), "todevice-" & Guid.NewGuid().ToString("N") & ".sdf")
@@ -74,6 +111,23 @@ Public Class DeviceTests
 
             Assert.Equal({"Sub"}, folders.ToArray())
             Assert.Equal(New Byte() {5, 6, 7}, File.ReadAllBytes(Path.Combine(device, "Sub", Path.GetFileName(source))))
+        Finally
+            Environment.SetEnvironmentVariable(DeviceVariable, Nothing)
+            File.Delete(source)
+            Directory.Delete(device, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CopyToDevice_IntoAnEmptyFolder_CopiesTheDatabaseThere()
+        Dim device As String = MakeDevice()
+        Directory.CreateDirectory(Path.Combine(device, "Empty"))
+        Dim source As String = Path.Combine(Path.GetTempPath(), "toempty-" & Guid.NewGuid().ToString("N") & ".sdf")
+        Try
+            File.WriteAllBytes(source, New Byte() {9})
+            CopyToDevice(source, Function(root) root.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Empty"))
+
+            Assert.Equal(New Byte() {9}, File.ReadAllBytes(Path.Combine(device, "Empty", Path.GetFileName(source))))
         Finally
             Environment.SetEnvironmentVariable(DeviceVariable, Nothing)
             File.Delete(source)
