@@ -133,6 +133,22 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub DroppingPlainText_OnTheColumnAndIndexLists_LeavesTheirItems()
+        OnUi(Sub()
+                 ' Their DragOver takes any text, not only the item index their own drag carries.
+                 Dim onDrop = GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance)
+                 Using columns As New ListEditorForm, index As New OrderEditorForm
+                     For Each list In {columns.ItemList, index.ItemList}
+                         list.Items.AddRange({"A", "B"})
+                         Dim at As Point = list.PointToScreen(list.GetItemRectangle(1).Location)
+                         onDrop.Invoke(list, {New DragEventArgs(New DataObject(DataFormats.Text, "hello"), 0, at.X + 1, at.Y + 1, DragDropEffects.Move, DragDropEffects.Move)})
+                         Assert.Equal({"A", "B"}, list.Items.Cast(Of String)())
+                     Next
+                 End Using
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub NewRelationship_ListsTheTables_ColumnsStopAtTheirQuery_CancelHandsNothing()
         AppHelpers.ColumnNames = {"Customers", "Orders"}
         Dim leftTables, rightTables, leftColumns As Integer, okEnabled As Boolean = True
@@ -249,6 +265,55 @@ Public Class DialogTests
                        End Sub)
         Assert.Equal("<319853771>" & AppHelpers.QuoteIdentifier("Orders") & "<319833486>", shown)
         Assert.Equal(shown, AppHelpers.LastError)
+    End Sub
+
+    <Fact>
+    Public Sub CopyStatement_WithTheBoxCleared_CopiesNothingAndRaisesNothing()
+        Dim seen = Run(Sub()
+                           Dim f As New SqlCopyForm
+                           f.ShowDialog()
+                       End Sub,
+                       Sub(f)
+                           Dim d = DirectCast(f, SqlCopyForm)
+                           d.QueryBox.Text = String.Empty
+                           d.CopyButton.PerformClick()
+                           d.CloseButton.PerformClick()
+                       End Sub)
+        Assert.Single(seen) ' the dialog only, no error
+    End Sub
+
+    <Fact>
+    Public Sub ExpandingATableWithoutADatabase_LeavesTheCursorUsable()
+        Dim cursor As Cursor = Nothing
+        Run(Sub()
+                Dim main As MainForm = Global.SDFviewer.My.MyProject.Forms.MainForm
+                Dim tree = main.GetFolderTree()
+                tree.Nodes.Clear()
+                Dim tables = tree.Nodes.Add("shop.sdf").Nodes.Add(AppHelpers.Resources.GetString("<319827335>"))
+                Dim orders = tables.Nodes.Add("Orders")
+                orders.Nodes.Add("<319841880>")
+                Try
+                    orders.Expand()
+                Catch ex As Exception
+                    ' Without a database there are no columns to list, so the expand itself fails.
+                End Try
+                cursor = main.Cursor
+            End Sub, Sub(f) f.Close())
+        Assert.Equal(Cursors.Default, cursor)
+    End Sub
+
+    <Fact>
+    Public Sub FailedQuery_IsReported_AndTheRecordsGridShownAgain()
+        OnUi(Sub()
+                 Dim main As MainForm = ShowMainForm()
+                 Try
+                     Dim seen = Answering(Sub() main.LoadQueryResults("select nothing"))
+                     Assert.Single(seen)
+                     Assert.True(main.GetRecordsGrid().Visible)
+                 Finally
+                     CloseMainForm()
+                 End Try
+             End Sub)
     End Sub
 
 End Class
