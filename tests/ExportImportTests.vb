@@ -36,6 +36,25 @@ Public Class ExportImportTests
     End Sub
 
     <Fact>
+    Public Sub ScriptExportDisablesSaveWhenThePathIsCleared()
+        Dim saveEnabled As Boolean = True
+        WithMainForm(Sub(main)
+                         AppHelpers.ColumnNames = New String() {"Orders"}
+                         AppHelpers.DatabaseType = "4.0"
+                         Answering(Sub() RunHandler(main, "OpenAboutDialog"),
+                                   Sub(f)
+                                       Dim export = TryCast(f, ExportForm3)
+                                       If export Is Nothing Then f.Close() : Return
+                                       export.PathTextBox.Text = Path.Combine(Folder, "script.txt")
+                                       export.PathTextBox.Text = String.Empty
+                                       saveEnabled = export.btnSave.Enabled
+                                       f.Close()
+                                   End Sub)
+                     End Sub)
+        Assert.False(saveEnabled)
+    End Sub
+
+    <Fact>
     Public Sub DelimiterFormGivesTheChosenDelimiterToTheTextExport()
         Dim chosen As String = Nothing
         OnUi(Sub()
@@ -56,6 +75,19 @@ Public Class ExportImportTests
     End Sub
 
     <Fact>
+    Public Sub TextExportQuotesAValueWithALoneLineBreak()
+        ' The export itself stops at its hidden file dialog filter, so the quoting of its values is
+        ' called directly. The value holds a lone CR: under Mono a lone LF is the line break itself.
+        Dim quoted As String = Nothing
+        WithMainForm(Sub(main)
+                         quoted = CStr(GetType(MainForm).GetMethod("QuoteExportValue", BindingFlags.NonPublic Or BindingFlags.Instance).
+                                           Invoke(main, New Object() {"a" & vbCr & "b", ";"}))
+                     End Sub)
+        Dim quote As String = CallerValidator.brl(319868436)
+        Assert.Equal(quote & "a" & vbCr & "b" & quote & ";", quoted)
+    End Sub
+
+    <Fact>
     Public Sub XmlExportWritesTheGridRows()
         Dim target As String = Path.Combine(Folder, "grid.xml")
         File.Delete(target)
@@ -66,6 +98,62 @@ Public Class ExportImportTests
         Dim rows = XDocument.Load(target).Root.Elements("SubRecord").ToList()
         Assert.Equal("Ann", rows(0).Element("Name").Value)
         Assert.Equal("B,ob", rows(1).Element("Name").Value)
+    End Sub
+
+    <Fact>
+    Public Sub XmlExportOfQueryResultsKeepsTheQueryAndTheColumnHeaders()
+        Dim target As String = Path.Combine(Folder, "query.xml")
+        Dim exportFile As String = SettingsAccess.Settings.ExpFilename
+        Try
+            Dim seen As List(Of String) = Nothing
+            WithMainForm(Sub(main)
+                             FillGrid(main)
+                             main.GetRecordsGrid().Columns(0).HeaderText = "Unit (kg)"
+                             main.GetRecordsGrid().Columns(1).HeaderText = "2nd"
+                             main.GetStatusLabel2().Text = AppHelpers.Resources.GetString("1003")
+                             main.QueryTextBox.Text = "SELECT 1 -- note"
+                             seen = Answering(Sub() RunHandler(main, "ExportToXml"), Sub(f) TypeFileName(f, target))
+                         End Sub)
+            Assert.DoesNotContain(seen, Function(m) m.StartsWith(AppHelpers.Resources.GetString("1002")))
+            Dim root As XElement = XDocument.Load(target).Root
+            Assert.Equal("SQLTable", root.Name.LocalName)
+            Assert.Contains("note", root.Nodes().OfType(Of XComment).Single().Value)
+            Dim headers = root.Element("SubRecord").Elements().Select(Function(x) Xml.XmlConvert.DecodeName(x.Name.LocalName))
+            Assert.Equal(New String() {"Unit_(kg)", "2nd"}, headers)
+        Finally
+            SettingsAccess.Settings.ExpFilename = exportFile
+            SettingsAccess.Settings.Save()
+            File.Delete(target)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub XmlExportOfATableWithoutRowsWritesAnEmptyDocument()
+        Dim target As String = Path.Combine(Folder, "empty.xml")
+        Dim exportFile As String = SettingsAccess.Settings.ExpFilename
+        Try
+            Dim seen As List(Of String) = Nothing
+            WithMainForm(Sub(main)
+                             Dim table As New DataTable
+                             table.Columns.Add("Name", GetType(String))
+                             Dim grid As DataGridView = main.GetRecordsGrid()
+                             grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
+                             grid.DataSource = table
+                             ' As a table opened from the tree leaves them (query results leave another status).
+                             main.CurrentFileName = "2019 Sales (old)"
+                             main.GetStatusLabel2().Text = ": " & main.CurrentFileName
+                             seen = Answering(Sub() RunHandler(main, "ExportToXml"), Sub(f) TypeFileName(f, target))
+                         End Sub)
+            Assert.DoesNotContain(seen, Function(m) m.StartsWith(AppHelpers.Resources.GetString("1002")))
+            Dim root As XElement = XDocument.Load(target).Root
+            ' The whole name is encoded, so the digits after the prefix stay as they are.
+            Assert.Equal(Xml.XmlConvert.EncodeLocalName("sdfviewtable2019_Sales_(old)"), root.Name.LocalName)
+            Assert.Empty(root.Elements("SubRecord"))
+        Finally
+            SettingsAccess.Settings.ExpFilename = exportFile
+            SettingsAccess.Settings.Save()
+            File.Delete(target)
+        End Try
     End Sub
 
     <Fact>
@@ -149,6 +237,7 @@ Public Class ExportImportTests
         Dim source As String = Path.Combine(Folder, "shop.mdb")
         File.WriteAllText(source, String.Empty)
         Dim connection As Object = "unset"
+        Dim exportEnabled As Boolean = True
         WithMainForm(Sub(main)
                          Dim seen = Answering(Sub() RunHandler(main, "OnOpenOptionsClick"),
                                               Sub(f)
@@ -158,11 +247,13 @@ Public Class ExportImportTests
                                                   Later(f, Sub()
                                                                access.ConnectButton.PerformClick()
                                                                connection = GetType(SchemaExportForm).GetField("oleDBConn", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(access)
+                                                               exportEnabled = access.ExportButton.Enabled
                                                            End Sub)
                                               End Sub)
                          Assert.Contains(seen, Function(m) m.StartsWith("No Access database engine"))
                      End Sub)
         Assert.Null(connection)
+        Assert.False(exportEnabled)
     End Sub
 
     <Fact>
