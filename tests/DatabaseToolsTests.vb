@@ -134,6 +134,38 @@ Public Class DatabaseToolsTests
     End Sub
 
     <Fact>
+    Public Sub Options_OpenWithASavedDatePatternThatCannotFormat_AndShowNoSample()
+        Dim savedPattern As String = SettingsAccess.Settings.DateTimeFormat
+        Dim separatorBefore As String = AppHelpers.Separator
+        Dim pattern As String = Nothing, sample As String = Nothing
+        Try
+            ' "x" is no date pattern; the main window takes the saved one at start.
+            SettingsAccess.Settings.DateTimeFormat = "x"
+            OnUi(Sub()
+                     Dim main As MainForm = ShowMainForm()
+                     Try
+                         Answering(Sub() RunHandler(main, "OpenOptionsDialog"),
+                                   Sub(f)
+                                       Dim dlg = TryCast(f, SettingsForm)
+                                       If dlg Is Nothing Then f.Close() : Return
+                                       pattern = dlg.DateFormatCombo.Text
+                                       sample = dlg.DateSampleLabel.Text
+                                       dlg.Close()
+                                   End Sub)
+                     Finally
+                         CloseMainForm()
+                     End Try
+                 End Sub)
+            Assert.Equal("x", pattern)
+            Assert.Equal(String.Empty, sample)
+        Finally
+            SettingsAccess.Settings.DateTimeFormat = savedPattern
+            SettingsAccess.Settings.Save()
+            AppHelpers.Separator = separatorBefore
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Locale_IsStoredAndTheRebuildEndsInTheCodesOwnMessage()
         Dim before As Integer = SettingsAccess.Settings.LCID
         Dim chosen As Integer

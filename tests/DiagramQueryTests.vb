@@ -205,6 +205,128 @@ Public Class DiagramQueryTests
     End Sub
 
     <Fact>
+    Public Sub Builder_ADoubleClickOffAnyJoin_Clear_AndDistinctOnAndOff_LeaveAJoinedStatement_AndTheOpenResultWindowIsRefreshedQuietly()
+        ' The in-memory catalog of the test above answers in place of the engine.
+        Dim catalog As New SqliteConnection("Data Source=:memory:")
+        catalog.Open()
+        Using command = catalog.CreateCommand()
+            command.CommandText = "ATTACH ':memory:' AS INFORMATION_SCHEMA; CREATE TABLE INFORMATION_SCHEMA.COLUMNS (TABLE_NAME TEXT, COLUMN_NAME TEXT); " &
+                                  "INSERT INTO INFORMATION_SCHEMA.COLUMNS VALUES ('Orders', 'Id'), ('Orders', 'CustomerId'), ('Orders', 'Total'), ('Customers', 'Id'), ('Customers', 'Name');"
+            command.ExecuteNonQuery()
+        End Using
+        Dim doubleClick As Exception = Nothing
+        Dim sql As String = Nothing
+        Dim resultOpen As Boolean = False
+        Dim afterResultOpened As New List(Of String)
+        OnUi(Sub()
+                 Dim main As MainForm = ShowMainForm()
+                 AppHelpers.Connection = catalog
+                 AppHelpers.CatalogObject = New SqliteCommand()
+                 AppHelpers.TableObject = New SqliteDataAdapter()
+                 Try
+                     main.ResetView()
+                     Answering(Sub() main.MenuEntry28.PerformClick(),
+                               Sub(f)
+                                   If TypeOf f Is QueryWizardForm Then
+                                       f.BeginInvoke(New Action(Sub()
+                                                                    Dim w = DirectCast(f, QueryWizardForm)
+                                                                    ' No join is drawn yet, so a double-click on the diagram opens nothing.
+                                                                    doubleClick = Record.Exception(Sub() Raise(w.DiagramPanel, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)))
+                                                                    w.ClearMenuItem.PerformClick()
+                                                                    AppHelpers.SelectedTables = {"Orders", "Customers"}
+                                                                    w.JoinGrid.Rows.Add("Total", Nothing, "Orders", Nothing, True)
+                                                                    w.JoinGrid.Rows.Add("Name", Nothing, "Customers", Nothing, True)
+                                                                    w.AddCriteriaMenuItem.PerformClick()
+                                                                    For waited As Integer = 1 To 50
+                                                                        Application.DoEvents()
+                                                                        Threading.Thread.Sleep(20)
+                                                                    Next
+                                                                    ' The tables are not in the catalog: the result window opens empty
+                                                                    ' after the engine's message, and each rebuild refreshes it so.
+                                                                    w.ViewDataButton.PerformClick()
+                                                                    resultOpen = True
+                                                                    w.DistinctCheckBox.Checked = True
+                                                                    w.DistinctCheckBox.Checked = False
+                                                                    sql = w.SqlEditor.Text
+                                                                    resultOpen = False
+                                                                    Application.OpenForms.OfType(Of DataGridForm)().Single().Close()
+                                                                    w.Close()
+                                                                End Sub))
+                                   ElseIf TypeOf f Is QueryJoin Then
+                                       f.BeginInvoke(New Action(Sub()
+                                                                    Dim j = DirectCast(f, QueryJoin)
+                                                                    j.CBtable1.Text = "Orders"
+                                                                    j.CBtable2.Text = "Customers"
+                                                                    j.CBcolumn1.Items.Add("CustomerId")
+                                                                    j.CBcolumn1.SelectedIndex = 0
+                                                                    j.ButAddLeft.PerformClick()
+                                                                    j.CBcolumn2.Items.Add("Id")
+                                                                    j.CBcolumn2.SelectedIndex = 0
+                                                                    j.ButAddRt.PerformClick()
+                                                                    j.ButOK.PerformClick()
+                                                                End Sub))
+                                   Else
+                                       If resultOpen Then afterResultOpened.Add(MessageOf(f))
+                                       f.Close()
+                                   End If
+                               End Sub)
+                 Finally
+                     AppHelpers.Connection = Nothing
+                     AppHelpers.CatalogObject = Nothing
+                     AppHelpers.TableObject = Nothing
+                     AppHelpers.SelectedTables = Nothing
+                     CloseMainForm()
+                 End Try
+             End Sub)
+        catalog.Dispose()
+        Assert.Null(doubleClick)
+        Assert.Contains("INNER JOIN " & AppHelpers.QuoteIdentifier("Customers"), sql)
+        Assert.DoesNotContain("DISTINCT", sql)
+        ' The refreshes end in the engine's message; the empty result adds none of its own.
+        Assert.NotEmpty(afterResultOpened)
+        Assert.DoesNotContain("Cannot find table 0.", afterResultOpened)
+    End Sub
+
+    <Fact>
+    Public Sub Parameters_ForADatabaseNamedWithAnApostrophe_AreShownAndTheRunEndsAsForAnyName()
+        Dim savedParams As String = SettingsAccess.Settings.ParamXML
+        Dim shown As String = Nothing
+        Dim seen As List(Of String) = Nothing
+        Try
+            OnUi(Sub()
+                     Dim main As MainForm = ShowMainForm()
+                     Try
+                         AppHelpers.DatabasePath = Path.Combine(Path.GetTempPath(), "o'neil.sdf")
+                         SettingsAccess.Settings.ParamXML = String.Empty
+                         main.QueryTextBox.Text = "select name from customer where id = @id"
+                         seen = Answering(Sub() main.CancelButton.PerformClick(),
+                                          Sub(f)
+                                              If TypeOf f Is ParamsForm Then
+                                                  f.BeginInvoke(New Action(Sub()
+                                                                               Dim p = DirectCast(f, ParamsForm)
+                                                                               shown = String.Join("|", p.ParamsGrid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(1).Value)))
+                                                                               p.ParamsGrid.Rows(0).Cells(2).Value = "seven"
+                                                                               p.OkButton.PerformClick()
+                                                                           End Sub))
+                                              Else
+                                                  f.Close()
+                                              End If
+                                          End Sub)
+                     Finally
+                         AppHelpers.DatabasePath = String.Empty
+                         CloseMainForm()
+                     End Try
+                 End Sub)
+            Assert.Equal("@id", shown)
+            ' The same end as for shop.sdf in the test below.
+            Assert.Equal({"Parameter values", "Cannot find column [param]."}, seen.Skip(seen.Count - 2))
+        Finally
+            SettingsAccess.Settings.ParamXML = savedParams
+            SettingsAccess.Settings.Save()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Parameters_ValuesEnteredWhenAQueryRuns_AreKeptAndShownAtTheNextRun()
         Dim shownAgain As String = Nothing
         Dim first, second As List(Of String)
