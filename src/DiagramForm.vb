@@ -117,9 +117,13 @@ Public NotInheritable Class DiagramForm
 
         ' Clean the schema panel
         CanvasPanel.CreateGraphics.Clear(Color.White)
-        ' Restarting at 0 means newly added tables are numbered, and placed, from the first layout
-        ' slot again.
-        panelindex = 0
+        ' The tables still on the canvas keep slots 1 to panelindex, so newly added tables are
+        ' numbered, and placed, after them.
+        panelindex = CanvasPanel.Controls.Count
+        panels = New Panel(panelindex) {}
+        For masterIndex As Integer = 1 To panelindex
+            panels(masterIndex) = CType(CanvasPanel.Controls.Item(masterIndex - 1), Panel)
+        Next
 
     End Sub
 
@@ -1012,6 +1016,9 @@ Public NotInheritable Class DiagramForm
                     Return
                 End If
 
+                Do While Me.CanvasPanel.Controls.Count > 0
+                    Me.CanvasPanel.Controls.Item(0).Dispose()
+                Loop
                 Me.CanvasPanel.Controls.Clear()
                 UndoStack.Clear()
                 RedoStack.Clear()
