@@ -124,6 +124,82 @@ Public Class DiagramQueryTests
     End Sub
 
     <Fact>
+    Public Sub Diagram_ReloadClosedWithoutAChoice_KeepsTheTablesOfAnOpenedFile()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "diagram-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Dim saved As String = Path.Combine(folder, "in.sch")
+        File.WriteAllText(saved, String.Join(Environment.NewLine, {"", "Orders|30|40", ""}))
+        Dim names As String() = Nothing
+        RunFromMenu(Of DiagramForm)(Function(main) AddressOf main.MenuEntry27.PerformClick,
+                                    Sub(d)
+                                        AppHelpers.DatabasePath = String.Empty
+                                        d.OpenItem.PerformClick()
+                                        ' The table choice lists nothing (no database open) and is closed without OK.
+                                        WhenReady(Function() Application.OpenForms.OfType(Of ItemSelectionForm)().Any() AndAlso Not Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().Name = "MessageBoxForm"),
+                                                  Sub() Application.OpenForms.OfType(Of ItemSelectionForm)().Single().Close())
+                                        d.ReloadItem.PerformClick()
+                                        names = d.CanvasPanel.Controls.Cast(Of Control).Select(Function(c) c.Name).ToArray()
+                                        d.Close()
+                                    End Sub, saved)
+        Assert.Equal({"Orders"}, names)
+        Directory.Delete(folder, True)
+    End Sub
+
+    <Fact>
+    Public Sub Diagram_UndoAfterOpeningAnotherFile_LeavesItsTablesWhereTheFileHasThem()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "diagram-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Dim first As String = Path.Combine(folder, "first.sch"), second As String = Path.Combine(folder, "second.sch")
+        File.WriteAllText(first, String.Join(Environment.NewLine, {"", "Orders|30|40", ""}))
+        File.WriteAllText(second, String.Join(Environment.NewLine, {"", "Orders|200|200", ""}))
+        Dim afterUndo As Point
+        RunFromMenu(Of DiagramForm)(Function(main) AddressOf main.MenuEntry27.PerformClick,
+                                    Sub(d)
+                                        AppHelpers.DatabasePath = String.Empty
+                                        d.OpenItem.PerformClick()
+                                        Dim orders As Control = d.CanvasPanel.Controls("Orders")
+                                        Raise(orders, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                                        Raise(orders, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 105, 55, 0))
+                                        Raise(orders, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 105, 55, 0))
+                                        ' The same file dialog shows again, so it is answered here.
+                                        Dim dialogForm As Form = DirectCast(GetType(CommonDialog).GetField("form", Flags).GetValue(d.OpenDialog), Form)
+                                        WhenReady(Function() dialogForm.Visible, Sub() ChooseFile(d.OpenDialog, second))
+                                        d.OpenItem.PerformClick()
+                                        Raise(d, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.Z))
+                                        afterUndo = d.CanvasPanel.Controls("Orders").Location
+                                        d.Close()
+                                    End Sub, first)
+        Assert.Equal(New Point(200, 200), afterUndo)
+        Directory.Delete(folder, True)
+    End Sub
+
+    <Fact>
+    Public Sub Diagram_BoxDraggedPastTheLeftEdgeAndBack_LeavesTheOtherTablesInPlace()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "diagram-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Dim saved As String = Path.Combine(folder, "in.sch")
+        File.WriteAllText(saved, String.Join(Environment.NewLine, {"", "Orders|30|40", "Customers|300|60", ""}))
+        Dim orders, customers As Point
+        RunFromMenu(Of DiagramForm)(Function(main) AddressOf main.MenuEntry27.PerformClick,
+                                    Sub(d)
+                                        AppHelpers.DatabasePath = String.Empty
+                                        d.OpenItem.PerformClick()
+                                        Dim box As Control = d.CanvasPanel.Controls("Orders")
+                                        ' 40 px left (10 px past the edge), then 40 px back, then released.
+                                        Raise(box, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                                        Raise(box, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, -35, 5, 0))
+                                        Raise(box, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 45, 5, 0))
+                                        Raise(box, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 45, 5, 0))
+                                        orders = box.Location
+                                        customers = d.CanvasPanel.Controls("Customers").Location
+                                        d.Close()
+                                    End Sub, saved)
+        Assert.Equal(New Point(30, 40), orders)
+        Assert.Equal(New Point(300, 60), customers)
+        Directory.Delete(folder, True)
+    End Sub
+
+    <Fact>
     Public Sub Builder_FieldsAndAJoinEnteredByHand_BuildTheStatement_ItsOneLinePreview_AndTheResultWindow()
         ' The builder asks the open database which of the tables hold a column name (one: the name
         ' stands alone, more: it is qualified); an in-memory catalog answers in place of the engine.
