@@ -41,9 +41,9 @@ Partial Public NotInheritable Class MainForm
             ' before any lookup so values can be entered.
             If columns.Count > 0 AndAlso Not columns.Contains(":QUERY") Then
                 Dim tableName As String = IO.Path.GetFileName(AppHelpers.DatabasePath)
-                HostModule.Forms.ParamsForm.SetValues(columns)
-                HostModule.Forms.ParamsForm.SetFilter(tableName)
-                HostModule.Forms.ParamsForm.ShowDialog()
+                My.Forms.ParamsForm.SetValues(columns)
+                My.Forms.ParamsForm.SetFilter(tableName)
+                My.Forms.ParamsForm.ShowDialog()
 
                 For Each s As String In columns
                     Dim selectStr As String = "param='" & tableName.Replace("'", "''") & "' AND paramkey='" & s & "'"
@@ -116,7 +116,7 @@ Partial Public NotInheritable Class MainForm
             Dim ts As TimeSpan = stopWatch.Elapsed
             GetStatusLabel().Text = ts.TotalSeconds.ToString("N1") & CallerValidator.DecodeString(319843540)
 
-            AppHelpers.Connection.bxk()
+            AppHelpers.Connection.Close()
             GetProgressBar().Visible = False
 
             ' sql now holds the last statement only. The tree, tables and column grids are
@@ -409,7 +409,7 @@ Partial Public NotInheritable Class MainForm
             If MessageBox.Show(AppHelpers.Resources.GetString(CallerValidator.DecodeString(319828022)) & CurrentFileName, AppHelpers.Resources.GetString(CallerValidator.DecodeString(319828013)), MessageBoxButtons.YesNo) = DialogResult.Yes Then
                 Dim sql As String = CallerValidator.DecodeString(319852643) & AppHelpers.QuoteIdentifier(CurrentFileName)
                 Me.ExecuteAndCount(sql)
-                AppHelpers.Connection.bxk()
+                AppHelpers.Connection.Close()
                 Me.RebuildTree()
                 Me.ResetView()
                 Me.LoadTables()
@@ -433,7 +433,7 @@ Partial Public NotInheritable Class MainForm
     Public Sub UpdateField(ByVal tableName As String, ByVal columnName As String)
         Dim sql As String = CallerValidator.DecodeString(319859739) & tableName & CallerValidator.DecodeString(319853590) & columnName
         Me.ExecuteAndCount(sql)
-        AppHelpers.Connection.bxk()
+        AppHelpers.Connection.Close()
         Me.RebuildTree()
         Me.ResetView()
     End Sub
@@ -466,7 +466,7 @@ Partial Public NotInheritable Class MainForm
             sql = CallerValidator.DecodeString(319857868) & AppHelpers.QuoteIdentifier(tableName) & CallerValidator.DecodeString(319857886) & AppHelpers.QuoteIdentifier(columnName)
         End If
         Me.ExecuteAndCount(sql)
-        AppHelpers.Connection.bxk()
+        AppHelpers.Connection.Close()
     End Sub
 
     Private Sub OnTextEditClickAlt(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -511,7 +511,7 @@ Partial Public NotInheritable Class MainForm
             ' value means nothing runs and nothing is reloaded.
             If AppHelpers.UserName.Length > 0 Then
                 Me.ExecuteAndCount(AppHelpers.UserName)
-                AppHelpers.Connection.bxk()
+                AppHelpers.Connection.Close()
                 AppHelpers.TempFolder = String.Empty
                 Me.RebuildTree()
                 Me.LoadColumnGrids()
@@ -541,7 +541,7 @@ Partial Public NotInheritable Class MainForm
                     AppHelpers.TempFolder = CallerValidator.DecodeString(319859739) & AppHelpers.QuoteIdentifier(CurrentFileName) & CallerValidator.DecodeString(319860212) & AppHelpers.ServerName
                 End If
                 Me.ExecuteAndCount(AppHelpers.TempFolder)
-                AppHelpers.Connection.bxk()
+                AppHelpers.Connection.Close()
                 ' Both shared values are cleared so the next dialog does not run a leftover
                 ' statement.
                 AppHelpers.TempFolder = String.Empty
