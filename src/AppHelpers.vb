@@ -139,7 +139,7 @@ Module AppHelpers
                 SettingsAccess.Settings.Save()
                 MessageBox.Show(Resources.GetString(CallerValidator.brl(319824671)) & Environment.NewLine & Resources.GetString(CallerValidator.brl(319824876)), Resources.GetString(CallerValidator.brl(319824889)), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                 LicenseState = 0
-                HostModule.Forms.cbg().Close()
+                My.Forms.MainForm.Close()
                 End
             End If
             ResetTables()
@@ -418,14 +418,14 @@ Module AppHelpers
         ' Create and run the DDL commands needed to build the updated table
         Dim ds As New DataSet
         Dim quotedTable As String = QuoteIdentifier(tableName)
-        Dim currentColumns() As String = HostModule.Forms.cbg().GetColumnValues(tableName)
+        Dim currentColumns() As String = My.Forms.MainForm.GetColumnValues(tableName)
 
         ' Return if there's no difference.
         If newColumns.Cast(Of String)().SequenceEqual(currentColumns) Then Exit Sub
 
         Dim rebuild As Boolean = False
-        Dim primaryColumn As String = HostModule.Forms.cbg().GetScalarText(tableName)
-        Dim lastIndex As Integer = HostModule.Forms.cbg().CountMatching(tableName) - 1
+        Dim primaryColumn As String = My.Forms.MainForm.GetScalarText(tableName)
+        Dim lastIndex As Integer = My.Forms.MainForm.CountMatching(tableName) - 1
         Dim primaryOrdinal As Integer = Array.IndexOf(newColumns, primaryColumn)
         If primaryColumn <> String.Empty Then
             If primaryOrdinal > lastIndex Then
@@ -455,9 +455,9 @@ Module AppHelpers
             commands.AppendLine(CallerValidator.brl(319859284))
             Dim columnDefinitions() As String
             If DatabaseType = CallerValidator.brl(319861262) Then
-                columnDefinitions = HostModule.Forms.cbg().BuildDelimitedRows(tableName, CallerValidator.brl(319857878) & Environment.NewLine, String.Empty, String.Empty, String.Empty)
+                columnDefinitions = My.Forms.MainForm.BuildDelimitedRows(tableName, CallerValidator.brl(319857878) & Environment.NewLine, String.Empty, String.Empty, String.Empty)
             Else
-                columnDefinitions = HostModule.Forms.cbg().GenerateInsertScripts(tableName, CallerValidator.brl(319857878) & Environment.NewLine, String.Empty, String.Empty, String.Empty)
+                columnDefinitions = My.Forms.MainForm.GenerateInsertScripts(tableName, CallerValidator.brl(319857878) & Environment.NewLine, String.Empty, String.Empty, String.Empty)
             End If
             commands.Append(String.Join(String.Empty, columnDefinitions))
         Else
@@ -485,7 +485,7 @@ Module AppHelpers
             For i As Integer = n To newColumns.Length - 1
                 Dim columnName As String = CStr(newColumns(i))
                 Dim quotedColumn As String = QuoteIdentifier(columnName)
-                Dim definition As String = HostModule.Forms.cbg().GetFormattedValue(tableName, columnName)
+                Dim definition As String = My.Forms.MainForm.GetFormattedValue(tableName, columnName)
 
                 If definition.StartsWith(CallerValidator.brl(319825516)) Then
                     commands.AppendLine(CallerValidator.brl(319859739) & quotedTable & CallerValidator.brl(319853590) & quotedColumn & CallerValidator.brl(319857878))
@@ -516,7 +516,7 @@ Module AppHelpers
         Dim tableCommands As New StringBuilder()
         Dim relatedTables As New List(Of String)()
         ds.Clear()
-        HostModule.Forms.cbg().FillDataSet(CallerValidator.brl(319877737) & tableName & CallerValidator.brl(319877695), ds)
+        My.Forms.MainForm.FillDataSet(CallerValidator.brl(319877737) & tableName & CallerValidator.brl(319877695), ds)
         For Each row As DataRow In ds.Tables(0).Rows
             relatedTables.Add(row(CallerValidator.brl(319858506)).ToString())
         Next
@@ -524,7 +524,7 @@ Module AppHelpers
         For Each related As String In relatedTables
             Dim quotedRelated As String = QuoteIdentifier(related)
             ds.Clear()
-            HostModule.Forms.cbg().FillDataSet(CallerValidator.brl(319825492) & related & CallerValidator.brl(319825596) & tableName & CallerValidator.brl(319825541), ds)
+            My.Forms.MainForm.FillDataSet(CallerValidator.brl(319825492) & related & CallerValidator.brl(319825596) & tableName & CallerValidator.brl(319825541), ds)
             Dim createCommand As String = If(ds.Tables(0).Rows(0)(CallerValidator.brl(319876839)) = -1, CallerValidator.brl(319876824), CallerValidator.brl(319876852))
             createCommands.Append(createCommand & quotedRelated & CallerValidator.brl(319825734) & quotedTable & CallerValidator.brl(319859861))
 
@@ -540,11 +540,11 @@ Module AppHelpers
         Dim defaultCommands As New StringBuilder()
         Dim columnCommands As New StringBuilder()
         ds.Clear()
-        HostModule.Forms.cbg().FillDataSet(String.Format(CallerValidator.brl(319876408), tableName), ds)
+        My.Forms.MainForm.FillDataSet(String.Format(CallerValidator.brl(319876408), tableName), ds)
         For Each row As DataRow In ds.Tables(0).Rows
             Dim columnName As String = row(CallerValidator.brl(319859507)).ToString()
             Dim columnSet As New DataSet
-            HostModule.Forms.cbg().FillDataSet(String.Format(CallerValidator.brl(319825708), columnName, tableName), columnSet)
+            My.Forms.MainForm.FillDataSet(String.Format(CallerValidator.brl(319825708), columnName, tableName), columnSet)
             Dim defaultValue As String = columnSet.Tables(0).Rows(0)(CallerValidator.brl(319851702)).ToString()
             Dim constraintNames As New List(Of String)()
             For Each constraintRow As DataRow In columnSet.Tables(0).Rows
@@ -559,7 +559,7 @@ Module AppHelpers
         Dim keyCommands As New StringBuilder()
         Dim dropCommands As New StringBuilder()
         ds.Clear()
-        HostModule.Forms.cbg().FillDataSet(CallerValidator.brl(319876869) & tableName & CallerValidator.brl(319876132) & tableName & CallerValidator.brl(319862933), ds)
+        My.Forms.MainForm.FillDataSet(CallerValidator.brl(319876869) & tableName & CallerValidator.brl(319876132) & tableName & CallerValidator.brl(319862933), ds)
 
         Dim keyNames(ds.Tables(0).Rows.Count - 1) As String
         For k As Integer = 0 To ds.Tables(0).Rows.Count - 1
@@ -569,7 +569,7 @@ Module AppHelpers
         ' Two rows are returned for each index or foreign key
         For x As Integer = 0 To keyNames.GetUpperBound(0)
             ds.Clear()
-            HostModule.Forms.cbg().FillDataSet(CallerValidator.brl(319859180) & keyNames(x) & CallerValidator.brl(319860438) & keyNames(x) & CallerValidator.brl(319860612), ds)
+            My.Forms.MainForm.FillDataSet(CallerValidator.brl(319859180) & keyNames(x) & CallerValidator.brl(319860438) & keyNames(x) & CallerValidator.brl(319860612), ds)
 
             Dim indexColumns As New StringBuilder()
             Dim foreignColumns As New StringBuilder()
@@ -614,17 +614,17 @@ Module AppHelpers
         ' Run the commands
         Dim dropStatements() As String = dropCommands.ToString().Split(New String() {CallerValidator.brl(319857878) & Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries)
         For Each statement As String In dropStatements
-            HostModule.Forms.cbg().ExecuteAndCount(statement.Trim())
+            My.Forms.MainForm.ExecuteAndCount(statement.Trim())
         Next
 
         Dim columnStatements() As String = columnCommands.ToString().Split(New String() {CallerValidator.brl(319857878) & Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries)
         For Each statement As String In columnStatements
-            HostModule.Forms.cbg().ExecuteAndCount(statement.Trim())
+            My.Forms.MainForm.ExecuteAndCount(statement.Trim())
         Next
 
         Dim tableStatements() As String = tableCommands.ToString().Split(New String() {CallerValidator.brl(319857878) & Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries)
         For Each statement As String In tableStatements
-            HostModule.Forms.cbg().ExecuteAndCount(statement.Trim())
+            My.Forms.MainForm.ExecuteAndCount(statement.Trim())
         Next
 
         Try
@@ -632,7 +632,7 @@ Module AppHelpers
             For Each statement As String In alterStatements
                 Dim trimmed As String = statement.Trim()
                 If Not String.IsNullOrEmpty(trimmed) Then
-                    HostModule.Forms.cbg().ExecuteAndCount(trimmed)
+                    My.Forms.MainForm.ExecuteAndCount(trimmed)
                 End If
             Next
         Catch
@@ -640,17 +640,17 @@ Module AppHelpers
 
         Dim defaultStatements() As String = defaultCommands.ToString().Split(New String() {CallerValidator.brl(319857878) & Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries)
         For Each statement As String In defaultStatements
-            HostModule.Forms.cbg().ExecuteAndCount(statement.Trim())
+            My.Forms.MainForm.ExecuteAndCount(statement.Trim())
         Next
 
         Dim keyStatements() As String = keyCommands.ToString().Split(New String() {CallerValidator.brl(319857878) & Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries)
         For Each statement As String In keyStatements
-            HostModule.Forms.cbg().ExecuteAndCount(statement.Trim())
+            My.Forms.MainForm.ExecuteAndCount(statement.Trim())
         Next
 
         Dim createStatements() As String = createCommands.ToString().Split(New String() {CallerValidator.brl(319857878) & Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries)
         For Each statement As String In createStatements
-            HostModule.Forms.cbg().ExecuteAndCount(statement.Trim())
+            My.Forms.MainForm.ExecuteAndCount(statement.Trim())
         Next
 
         CallByName(Connection, CallerValidator.brl(319861280), CallType.Method)
@@ -692,10 +692,10 @@ Module AppHelpers
                     CallByName(Command, CallerValidator.brl(319876942), CallType.Set, Connection)
                     CallByName(Command, CallerValidator.brl(319867706), CallType.Let, CommandType.Text)
 
-                    HostModule.Forms.cbg().StatusStrip1.Items(CallerValidator.brl(319825250)).Text = CallerValidator.brl(319825267)
-                    HostModule.Forms.cbg().MenuEntry08.Enabled = False
-                    HostModule.Forms.cbg().MenuEntry07.Enabled = False
-                    HostModule.Forms.cbg().RecentFile2Item.Enabled = False
+                    My.Forms.MainForm.StatusStrip1.Items(CallerValidator.brl(319825250)).Text = CallerValidator.brl(319825267)
+                    My.Forms.MainForm.MenuEntry08.Enabled = False
+                    My.Forms.MainForm.MenuEntry07.Enabled = False
+                    My.Forms.MainForm.RecentFile2Item.Enabled = False
 
                 Case CallerValidator.brl(319862671)
                     Connection = SecondaryAssembly.CreateInstance(CallerValidator.brl(319861830))
@@ -712,10 +712,10 @@ Module AppHelpers
                     CallByName(Command, CallerValidator.brl(319876942), CallType.Set, Connection)
                     CallByName(Command, CallerValidator.brl(319867706), CallType.Let, CommandType.Text)
 
-                    HostModule.Forms.cbg().StatusStrip1.Items(CallerValidator.brl(319825250)).Text = CallerValidator.brl(319825221)
-                    HostModule.Forms.cbg().MenuEntry08.Enabled = True
-                    HostModule.Forms.cbg().MenuEntry07.Enabled = False
-                    HostModule.Forms.cbg().RecentFile2Item.Enabled = True
+                    My.Forms.MainForm.StatusStrip1.Items(CallerValidator.brl(319825250)).Text = CallerValidator.brl(319825221)
+                    My.Forms.MainForm.MenuEntry08.Enabled = True
+                    My.Forms.MainForm.MenuEntry07.Enabled = False
+                    My.Forms.MainForm.RecentFile2Item.Enabled = True
 
                 Case CallerValidator.brl(319861262)
                     Connection = TertiaryAssembly.CreateInstance(CallerValidator.brl(319861830))
@@ -732,10 +732,10 @@ Module AppHelpers
                     CallByName(Command, CallerValidator.brl(319876942), CallType.Set, Connection)
                     CallByName(Command, CallerValidator.brl(319867706), CallType.Let, CommandType.Text)
 
-                    HostModule.Forms.cbg().StatusStrip1.Items(CallerValidator.brl(319825250)).Text = CallerValidator.brl(319825239)
-                    HostModule.Forms.cbg().MenuEntry08.Enabled = True
-                    HostModule.Forms.cbg().MenuEntry07.Enabled = True
-                    HostModule.Forms.cbg().RecentFile2Item.Enabled = True
+                    My.Forms.MainForm.StatusStrip1.Items(CallerValidator.brl(319825250)).Text = CallerValidator.brl(319825239)
+                    My.Forms.MainForm.MenuEntry08.Enabled = True
+                    My.Forms.MainForm.MenuEntry07.Enabled = True
+                    My.Forms.MainForm.RecentFile2Item.Enabled = True
 
                 Case CallerValidator.brl(319873762)
                     MessageBox.Show(dbPath & String.Format(Resources.GetString(CallerValidator.brl(319873789)), Environment.NewLine), Resources.GetString(CallerValidator.brl(319873736)), MessageBoxButtons.OK)
@@ -750,7 +750,7 @@ Module AppHelpers
                     Exit Sub
             End Select
 
-            HostModule.Forms.cbg().ConnectToDatabase()
+            My.Forms.MainForm.ConnectToDatabase()
         Catch ex As Exception
             SettingsAccess.Settings.filename = String.Empty
             SettingsAccess.Settings.Save()
@@ -790,7 +790,7 @@ Module AppHelpers
                 Case Else
                     MessageBox.Show(CallerValidator.brl(319825312) & errorNumber & Environment.NewLine & ex.ToString, Resources.GetString(CallerValidator.brl(319825330)), MessageBoxButtons.OK)
             End Select
-            HostModule.Forms.cbg().Close()
+            My.Forms.MainForm.Close()
         End Try
     End Sub
 
@@ -841,8 +841,8 @@ Module AppHelpers
         Dim columnName As String
         Try
             ConnectToDatabase(DatabasePath)
-            HostModule.Forms.cbg().ConnectToDatabase()
-            HostModule.Forms.cbg().FillDataSet(CallerValidator.brl(319826530) & Replace(tableName, "'", "''") & CallerValidator.brl(319861375), dst)
+            My.Forms.MainForm.ConnectToDatabase()
+            My.Forms.MainForm.FillDataSet(CallerValidator.brl(319826530) & Replace(tableName, "'", "''") & CallerValidator.brl(319861375), dst)
             Dim rows() As String
             Dim seed As Integer = -1
             Dim increment As Integer = -1
@@ -853,7 +853,7 @@ Module AppHelpers
                 identityColumn = dst.Tables(0).Rows(0)(CallerValidator.brl(319857672)).ToString
             End If
             dst.Reset()
-            HostModule.Forms.cbg().FillDataSet(CallerValidator.brl(319826677) & Replace(tableName, "'", "''") & CallerValidator.brl(319861375), dst)
+            My.Forms.MainForm.FillDataSet(CallerValidator.brl(319826677) & Replace(tableName, "'", "''") & CallerValidator.brl(319861375), dst)
             ReDim rows(dst.Tables(0).Rows.Count - 1)
             tstr = New StringBuilder
             For i = 0 To dst.Tables(0).Rows.Count - 1
@@ -884,7 +884,7 @@ Module AppHelpers
             Dim seed As Integer = -1
             Dim increment As Integer = -1
             Dim identityColumn As String = String.Empty
-            HostModule.Forms.cbg().FillDataSet(CallerValidator.brl(319826921) & tableName & CallerValidator.brl(319861375), ds)
+            My.Forms.MainForm.FillDataSet(CallerValidator.brl(319826921) & tableName & CallerValidator.brl(319861375), ds)
             If ds.Tables(0).Rows.Count > 0 Then
                 seed = CInt(ds.Tables(0).Rows(0)(CallerValidator.brl(319826658)))
                 increment = CInt(ds.Tables(0).Rows(0)(CallerValidator.brl(319855553)))
@@ -892,7 +892,7 @@ Module AppHelpers
             End If
             ds.Reset()
             For Each column As String In columns
-                HostModule.Forms.cbg().FillDataSet(CallerValidator.brl(319826677) & Replace(tableName, "'", "''") & CallerValidator.brl(319826822) & Replace(column, "'", "''") & CallerValidator.brl(319861375), ds)
+                My.Forms.MainForm.FillDataSet(CallerValidator.brl(319826677) & Replace(tableName, "'", "''") & CallerValidator.brl(319826822) & Replace(column, "'", "''") & CallerValidator.brl(319861375), ds)
                 Using ds
                     If ds.Tables(0).Rows.Count > 0 Then
                         Dim columnName As String = ds.Tables(0).Rows(0)(CallerValidator.brl(319857672)).ToString

@@ -160,13 +160,13 @@ Public NotInheritable Class DiagramForm
         schemacontrol.SetTitle(TableName)
 
         ' Write Fields
-        fields = HostModule.Forms.MainForm.GetColumnValues(TableName)
+        fields = My.Forms.MainForm.GetColumnValues(TableName)
         ' The stored value is the last field index. The drawing loops run 0 To it inclusive, so a
         ' table without fields (-1) draws no rows.
         schemacontrol.SetIndex(fields.Length - 1)
         schemacontrol.SetItems(fields)
         ' Write Field Flags
-        schemacontrol.SetFlags(fields.Select(Function(field) HostModule.Forms.MainForm.HasRecord(TableName, field)).ToArray())
+        schemacontrol.SetFlags(fields.Select(Function(field) My.Forms.MainForm.HasRecord(TableName, field)).ToArray())
         schemacontrol.Width = GetControlWidth(TableName, fields)
         ' Title row, one row per field, one spare row and 3 px. For example, 4 fields give 20 * 6
         ' + 3 = 123.
@@ -839,7 +839,7 @@ Public NotInheritable Class DiagramForm
                 ' Both IN lists use the same table list, so only relations whose two ends are
                 ' selected are read. The caller builds the list with single quotes doubled.
                 Dim constraintQuery As String = String.Format("SELECT CONSTRAINT_NAME, CONSTRAINT_TABLE_NAME, UNIQUE_CONSTRAINT_TABLE_NAME FROM INFORMATION_SCHEMA.REFERENTIAL_CONSTRAINTS WHERE CONSTRAINT_TABLE_NAME IN ({0}) AND UNIQUE_CONSTRAINT_TABLE_NAME IN ({1})", tableList, tableList)
-                HostModule.Forms.MainForm.FillDataSet(constraintQuery, constraintData)
+                My.Forms.MainForm.FillDataSet(constraintQuery, constraintData)
                 For Each row In constraintData.Tables(0).Rows
                     relation = New Relation
                     relation.Name = row("CONSTRAINT_NAME").ToString
@@ -847,13 +847,13 @@ Public NotInheritable Class DiagramForm
                     relation.RightTable = row("UNIQUE_CONSTRAINT_TABLE_NAME").ToString
                     columnData = New DataSet
                     Dim columnQuery As String = String.Format("SELECT COLUMN_NAME FROM INFORMATION_SCHEMA.KEY_COLUMN_USAGE WHERE CONSTRAINT_NAME = '{0}' AND TABLE_NAME = '{1}' ORDER BY ORDINAL_POSITION", relation.Name.Replace("'", "''"), relation.LeftTable.Replace("'", "''"))
-                    HostModule.Forms.MainForm.FillDataSet(columnQuery, columnData)
+                    My.Forms.MainForm.FillDataSet(columnQuery, columnData)
                     relation.LeftColumns = ObtainArgumentField(columnData, "COLUMN_NAME")
                     ' Reset drops the table filled for the previous relation, so Tables(0) holds
                     ' only this constraint's rows.
                     referenceData.Reset()
                     Dim referenceQuery As String = String.Format("SELECT K.TABLE_NAME, K.COLUMN_NAME FROM INFORMATION_SCHEMA.REFERENTIAL_CONSTRAINTS R INNER JOIN INFORMATION_SCHEMA.KEY_COLUMN_USAGE K ON K.CONSTRAINT_NAME = R.UNIQUE_CONSTRAINT_NAME WHERE R.CONSTRAINT_NAME = '{0}' ORDER BY K.ORDINAL_POSITION", relation.Name.Replace("'", "''"))
-                    HostModule.Forms.MainForm.FillDataSet(referenceQuery, referenceData)
+                    My.Forms.MainForm.FillDataSet(referenceQuery, referenceData)
                     ' RightTable is replaced by the table that owns the referenced key. If no rows
                     ' come back, Rows(0) throws and the Catch returns Nothing for all relations.
                     relation.RightTable = referenceData.Tables(0).Rows(0)("TABLE_NAME").ToString
@@ -1044,11 +1044,11 @@ Public NotInheritable Class DiagramForm
                     panelUndoStack.SetTitle(tableRecord(0))
 
                     ' Write Fields
-                    schemaInfo = If(HostModule.Forms.MainForm.GetColumnValues(tableRecord(0)), New String() {})
+                    schemaInfo = If(My.Forms.MainForm.GetColumnValues(tableRecord(0)), New String() {})
                     fieldCount = schemaInfo.Length - 1
                     panelUndoStack.SetIndex(fieldCount)
                     panelUndoStack.SetItems(schemaInfo)
-                    panelUndoStack.SetFlags(schemaInfo.Select(Function(field, index) HostModule.Forms.MainForm.HasRecord(tableRecord(0), field)).ToArray())
+                    panelUndoStack.SetFlags(schemaInfo.Select(Function(field, index) My.Forms.MainForm.HasRecord(tableRecord(0), field)).ToArray())
 
                     ' Width of the widest field
                     contentTableWidth = If(ArrayUtil.HasItems(schemaInfo), schemaInfo.Max(Function(info) TextRenderer.MeasureText(info, RelationshipFont).Width) + 24, 0)

@@ -123,7 +123,7 @@ Public NotInheritable Class ExportForm2
         End If
 
         ' The main window is reloaded after the copy so that it reflects the written file.
-        HostModule.Forms.MainForm.RebuildTree()
+        My.Forms.MainForm.RebuildTree()
         Me.Close()
 
     End Sub
@@ -212,7 +212,7 @@ Public NotInheritable Class ExportForm2
 
     Private Sub BtnSaveAs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TestButton.Click
 
-        With HostModule.Forms.MainForm.ExportDialog
+        With My.Forms.MainForm.ExportDialog
             ' The dialog belongs to the main window, so settings left by earlier callers are reset
             ' first.
             .Reset()
@@ -224,9 +224,9 @@ Public NotInheritable Class ExportForm2
             .OverwritePrompt = True
         End With
 
-        If HostModule.Forms.MainForm.ExportDialog.ShowDialog() <> DialogResult.Cancel Then
+        If My.Forms.MainForm.ExportDialog.ShowDialog() <> DialogResult.Cancel Then
 
-            Me.PathLabel.Text = HostModule.Forms.MainForm.ExportDialog.FileName
+            Me.PathLabel.Text = My.Forms.MainForm.ExportDialog.FileName
 
         End If
 

@@ -119,7 +119,7 @@ Public NotInheritable Class ExportOptionsForm2
 #Region "Set Filename"
 
     Private Sub btnBrowse_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BrowseButton.Click
-        With HostModule.Forms.MainForm.ExportDialog
+        With My.Forms.MainForm.ExportDialog
             ' The save dialog belongs to the main form, so Reset clears settings left over from
             ' its other uses.
             .Reset()
@@ -131,8 +131,8 @@ Public NotInheritable Class ExportOptionsForm2
             ' With no overwrite prompt, an existing file is caught by the check below and rejected
             ' instead of being overwritten.
             .OverwritePrompt = False
-            If HostModule.Forms.MainForm.ExportDialog.ShowDialog() = DialogResult.OK Then
-                Dim strPath As String = HostModule.Forms.MainForm.ExportDialog.FileName
+            If My.Forms.MainForm.ExportDialog.ShowDialog() = DialogResult.OK Then
+                Dim strPath As String = My.Forms.MainForm.ExportDialog.FileName
                 SDBFileName.Text = strPath
                 ' Grows the dialog 8 pixels per character beyond 50, with 500 as the minimum. For
                 ' example, an 80-character path gives 500 + 30 * 8 = 740.

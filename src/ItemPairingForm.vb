@@ -57,7 +57,7 @@ Public NotInheritable Class ItemPairingForm
         cb.BeginUpdate()
         cb.Items.Clear()
         ' GetColumnValues gives Nothing once it has shown why the query failed.
-        cb.Items.AddRange(If(HostModule.DatabaseAccess.Current.GetColumnValues(field), New String() {}).ToArray)
+        cb.Items.AddRange(If(My.Forms.MainForm.GetColumnValues(field), New String() {}).ToArray)
         cb.Sorted = True
         cb.EndUpdate()
     End Sub
@@ -293,7 +293,7 @@ Public NotInheritable Class ItemPairingForm
         If LookupTextBox.Enabled Then Exit Sub
         Try
             Dim cmd = String.Concat(sql9, LookupTextBox.Text, sql_where_name, sqlEnd)
-            HostModule.DatabaseAccess.Current.FillDataSet(cmd, pairDataSet)
+            My.Forms.MainForm.FillDataSet(cmd, pairDataSet)
             Dim data_row = pairDataSet.Tables(0).Rows(0)
             RightCategoryComboBox.Text = data_row(taxon).ToString
             Header.AppendLine(String.Format(data_taxon_struct_name, QuoteIdentifier(data_row(taxon).ToString), QuoteIdentifier(LookupTextBox.Text)))
@@ -306,7 +306,7 @@ Public NotInheritable Class ItemPairingForm
             Next
             pairDataSet.Reset()
             cmd = String.Concat(sql10, LookupTextBox.Text, sql_where_name, sqlEnd)
-            HostModule.DatabaseAccess.Current.FillDataSet(cmd, pairDataSet)
+            My.Forms.MainForm.FillDataSet(cmd, pairDataSet)
             LeftCategoryComboBox.Text = pairDataSet.Tables(0).Rows(0)(type).ToString
             For Each component As DataRow In pairDataSet.Tables(0).Rows
                 LeftListBox.Items.Add(QuoteIdentifier(component([structure]).ToString))

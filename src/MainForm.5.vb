@@ -201,8 +201,8 @@ Partial Public NotInheritable Class MainForm
         Try
             ' A non-blank first argument becomes the saved database file. Errors while reading it
             ' are ignored.
-            If HostModule.Application.CommandLineArgs.Count > 0 Then
-                Dim commandArg As String = HostModule.Application.CommandLineArgs(0)
+            If My.Application.CommandLineArgs.Count > 0 Then
+                Dim commandArg As String = My.Application.CommandLineArgs(0)
                 If Trim(commandArg) <> String.Empty Then
                     SettingsAccess.Settings.filename = commandArg
                     SettingsAccess.Settings.Save()

@@ -61,7 +61,7 @@ Public NotInheritable Class OrderEditorForm
         ' Relies on arrLkFields having been filled by LoadValues. When NameBox is enabled, the
         ' header, footer and sSql keep their current values, which are empty at first.
         If NameBox.Enabled = False Then
-            If (HostModule.DatabaseAccess.Current.HasRecord(NameBox.Text)) Then
+            If (My.Forms.MainForm.HasRecord(NameBox.Text)) Then
                 arrSqlHeader = "SELECT " & strField & " FROM " & AppHelpers.QuoteIdentifier(NameBox.Text) & ";" & System.Environment.NewLine
             Else
                 arrSqlHeader = "SELECT DISTINCT " & strField & " FROM " & AppHelpers.QuoteIdentifier(NameBox.Text) & ";" & System.Environment.NewLine
@@ -77,7 +77,7 @@ Public NotInheritable Class OrderEditorForm
                 ds.Clear()
                 ' Matches the exact value or any value starting with it; only the first row's RID
                 ' is used.
-                Call HostModule.DatabaseAccess.Current.FillDataSet("SELECT * FROM " & AppHelpers.QuoteIdentifier(SourceComboBox.Text) & " WHERE VALUE = '" & arrLkFields(intCounter).Replace("'", "''") & "' UNION SELECT * FROM " & AppHelpers.QuoteIdentifier(SourceComboBox.Text) & " WHERE VALUE LIKE '" & arrLkFields(intCounter).Replace("'", "''") & "%'", ds)
+                Call My.Forms.MainForm.FillDataSet("SELECT * FROM " & AppHelpers.QuoteIdentifier(SourceComboBox.Text) & " WHERE VALUE = '" & arrLkFields(intCounter).Replace("'", "''") & "' UNION SELECT * FROM " & AppHelpers.QuoteIdentifier(SourceComboBox.Text) & " WHERE VALUE LIKE '" & arrLkFields(intCounter).Replace("'", "''") & "%'", ds)
 
                 If ds.Tables(0).Rows.Count > 0 Then
                     lkFieldName(intCounter) = CStr(ds.Tables(0).Rows(0).Item("RID"))
@@ -91,7 +91,7 @@ Public NotInheritable Class OrderEditorForm
 
                 If arrField <> String.Empty Then
                     ds.Clear()
-                    Call HostModule.DatabaseAccess.Current.FillDataSet("SELECT * FROM " & AppHelpers.QuoteIdentifier(arrField) & " WHERE RID = '" & arrField.Replace("'", "''") & "'", ds)
+                    Call My.Forms.MainForm.FillDataSet("SELECT * FROM " & AppHelpers.QuoteIdentifier(arrField) & " WHERE RID = '" & arrField.Replace("'", "''") & "'", ds)
 
                     ' A newline goes between statements, never before the first one.
                     If sSql.Length > 0 Then
@@ -303,7 +303,7 @@ Public NotInheritable Class OrderEditorForm
 
         Dim sField() As String = Nothing
         ' GetColumnValues gives Nothing once it has shown why the query failed.
-        sField = If(HostModule.DatabaseAccess.Current.GetColumnValues(SourceComboBox.Text), New String() {})
+        sField = If(My.Forms.MainForm.GetColumnValues(SourceComboBox.Text), New String() {})
         For Each Fds As String In sField
             AddComboBox.Items.Add(Fds.ToString)
         Next
@@ -460,7 +460,7 @@ Public NotInheritable Class OrderEditorForm
         If (SourceComboBox.Enabled = False) Then
             Try
                 ' run through the selected item
-                Call HostModule.DatabaseAccess.Current.FillDataSet("SELECT * FROM " & AppHelpers.QuoteIdentifier(SourceComboBox.Text) & " WHERE RID = '" & NameBox.Text.Replace("'", "''") & "'", ds)
+                Call My.Forms.MainForm.FillDataSet("SELECT * FROM " & AppHelpers.QuoteIdentifier(SourceComboBox.Text) & " WHERE RID = '" & NameBox.Text.Replace("'", "''") & "'", ds)
 
                 ' One slot per row. With no rows, reading Rows(0) below throws and the catch shows
                 ' the message.

@@ -11,8 +11,8 @@ Partial Class PromptDialog
     Private Sub CancelButton_Click(sender As Object, e As EventArgs) Handles CancelButton.Click
         ' The typed name is the target, the main window's current file name is the source, and the
         ' check box decides whether rows are copied.
-        RunBatch(ValueTextBox.Text, HostModule.Forms.MainForm.CurrentFileName, RememberCheck.Checked)
-        With HostModule.Forms.MainForm
+        RunBatch(ValueTextBox.Text, My.Forms.MainForm.CurrentFileName, RememberCheck.Checked)
+        With My.Forms.MainForm
             .RebuildTree()
             ' LoadTables, LoadColumnGrids, UpdateFileSizeLabel and SelectTreeNode run after
             ' CurrentFileName is set to the new name.
@@ -33,13 +33,13 @@ Partial Class PromptDialog
         Dim rows As String()
         If includeData Then
             If AppHelpers.DatabaseType = "" Then
-                rows = HostModule.Forms.MainForm.BuildDelimitedRows(sourceName, "" & Environment.NewLine, newName, String.Empty, String.Empty)
+                rows = My.Forms.MainForm.BuildDelimitedRows(sourceName, "" & Environment.NewLine, newName, String.Empty, String.Empty)
             Else
-                rows = HostModule.Forms.MainForm.GenerateInsertScripts(sourceName, "" & Environment.NewLine, newName, String.Empty, String.Empty)
+                rows = My.Forms.MainForm.GenerateInsertScripts(sourceName, "" & Environment.NewLine, newName, String.Empty, String.Empty)
             End If
             script.AppendLine(String.Join(Environment.NewLine, rows))
         End If
-        indexes = HostModule.Forms.MainForm.FormatRows(sourceName)
+        indexes = My.Forms.MainForm.FormatRows(sourceName)
         If indexes.Length > 0 Then
             Dim indexName As String = newName & ""
             For index = 0 To indexes.Length - 1
@@ -56,7 +56,7 @@ Partial Class PromptDialog
             ' IsDirty goes back to False only if every statement ran without throwing.
             AppHelpers.IsDirty = True
             For Each statement As String In statements
-                HostModule.Forms.MainForm.ExecuteAndCount(statement)
+                My.Forms.MainForm.ExecuteAndCount(statement)
                 ' When SkipValidation is set, only the first statement runs.
                 If AppHelpers.SkipValidation Then
                     Exit For

@@ -62,7 +62,7 @@ Public Class QueryJoin
     End Sub
     Private Sub LoadColnames(ByVal TableName As String)
         ' ColNames is shared by both sides and is overwritten on every call.
-        ColNames = HostModule.DatabaseAccess.Current.GetColumnValues(TableName)
+        ColNames = My.Forms.MainForm.GetColumnValues(TableName)
     End Sub
     Private Sub CBtable1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CBtable1.SelectedIndexChanged
         LoadLeftCols()

@@ -208,7 +208,7 @@ Public NotInheritable Class QueryWizardForm
                     newPanel.SetTitle(AppHelpers.SelectedTables(i))
                     clickedPanelItem = newPanel
 
-                    fields = HostModule.DatabaseAccess.Current.GetColumnValues(AppHelpers.SelectedTables(i))
+                    fields = My.Forms.MainForm.GetColumnValues(AppHelpers.SelectedTables(i))
                     ' Item 0 is always "* (all columns)", so panel row indexes are column indexes
                     ' + 1. Its flag stays False because the loop below starts at 1.
                     AppHelpers.InsertAt(fields, 0, "* (all columns)")
@@ -217,7 +217,7 @@ Public NotInheritable Class QueryWizardForm
 
                     ReDim isKeyword(upper)
                     For fieldIndex = 1 To upper
-                        isKeyword(fieldIndex) = HostModule.DatabaseAccess.Current.HasRecord(AppHelpers.SelectedTables(i), fields(fieldIndex))
+                        isKeyword(fieldIndex) = My.Forms.MainForm.HasRecord(AppHelpers.SelectedTables(i), fields(fieldIndex))
                     Next
 
                     ReDim marks(upper)
@@ -371,7 +371,7 @@ Public NotInheritable Class QueryWizardForm
                                     For i = 0 To tablePanel.GetIndex()
                                         fieldText = tablePanel.GetItems()(i)
                                         'Key fields are shown in bold
-                                        Dim fieldFont As Font = If(HostModule.DatabaseAccess.Current.HasRecord(panel.Name, fieldText), boldFont, descrFont)
+                                        Dim fieldFont As Font = If(My.Forms.MainForm.HasRecord(panel.Name, fieldText), boldFont, descrFont)
                                         ' Item i is drawn at y = 20 * (i + 1), matching the 20 px
                                         ' rows the mouse handlers compute.
                                         g.DrawString(fieldText, fieldFont, textBrush, 20, 20 * (i + 1))
@@ -787,7 +787,7 @@ Public NotInheritable Class QueryWizardForm
         columnData = New DataSet
 
         Try
-            HostModule.DatabaseAccess.Current.FillDataSet("SELECT CONSTRAINT_NAME, CONSTRAINT_TABLE_NAME, UNIQUE_CONSTRAINT_TABLE_NAME FROM INFORMATION_SCHEMA.REFERENTIAL_CONSTRAINTS WHERE CONSTRAINT_TABLE_NAME IN (" + tableList + ") AND UNIQUE_CONSTRAINT_TABLE_NAME IN (" + tableList + ")", relationData)
+            My.Forms.MainForm.FillDataSet("SELECT CONSTRAINT_NAME, CONSTRAINT_TABLE_NAME, UNIQUE_CONSTRAINT_TABLE_NAME FROM INFORMATION_SCHEMA.REFERENTIAL_CONSTRAINTS WHERE CONSTRAINT_TABLE_NAME IN (" + tableList + ") AND UNIQUE_CONSTRAINT_TABLE_NAME IN (" + tableList + ")", relationData)
 
             ReDim AppHelpers.ReportRows(relationData.Tables(0).Rows.Count - 1)
             ' With no foreign keys the arrays get upper bound -1, and the caller's loop does
@@ -800,7 +800,7 @@ Public NotInheritable Class QueryWizardForm
                 relations(i).OwnerName = CStr(relationData.Tables(0).Rows(i)("UNIQUE_CONSTRAINT_TABLE_NAME"))
 
                 'Columns of the referencing table
-                HostModule.DatabaseAccess.Current.FillDataSet("SELECT TABLE_NAME AS CONSTRAINT_TABLE_NAME, COLUMN_NAME FROM INFORMATION_SCHEMA.KEY_COLUMN_USAGE WHERE CONSTRAINT_NAME = '" + relations(i).TableName.Replace("'", "''") + "' AND TABLE_NAME = '" + relations(i).SchemaName.Replace("'", "''") + "' ORDER BY ORDINAL_POSITION", columnData)
+                My.Forms.MainForm.FillDataSet("SELECT TABLE_NAME AS CONSTRAINT_TABLE_NAME, COLUMN_NAME FROM INFORMATION_SCHEMA.KEY_COLUMN_USAGE WHERE CONSTRAINT_NAME = '" + relations(i).TableName.Replace("'", "''") + "' AND TABLE_NAME = '" + relations(i).SchemaName.Replace("'", "''") + "' ORDER BY ORDINAL_POSITION", columnData)
                 relations(i).SchemaName = CStr(columnData.Tables(0).Rows(0)("CONSTRAINT_TABLE_NAME"))
                 ReDim relations(i).KeyColumnNames(columnData.Tables(0).Rows.Count - 1)
                 For j = 0 To columnData.Tables(0).Rows.Count - 1
@@ -810,7 +810,7 @@ Public NotInheritable Class QueryWizardForm
                 columnData.Reset()
 
                 'Columns of the referenced table
-                HostModule.DatabaseAccess.Current.FillDataSet("SELECT K.TABLE_NAME, K.COLUMN_NAME FROM INFORMATION_SCHEMA.REFERENTIAL_CONSTRAINTS R INNER JOIN INFORMATION_SCHEMA.KEY_COLUMN_USAGE K ON K.CONSTRAINT_NAME = R.UNIQUE_CONSTRAINT_NAME WHERE R.CONSTRAINT_NAME = '" + relations(i).TableName.Replace("'", "''") + "' ORDER BY K.ORDINAL_POSITION", columnData)
+                My.Forms.MainForm.FillDataSet("SELECT K.TABLE_NAME, K.COLUMN_NAME FROM INFORMATION_SCHEMA.REFERENTIAL_CONSTRAINTS R INNER JOIN INFORMATION_SCHEMA.KEY_COLUMN_USAGE K ON K.CONSTRAINT_NAME = R.UNIQUE_CONSTRAINT_NAME WHERE R.CONSTRAINT_NAME = '" + relations(i).TableName.Replace("'", "''") + "' ORDER BY K.ORDINAL_POSITION", columnData)
                 relations(i).OwnerName = CStr(columnData.Tables(0).Rows(0)("TABLE_NAME"))
                 ReDim relations(i).ColumnNames(columnData.Tables(0).Rows.Count - 1)
                 For j = 0 To columnData.Tables(0).Rows.Count - 1
@@ -1100,7 +1100,7 @@ Public NotInheritable Class QueryWizardForm
                     Me.Cursor = Cursors.WaitCursor
 
                     ds = New DataSet
-                    HostModule.DatabaseAccess.Current.FillDataSet(SqlPreviewBox.Text, ds)
+                    My.Forms.MainForm.FillDataSet(SqlPreviewBox.Text, ds)
 
                     If ds.Tables.Count > 0 Then
                         resultForm.DataGrid.DataSource = ds.Tables(0)
@@ -1728,7 +1728,7 @@ Public NotInheritable Class QueryWizardForm
         resultForm = New DataGridForm()
         ds = New DataSet
         ' Runs the one-line text from SqlPreviewBox, not the editor text.
-        HostModule.DatabaseAccess.Current.FillDataSet(SqlPreviewBox.Text, ds)
+        My.Forms.MainForm.FillDataSet(SqlPreviewBox.Text, ds)
 
         If ds.Tables.Count > 0 Then
             resultForm.DataGrid.DataSource = ds.Tables(0)
@@ -1770,7 +1770,7 @@ Public NotInheritable Class QueryWizardForm
             strSQL.Append(")")
 
             ds = New DataSet()
-            HostModule.DatabaseAccess.Current.FillDataSet(strSQL.ToString(), ds)
+            My.Forms.MainForm.FillDataSet(strSQL.ToString(), ds)
 
             fieldText = AppHelpers.QuoteIdentifier(fieldName)
             ' QuoteIdentifier wraps * as well, so it is turned back into a plain *.
@@ -1968,7 +1968,7 @@ Public NotInheritable Class QueryWizardForm
         Dim i As Integer
         Dim fields As String()
         For i = 0 To AppHelpers.SelectedTables.Count() - 1
-            fields = HostModule.DatabaseAccess.Current.GetColumnValues(AppHelpers.SelectedTables(i))
+            fields = My.Forms.MainForm.GetColumnValues(AppHelpers.SelectedTables(i))
             For Each field As String In fields
                 ' A name shared by several tables is listed once.
                 If Not fieldColumn.Items.Contains(field) Then

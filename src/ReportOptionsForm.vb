@@ -72,7 +72,7 @@ Public NotInheritable Class ReportOptionsForm
         quotedColumn = AppHelpers.QuoteIdentifier(NameTextBox.Text)
 
         schemaData.Clear()
-        HostModule.DatabaseAccess.Current.FillDataSet(CallerValidator.GetString(319858377) & LiteralText(tableName) & CallerValidator.GetString(319858333), schemaData)
+        My.Forms.MainForm.FillDataSet(CallerValidator.GetString(319858377) & LiteralText(tableName) & CallerValidator.GetString(319858333), schemaData)
         ' With no table, FillDataSet has shown why the query failed: nothing is built or run.
         If schemaData.Tables.Count = 0 Then Return
         ReDim indexNames(schemaData.Tables(0).Rows.Count - 1)
@@ -83,7 +83,7 @@ Public NotInheritable Class ReportOptionsForm
 
         For nameIndex = 0 To indexNames.GetUpperBound(0)
             schemaData.Clear()
-            HostModule.DatabaseAccess.Current.FillDataSet(CallerValidator.GetString(319858523) & LiteralText(indexNames(nameIndex)) & CallerValidator.GetString(319858652) & LiteralText(tableName) & CallerValidator.GetString(319858597), schemaData)
+            My.Forms.MainForm.FillDataSet(CallerValidator.GetString(319858523) & LiteralText(indexNames(nameIndex)) & CallerValidator.GetString(319858652) & LiteralText(tableName) & CallerValidator.GetString(319858597), schemaData)
             For indexRow = 0 To schemaData.Tables(0).Rows.Count - 1
                 If Val(schemaData.Tables(0).Rows(indexRow)(CallerValidator.GetString(319858579))) = 1 Then
                     If createIndexBuilder.Length > 0 Then
@@ -112,11 +112,11 @@ Public NotInheritable Class ReportOptionsForm
         primaryKeyName = String.Empty
         primaryKeyBuilder = New System.Text.StringBuilder
         schemaData.Clear()
-        HostModule.DatabaseAccess.Current.FillDataSet(CallerValidator.GetString(319857838) & LiteralText(tableName) & CallerValidator.GetString(319858041), schemaData)
+        My.Forms.MainForm.FillDataSet(CallerValidator.GetString(319857838) & LiteralText(tableName) & CallerValidator.GetString(319858041), schemaData)
         If schemaData.Tables(0).Rows.Count > 0 Then
             primaryKeyName = schemaData.Tables(0).Rows(0)(CallerValidator.GetString(319858506))
             schemaData.Clear()
-            HostModule.DatabaseAccess.Current.FillDataSet(CallerValidator.GetString(319857965) & LiteralText(primaryKeyName) & CallerValidator.GetString(319858132), schemaData)
+            My.Forms.MainForm.FillDataSet(CallerValidator.GetString(319857965) & LiteralText(primaryKeyName) & CallerValidator.GetString(319858132), schemaData)
             ReDim keyColumns(schemaData.Tables(0).Rows.Count - 1)
             For j = 0 To schemaData.Tables(0).Rows.Count - 1
                 keyColumns(j) = CallerValidator.GetString(319857712) & schemaData.Tables(0).Rows(j)(CallerValidator.GetString(319857672)) & CallerValidator.GetString(319858072)
@@ -136,7 +136,7 @@ Public NotInheritable Class ReportOptionsForm
         End If
 
         schemaData.Clear()
-        HostModule.DatabaseAccess.Current.FillDataSet(CallerValidator.GetString(319859245) & LiteralText(tableName) & CallerValidator.GetString(319859582), schemaData)
+        My.Forms.MainForm.FillDataSet(CallerValidator.GetString(319859245) & LiteralText(tableName) & CallerValidator.GetString(319859582), schemaData)
         If schemaData.Tables(0).Rows.Count > 0 Then
             groupedColumns = New Dictionary(Of String, List(Of String))()
             For Each row As DataRow In schemaData.Tables(0).Rows
@@ -163,7 +163,7 @@ Public NotInheritable Class ReportOptionsForm
         dropConstraintBuilder = New System.Text.StringBuilder
 
         schemaData.Clear()
-        HostModule.DatabaseAccess.Current.FillDataSet(CallerValidator.GetString(319859643) & LiteralText(tableName) & CallerValidator.GetString(319858939) & LiteralText(tableName) & CallerValidator.GetString(319858955), schemaData)
+        My.Forms.MainForm.FillDataSet(CallerValidator.GetString(319859643) & LiteralText(tableName) & CallerValidator.GetString(319858939) & LiteralText(tableName) & CallerValidator.GetString(319858955), schemaData)
         ReDim constraintNames(schemaData.Tables(0).Rows.Count - 1)
 
         For k = 0 To schemaData.Tables(0).Rows.Count - 1
@@ -172,7 +172,7 @@ Public NotInheritable Class ReportOptionsForm
 
         For nameIndex = 0 To constraintNames.GetUpperBound(0)
             schemaData.Clear()
-            HostModule.DatabaseAccess.Current.FillDataSet(CallerValidator.GetString(319859180) & LiteralText(constraintNames(nameIndex)) & CallerValidator.GetString(319860438) & LiteralText(constraintNames(nameIndex)) & CallerValidator.GetString(319860612), schemaData)
+            My.Forms.MainForm.FillDataSet(CallerValidator.GetString(319859180) & LiteralText(constraintNames(nameIndex)) & CallerValidator.GetString(319860438) & LiteralText(constraintNames(nameIndex)) & CallerValidator.GetString(319860612), schemaData)
             If addConstraintBuilder.Length > 0 Then
                 addConstraintBuilder.AppendLine()
             End If
@@ -218,27 +218,27 @@ Public NotInheritable Class ReportOptionsForm
         For dropConstraintLine = 0 To statements.GetUpperBound(0)
             statement = statements(dropConstraintLine).Trim
             If statement.Length > 0 Then
-                HostModule.DatabaseAccess.Current.ExecuteAndCount(statement)
+                My.Forms.MainForm.ExecuteAndCount(statement)
             End If
         Next
         statements = Split(dropGroupBuilder.ToString, CallerValidator.GetString(319857878) & Environment.NewLine)
         For dropGroupLine = 0 To statements.GetUpperBound(0)
             statement = statements(dropGroupLine).Trim
             If statement.Length > 0 Then
-                HostModule.DatabaseAccess.Current.ExecuteAndCount(statement)
+                My.Forms.MainForm.ExecuteAndCount(statement)
             End If
         Next
         statements = Split(dropIndexBuilder.ToString, CallerValidator.GetString(319857878) & Environment.NewLine)
         For dropIndexLine = 0 To statements.GetUpperBound(0)
             statement = statements(dropIndexLine).Trim
             If statement.Length > 0 Then
-                HostModule.DatabaseAccess.Current.ExecuteAndCount(statement)
+                My.Forms.MainForm.ExecuteAndCount(statement)
             End If
         Next
 
         If primaryKeyName.Length > 0 Then
             statement = CallerValidator.GetString(319859739) & quotedTable & CallerValidator.GetString(319860204) & AppHelpers.QuoteIdentifier(primaryKeyName)
-            HostModule.DatabaseAccess.Current.ExecuteAndCount(statement)
+            My.Forms.MainForm.ExecuteAndCount(statement)
         End If
 
         alterBuilder = New System.Text.StringBuilder
@@ -275,7 +275,7 @@ Public NotInheritable Class ReportOptionsForm
                     alterBuilder.Append(CallerValidator.GetString(319861340) & PathTextBox.Text.Trim())
                 End If
             End If
-            HostModule.DatabaseAccess.Current.ExecuteAndCount(alterBuilder.ToString())
+            My.Forms.MainForm.ExecuteAndCount(alterBuilder.ToString())
 
             CallByName(AppHelpers.Connection, CallerValidator.GetString(319861280), CallType.Method)
         End If
@@ -286,7 +286,7 @@ Public NotInheritable Class ReportOptionsForm
                 alterBuilder.Clear()
                 alterBuilder.Append(CallerValidator.GetString(319859739) & quotedTable & CallerValidator.GetString(319860212) & quotedColumn)
                 alterBuilder.Append(CallerValidator.GetString(319861308) & CStr(Val(WidthTextBox.Text)) & CallerValidator.GetString(319857703) & CStr(Val(HeightTextBox.Text)) & CallerValidator.GetString(319858239))
-                HostModule.DatabaseAccess.Current.ExecuteAndCount(alterBuilder.ToString())
+                My.Forms.MainForm.ExecuteAndCount(alterBuilder.ToString())
 
                 CallByName(AppHelpers.Connection, CallerValidator.GetString(319861280), CallType.Method)
             End If
@@ -295,18 +295,18 @@ Public NotInheritable Class ReportOptionsForm
         End If
 
         If AppHelpers.TempFolder.Length > 0 Then
-            HostModule.DatabaseAccess.Current.ExecuteAndCount(AppHelpers.TempFolder)
+            My.Forms.MainForm.ExecuteAndCount(AppHelpers.TempFolder)
         End If
 
         If primaryKeyBuilder.Length > 0 Then
-            HostModule.DatabaseAccess.Current.ExecuteAndCount(primaryKeyBuilder.ToString())
+            My.Forms.MainForm.ExecuteAndCount(primaryKeyBuilder.ToString())
         End If
 
         statements = Split(createGroupBuilder.ToString(), CallerValidator.GetString(319857878) & Environment.NewLine)
         For createGroupLine = 0 To statements.GetUpperBound(0)
             statement = statements(createGroupLine).Trim
             If statement.Length > 0 Then
-                HostModule.DatabaseAccess.Current.ExecuteAndCount(statement)
+                My.Forms.MainForm.ExecuteAndCount(statement)
             End If
         Next
 
@@ -314,7 +314,7 @@ Public NotInheritable Class ReportOptionsForm
         For addConstraintLine = 0 To statements.GetUpperBound(0)
             statement = statements(addConstraintLine).Trim
             If statement.Length > 0 Then
-                HostModule.DatabaseAccess.Current.ExecuteAndCount(statement)
+                My.Forms.MainForm.ExecuteAndCount(statement)
             End If
         Next
 
@@ -322,7 +322,7 @@ Public NotInheritable Class ReportOptionsForm
         For createIndexLine = 0 To statements.GetUpperBound(0)
             statement = statements(createIndexLine).Trim
             If statement.Length > 0 Then
-                HostModule.DatabaseAccess.Current.ExecuteAndCount(statement)
+                My.Forms.MainForm.ExecuteAndCount(statement)
             End If
         Next
 

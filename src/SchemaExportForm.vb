@@ -353,7 +353,7 @@ Partial Public NotInheritable Class SchemaExportForm
                 If AppHelpers.ServerVersion = String.Empty OrElse AppHelpers.ServerVersion = "Rename" Then
 
                     ' Execute the Access CREATE TABLE statement.
-                    HostModule.Forms.MainForm.ExecuteAndCount(sCreate.ToString)
+                    My.Forms.MainForm.ExecuteAndCount(sCreate.ToString)
 
                     ' With SkipValidation set, the table loop ends after the first CREATE TABLE.
                     ' No data, primary key or index is handled for any table, but the foreign key
@@ -441,7 +441,7 @@ Partial Public NotInheritable Class SchemaExportForm
                         If supportsIdentityInsert Then
                             ' IDENTITY_INSERT must be ON before the first INSERT that carries
                             ' explicit identity values.
-                            HostModule.Forms.MainForm.ExecuteAndCount(String.Format("SET IDENTITY_INSERT {0} ON", sdfTableName))
+                            My.Forms.MainForm.ExecuteAndCount(String.Format("SET IDENTITY_INSERT {0} ON", sdfTableName))
                         End If
                     End If
 
@@ -471,10 +471,10 @@ Partial Public NotInheritable Class SchemaExportForm
                             ' before its INSERT, so the generated identity equals the source
                             ' value. For example, a source value of 42 gives IDENTITY (42, 1) and
                             ' the inserted row gets 42.
-                            HostModule.Forms.MainForm.ExecuteAndCount(CStr("ALTER TABLE " & sdfTableName & " ALTER COLUMN [" & Me.identityColumnName & "] IDENTITY (" & Me.oleDBDR(Me.identityColumnIndex) & ", 1)"))
+                            My.Forms.MainForm.ExecuteAndCount(CStr("ALTER TABLE " & sdfTableName & " ALTER COLUMN [" & Me.identityColumnName & "] IDENTITY (" & Me.oleDBDR(Me.identityColumnIndex) & ", 1)"))
                         End If
 
-                        HostModule.Forms.MainForm.ExecuteAndCount(rowValues.ToString)
+                        My.Forms.MainForm.ExecuteAndCount(rowValues.ToString)
 
                         rowCount += 1
 
@@ -493,10 +493,10 @@ Partial Public NotInheritable Class SchemaExportForm
                             ' After IDENTITY_INSERT goes off, the seed moves past the copied
                             ' values so new rows don't collide with them. For example, a maximum
                             ' of 250 gives IDENTITY (251, 1).
-                            HostModule.Forms.MainForm.ExecuteAndCount(String.Format("SET IDENTITY_INSERT {0} OFF", sdfTableName))
+                            My.Forms.MainForm.ExecuteAndCount(String.Format("SET IDENTITY_INSERT {0} OFF", sdfTableName))
                             AppHelpers.Command.CommandText = String.Format("SELECT MAX([{0}]) FROM {1}", Me.identityColumnName, sdfTableName)
                             Dim nextSeed As Integer = CInt(AppHelpers.Command.ExecuteScalar() + 1)
-                            HostModule.Forms.MainForm.ExecuteAndCount(String.Format("ALTER TABLE {0} ALTER COLUMN [{1}] IDENTITY ({2}, 1)", sdfTableName, Me.identityColumnName, nextSeed))
+                            My.Forms.MainForm.ExecuteAndCount(String.Format("ALTER TABLE {0} ALTER COLUMN [{1}] IDENTITY ({2}, 1)", sdfTableName, Me.identityColumnName, nextSeed))
                         End If
                     End If
 
@@ -529,7 +529,7 @@ Partial Public NotInheritable Class SchemaExportForm
 
                     alteredFields.Append("ALTER TABLE " & sdfTableName & " ADD CONSTRAINT " & AppHelpers.QuoteIdentifier("PK_" & strTable) & " PRIMARY KEY (" & primaryKeyFields.ToString & ");" & Environment.NewLine)
 
-                    HostModule.Forms.MainForm.ExecuteAndCount(alteredFields.ToString)
+                    My.Forms.MainForm.ExecuteAndCount(alteredFields.ToString)
 
                     If AppHelpers.SkipValidation Then
                         AppHelpers.Connection.Close()
@@ -632,7 +632,7 @@ Partial Public NotInheritable Class SchemaExportForm
                                  ") ON UPDATE " & Me.dtblForeignKeys.Rows(CInt(vItemChecked)).Item("UPDATE_RULE").ToString &
                                  " ON DELETE " & Me.dtblForeignKeys.Rows(CInt(vItemChecked)).Item("DELETE_RULE").ToString)
 
-            HostModule.Forms.MainForm.ExecuteAndCount(alteredFields.ToString)
+            My.Forms.MainForm.ExecuteAndCount(alteredFields.ToString)
 
             If AppHelpers.SkipValidation Then
                 AppHelpers.Connection.Close()
@@ -645,7 +645,7 @@ Partial Public NotInheritable Class SchemaExportForm
 
         For Each indexStatement As String In indexStatements
             If Not String.IsNullOrEmpty(indexStatement) Then
-                HostModule.Forms.MainForm.ExecuteAndCount(indexStatement)
+                My.Forms.MainForm.ExecuteAndCount(indexStatement)
             End If
             If AppHelpers.SkipValidation Then
                 AppHelpers.Connection.Close()
@@ -661,7 +661,7 @@ Partial Public NotInheritable Class SchemaExportForm
         MessageBox.Show(AppHelpers.Resources.GetString("alleKonvertiert"), AppHelpers.Resources.GetString("alleKonvertiert"), MessageBoxButtons.OK)
 
         ' The main form refreshes so the new tables appear.
-        HostModule.Forms.MainForm.RebuildTree()
+        My.Forms.MainForm.RebuildTree()
 
         ' Setting DialogResult closes the form when it is shown modally.
         Me.DialogResult = DialogResult.OK

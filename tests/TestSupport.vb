@@ -5,7 +5,7 @@ Imports System.Threading
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ' What the tests share: one UI thread for every form (My.Forms keeps one main form per thread, and
-' the program's code reaches it through HostModule.Forms), and a way to answer the modal dialogs
+' the program's code reaches it there), and a way to answer the modal dialogs
 ' and message boxes the code under test opens.
 Public Module TestSupport
     Private ReadOnly Work As New BlockingCollection(Of Action)
