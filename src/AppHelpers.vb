@@ -10,30 +10,30 @@ Imports System.Security.Cryptography
 Module AppHelpers
     Public DatabaseType As String
     Public DatabasePath As String
-    Public CachedResult As Object
+    Public RapiConnection As Object
     Public ConfigPath As String
     Public BackupPath As String
     Public ExportFolder As String
-    Public TempFolder As String = String.Empty
+    Public PendingSql As String = String.Empty
     Public ServerName As String
-    Public UserName As String
+    Public OrderEditorSql As String
     Public Password As String
     Public StatusMessage As String
     Public LicenseState As Integer
     Public CachedDataSet As DataSet
-    Public ColumnNames As String()
+    Public TableNames As String()
     Public RowNames As String()
-    Public LastVersion As String
+    Public LocaleIdentifier As String
     Public DaysRemaining As Integer
     Public CurrentKey As String
     Public RegisteredName As String
     Public RegistrationKey As String
-    Public IsLicensed As Boolean
-    Public IsDemo As Boolean
-    Public ProductVersion As String
-    Public ServerVersion As String
+    Public HighlightEnabled As Boolean
+    Public AutosizeGrid As Boolean
+    Public AutoBackupOption As String
+    Public ExistingTableAction As String
     Public Connection As Object
-    Public ConnectionString As String
+    Public SqlServerMajorVersion As String
     Public PrimaryAssembly As Assembly
     Public SecondaryAssembly As Assembly
     Public TertiaryAssembly As Assembly
@@ -42,7 +42,7 @@ Module AppHelpers
     Public SavedName As String
     Public ReportColumns As String()
     Public ReportRows As String()
-    Public LastError As String
+    Public StatementToCopy As String
     Public Command As Object
     Public CatalogObject As Object
     Public TableObject As Object
@@ -61,7 +61,7 @@ Module AppHelpers
     Private Function GetShortPathName(ByVal longPath As String, ByVal shortPath As StringBuilder, ByVal bufferSize As Integer) As Integer
     End Function
 
-    Public Message As String = String.Empty
+    Public DatabasePassword As String = String.Empty
     Public OutputText As New StringBuilder()
     Public ShowWarnings As Boolean = True
     Public ErrorMessagePattern As New Regex(CallerValidator.brl(319870853), RegexOptions.IgnoreCase Or RegexOptions.Compiled)

@@ -34,7 +34,7 @@ Public NotInheritable Class DeviceFileBrowser
     Private Sub TreeViewConnecting()
         deviceConnected = False
         Try
-            AppHelpers.CachedResult = New OpenNETCF.Desktop.Communication.RAPI()
+            AppHelpers.RapiConnection = New OpenNETCF.Desktop.Communication.RAPI()
         Catch
             MessageBox.Show(AppHelpers.Resources.GetString("Msg_ActiveSync_Error"), String.Empty, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return
@@ -43,14 +43,14 @@ Public NotInheritable Class DeviceFileBrowser
         Dim Device_Communication As OpenNETCF.Desktop.Communication.CERegistryKey
 
         Try
-            AppHelpers.CachedResult.CreateProcess(False, 60)
+            AppHelpers.RapiConnection.CreateProcess(False, 60)
             ' Keeps prompting until a device is present. Cancel disconnects and leaves without a
             ' connection.
-            While Not AppHelpers.CachedResult.DevicePresent
+            While Not AppHelpers.RapiConnection.DevicePresent
                 If MessageBox.Show(AppHelpers.Resources.GetString("Msg_Connect_Device_Please") + Environment.NewLine +
                     AppHelpers.Resources.GetString("Msg_And_Press_OK"), AppHelpers.Resources.GetString("Msg_Waitin4_Connection"),
                                         MessageBoxButtons.OKCancel, MessageBoxIcon.Information) = Windows.Forms.DialogResult.Cancel Then
-                    AppHelpers.CachedResult.DisconnectActiveSync()
+                    AppHelpers.RapiConnection.DisconnectActiveSync()
                     Return
                 Else
                     Windows.Forms.Application.DoEvents()

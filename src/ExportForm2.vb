@@ -20,7 +20,7 @@ Public NotInheritable Class ExportForm2
 	Public Sub New()
 
 		' Starts from the stored default, so an export without a locale choice keeps it.
-		Me.cultureId = AppHelpers.LastVersion
+		Me.cultureId = AppHelpers.LocaleIdentifier
 
 		'This call is required by the Windows Form Designer.
 		InitializeComponent()
@@ -64,7 +64,7 @@ Public NotInheritable Class ExportForm2
         Try
             ' Open the source with the typed password first, so that a wrong password can be asked
             ' for again before the copy starts.
-            CallByName(Me.sdeEngine, "", CallType.Let, "" & Me.FilePathLabel.Text & "" & Me.FilePathBox.Text & "" & AppHelpers.LastVersion & "")
+            CallByName(Me.sdeEngine, "", CallType.Let, "" & Me.FilePathLabel.Text & "" & Me.FilePathBox.Text & "" & AppHelpers.LocaleIdentifier & "")
             If CallByName(Me.sdeEngine, "", CallType.Get) = ConnectionState.Closed Then
                 CallByName(Me.sdeEngine, "", CallType.Method)
             End If
@@ -82,7 +82,7 @@ Public NotInheritable Class ExportForm2
 
         ' Built only after the password check, so that it picks up any password entered in the
         ' prompt above.
-        Dim connectionString As String = "" & Me.FilePathLabel.Text & "" & Me.FilePathBox.Text & "" & AppHelpers.LastVersion & ""
+        Dim connectionString As String = "" & Me.FilePathLabel.Text & "" & Me.FilePathBox.Text & "" & AppHelpers.LocaleIdentifier & ""
         CallByName(engine, "", CallType.Let, connectionString)
 
         Dim options As New StringBuilder()
@@ -119,7 +119,7 @@ Public NotInheritable Class ExportForm2
         ' Copying onto the source path itself stores the chosen locale as the new default. The
         ' paths are trimmed but compared case-sensitively.
         If Me.FilePathLabel.Text.Trim() = Me.PathLabel.Text.Trim() Then
-            AppHelpers.LastVersion = Me.cultureId
+            AppHelpers.LocaleIdentifier = Me.cultureId
         End If
 
         ' The main window is reloaded after the copy so that it reflects the written file.
@@ -137,8 +137,8 @@ Public NotInheritable Class ExportForm2
         Me.FilePathLabel.Text = If(AppHelpers.DatabasePath, String.Empty)
         Me.PathLabel.Text = If(AppHelpers.DatabasePath, String.Empty)
 
-        Me.FilePathBox.Text = If(AppHelpers.Message, String.Empty)
-        Me.TargetBox.Text = If(AppHelpers.Message, String.Empty)
+        Me.FilePathBox.Text = If(AppHelpers.DatabasePassword, String.Empty)
+        Me.TargetBox.Text = If(AppHelpers.DatabasePassword, String.Empty)
 
         Dim cultureList As New List(Of String)()
         Dim cultures As CultureInfo() = CultureInfo.GetCultures(CultureTypes.AllCultures)
@@ -162,12 +162,12 @@ Public NotInheritable Class ExportForm2
         ' -1 means no stored value, and the current default is then kept.
         Dim cultureIded As Integer = AppHelpers.ReadIntProperty()
         If cultureIded <> -1 Then
-            AppHelpers.LastVersion = CStr(cultureIded)
+            AppHelpers.LocaleIdentifier = CStr(cultureIded)
         End If
 
-        Me.RegionLabel.Text = "LCID=" & AppHelpers.LastVersion
+        Me.RegionLabel.Text = "LCID=" & AppHelpers.LocaleIdentifier
         ' LastVersion must hold a numeric LCID here, or CInt throws.
-        Dim rif As New RegionInfo(CInt(AppHelpers.LastVersion))
+        Dim rif As New RegionInfo(CInt(AppHelpers.LocaleIdentifier))
         Me.LocaleBox.Text = rif.NativeName
 
 

@@ -59,12 +59,12 @@ Public Class ExportForm3
         ExportProgress.Maximum = PageList.CheckedIndices.Count
         ' Empties the target file first, because each table's block below is appended to it.
         My.Computer.FileSystem.WriteAllText(PathTextBox.Text, String.Empty, False)
-        ' Checked indices are also used as indexes into ColumnNames, so PageList must keep the
+        ' Checked indices are also used as indexes into TableNames, so PageList must keep the
         ' order that the load handler adds items in.
         For Each IndexValue In PageList.CheckedIndices
             ExportProgress.Value += 1
             p.Append("<dbdef name = " & AppHelpers.QuoteIdentifier(PageList.Items(IndexValue).ToString) & ">")
-            s = AppHelpers.BuildRowStrings(AppHelpers.ColumnNames(IndexValue), String.Empty, String.Empty)
+            s = AppHelpers.BuildRowStrings(AppHelpers.TableNames(IndexValue), String.Empty, String.Empty)
             ' Nothing after BuildRowStrings' own message (no open database): what was built is written.
             If s Is Nothing Then Exit For
             p.Append(String.Join(", ", s))
@@ -72,9 +72,9 @@ Public Class ExportForm3
             If DetailCheck.Checked Then
                 Dim sc() As String
                 If DetailOptionCheck.Checked Then
-                    sc = My.Forms.MainForm.GenerateInsertScripts(AppHelpers.ColumnNames(IndexValue), MyString.ToString, String.Empty, String.Empty, String.Empty)
+                    sc = My.Forms.MainForm.GenerateInsertScripts(AppHelpers.TableNames(IndexValue), MyString.ToString, String.Empty, String.Empty, String.Empty)
                 Else
-                    sc = My.Forms.MainForm.BuildDelimitedRows(AppHelpers.ColumnNames(IndexValue), MyString.ToString, String.Empty, String.Empty, String.Empty)
+                    sc = My.Forms.MainForm.BuildDelimitedRows(AppHelpers.TableNames(IndexValue), MyString.ToString, String.Empty, String.Empty, String.Empty)
                 End If
 
                 If sc.Length > 0 Then
@@ -82,7 +82,7 @@ Public Class ExportForm3
                 End If
             End If
             If cbGeometries.Checked Then
-                s = My.Forms.MainForm.FormatRows(AppHelpers.ColumnNames(IndexValue))
+                s = My.Forms.MainForm.FormatRows(AppHelpers.TableNames(IndexValue))
                 If s.Length > 0 Then
                     ' The text before the first comma of the first index row is the table name.
                     ' Each row keeps only the text after its first comma, so "T1, idx" becomes
@@ -91,13 +91,13 @@ Public Class ExportForm3
                     For cnt As Integer = 0 To s.Length - 1
                         s(cnt) = s(cnt).Substring(s(cnt).IndexOf(","c) + 1).Trim
                     Next
-                    p.AppendFormat("<geomdef name ={0} tablename ={1}>", AppHelpers.QuoteIdentifier(AppHelpers.ColumnNames(IndexValue)), AppHelpers.QuoteIdentifier(sFilename))
+                    p.AppendFormat("<geomdef name ={0} tablename ={1}>", AppHelpers.QuoteIdentifier(AppHelpers.TableNames(IndexValue)), AppHelpers.QuoteIdentifier(sFilename))
                     p.Append(String.Join(", ", s))
                     p.Append(")").Append(MyString)
                 End If
             End If
             If SignatureCheck.Checked Then
-                s = My.Forms.MainForm.GroupRowsByKey(AppHelpers.ColumnNames(IndexValue), MyString.ToString)
+                s = My.Forms.MainForm.GroupRowsByKey(AppHelpers.TableNames(IndexValue), MyString.ToString)
                 If s.Length > 0 Then
                     p.Append(String.Join(String.Empty, s))
                 End If
@@ -106,7 +106,7 @@ Public Class ExportForm3
             My.Computer.FileSystem.WriteAllText(PathTextBox.Text, p.ToString, True)
             p.Length = 0
             If ExtraCheck.Checked Then
-                s = My.Forms.MainForm.BuildGroupedLines(AppHelpers.ColumnNames(IndexValue), MyString.ToString)
+                s = My.Forms.MainForm.BuildGroupedLines(AppHelpers.TableNames(IndexValue), MyString.ToString)
                 If s.Length > 0 Then
                     ' Extra sections gather across all tables and go after the group delimiters at
                     ' the end.
@@ -130,8 +130,8 @@ Public Class ExportForm3
     End Sub
 
     Private Sub frmExport_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
-        For cnt As Integer = 0 To AppHelpers.ColumnNames.GetUpperBound(0)
-            PageList.Items.Add(AppHelpers.ColumnNames(cnt), True)
+        For cnt As Integer = 0 To AppHelpers.TableNames.GetUpperBound(0)
+            PageList.Items.Add(AppHelpers.TableNames(cnt), True)
         Next
         msPath = My.Settings.ScriptFilename
         If msPath = String.Empty Then

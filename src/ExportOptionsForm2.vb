@@ -42,11 +42,11 @@ Public NotInheritable Class ExportOptionsForm2
         ' Set the default password mode
         passwordModeCombo.Text = My.Resources.CryptPasswordCreate
         ' Show the language of the current LCID
-        Dim ri As New RegionInfo(CInt(AppHelpers.LastVersion))
-        ' AppHelpers.LastVersion must hold a numeric LCID of a specific culture. CInt throws on
+        Dim ri As New RegionInfo(CInt(AppHelpers.LocaleIdentifier))
+        ' AppHelpers.LocaleIdentifier must hold a numeric LCID of a specific culture. CInt throws on
         ' other text, and RegionInfo throws for a neutral culture.
         LanguageComboBox.Text = ri.NativeName
-        LocaleLabel.Text = My.Resources.MiscellaneousInformation & AppHelpers.LastVersion
+        LocaleLabel.Text = My.Resources.MiscellaneousInformation & AppHelpers.LocaleIdentifier
 
     End Sub
 
@@ -66,7 +66,7 @@ Public NotInheritable Class ExportOptionsForm2
             ' The format arguments are, in order, the database path, the LCID and the trimmed
             ' password.
             Dim strConnectionString As StringBuilder = New StringBuilder(
-                String.Format(My.Resources.SyntaxStringFormat1, AppHelpers.DatabasePath, AppHelpers.LastVersion,
+                String.Format(My.Resources.SyntaxStringFormat1, AppHelpers.DatabasePath, AppHelpers.LocaleIdentifier,
                               pwd))
 
             ' Encrypt or not.
@@ -107,7 +107,7 @@ Public NotInheritable Class ExportOptionsForm2
             engine.CreateDatabase()
 
             ' Set the password for the newly generated database
-            AppHelpers.Message = pwd
+            AppHelpers.DatabasePassword = pwd
         Catch
             MessageBox.Show(AppHelpers.Resources.GetString("ErrorCreatingDB"))
         End Try
@@ -203,10 +203,10 @@ Public NotInheritable Class ExportOptionsForm2
     Private Sub CultureComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles LanguageComboBox.SelectedIndexChanged
         ' LocaleId holds the Integer LCID; CStr stores it as the string that is read back with
         ' CInt when the form is shown.
-        AppHelpers.LastVersion = CStr(CType(LanguageComboBox.SelectedItem, CultureItem).LocaleId)
-        LocaleLabel.Text = My.Resources.MiscellaneousInformation & AppHelpers.LastVersion
+        AppHelpers.LocaleIdentifier = CStr(CType(LanguageComboBox.SelectedItem, CultureItem).LocaleId)
+        LocaleLabel.Text = My.Resources.MiscellaneousInformation & AppHelpers.LocaleIdentifier
         ' Set global language variable
-        SettingsAccess.Settings.LCID = AppHelpers.LastVersion
+        SettingsAccess.Settings.LCID = AppHelpers.LocaleIdentifier
         ' The choice is saved at once, so it stays even if the dialog is later cancelled.
         SettingsAccess.Settings.Save()
     End Sub

@@ -14,7 +14,7 @@ Partial Public NotInheritable Class FileBrowserForm
         Try
             ' Construction fails when the OpenNETCF library cannot be used, so the user is told
             ' and nothing else runs.
-            AppHelpers.CachedResult = New OpenNETCF.Desktop.Communication.RAPI
+            AppHelpers.RapiConnection = New OpenNETCF.Desktop.Communication.RAPI
         Catch ex As Exception
             MessageBox.Show(AppHelpers.Resources.GetString("OPENNETCFMISSING"), String.Empty, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
@@ -22,20 +22,20 @@ Partial Public NotInheritable Class FileBrowserForm
 
         Dim connected As Boolean = False
         Try
-            AppHelpers.CachedResult.Connect(False, 60)
+            AppHelpers.RapiConnection.Connect(False, 60)
             connected = True
             ' OK keeps polling and Cancel disconnects and leaves. DoEvents keeps the window
             ' painting between prompts.
-            While Not AppHelpers.CachedResult.DevicePresent
+            While Not AppHelpers.RapiConnection.DevicePresent
                 If MessageBox.Show(AppHelpers.Resources.GetString("IFCONNECT_YOURPDA") & Environment.NewLine & AppHelpers.Resources.GetString("IFCONNECT_YOURPDA_YOURSELF"), AppHelpers.Resources.GetString("WAITCONNECT"), MessageBoxButtons.OKCancel, MessageBoxIcon.Information) = DialogResult.Cancel Then
-                    AppHelpers.CachedResult.Disconnect()
+                    AppHelpers.RapiConnection.Disconnect()
                     Return
                 End If
                 Application.DoEvents()
             End While
         Catch ex As Exception
             MessageBox.Show(AppHelpers.Resources.GetString("NOREPLYFROMDEVICE") & ex.Message, AppHelpers.Resources.GetString("ERROR"), MessageBoxButtons.OK, MessageBoxIcon.Error)
-            If connected Then AppHelpers.CachedResult.Disconnect()
+            If connected Then AppHelpers.RapiConnection.Disconnect()
             Exit Sub
         End Try
 
@@ -80,7 +80,7 @@ Partial Public NotInheritable Class FileBrowserForm
 
         Finally
             ' Runs whether the listing succeeds or throws.
-            AppHelpers.CachedResult.Disconnect()
+            AppHelpers.RapiConnection.Disconnect()
         End Try
 
     End Sub
@@ -141,18 +141,18 @@ Partial Public NotInheritable Class FileBrowserForm
                 ' 2. Ensure the device is connected
                 ' ------------------------------------------------------------------------------
                 Try
-                    AppHelpers.CachedResult.Connect(False, 60)
+                    AppHelpers.RapiConnection.Connect(False, 60)
 
                     ' Cancel disconnects and leaves; otherwise the loop ends only when the device
                     ' appears or Connect throws.
-                    While Not AppHelpers.CachedResult.DevicePresent
+                    While Not AppHelpers.RapiConnection.DevicePresent
                         If MessageBox.Show(AppHelpers.Resources.GetString("IFCONNECT_YOURPDA"), AppHelpers.Resources.GetString("WAITCONNECT"), MessageBoxButtons.OKCancel) = System.Windows.Forms.DialogResult.Cancel Then
-                            AppHelpers.CachedResult.Disconnect()
+                            AppHelpers.RapiConnection.Disconnect()
                             AppHelpers.DatabasePath = String.Empty
                             Return
                         End If
                         Application.DoEvents()
-                        AppHelpers.CachedResult.Connect(False, 60)
+                        AppHelpers.RapiConnection.Connect(False, 60)
                     End While
 
                 Catch ex As Exception
@@ -185,7 +185,7 @@ Partial Public NotInheritable Class FileBrowserForm
                     AppHelpers.DatabasePath = String.Empty
                     Return
                 Finally
-                    AppHelpers.CachedResult.Disconnect()
+                    AppHelpers.RapiConnection.Disconnect()
                 End Try
 
 

@@ -39,7 +39,7 @@ Public NotInheritable Class ItemPairingForm
     Private Sub Fill_Category_ComboBoxes()
         Try
             LeftCategoryComboBox.Items.Clear() : RightCategoryComboBox.Items.Clear()
-            LeftCategoryComboBox.Items.AddRange(ColumnNames.ToArray) : RightCategoryComboBox.Items.AddRange(ColumnNames.ToArray)
+            LeftCategoryComboBox.Items.AddRange(TableNames.ToArray) : RightCategoryComboBox.Items.AddRange(TableNames.ToArray)
             LeftCategoryComboBox.Sorted = True : RightCategoryComboBox.Sorted = True
         Catch ex As Exception
             MessageBox.Show(ex.Message, s.warning, MessageBoxButtons.OK)

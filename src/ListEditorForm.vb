@@ -142,7 +142,7 @@ Partial Public NotInheritable Class ListEditorForm
     End Sub
     Private Sub CancelBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton.Click
         ' An empty TempFolder tells the caller that no definition was built.
-        AppHelpers.TempFolder = String.Empty
+        AppHelpers.PendingSql = String.Empty
         AppHelpers.CurrentKey = String.Empty
         Close()
     End Sub
@@ -185,7 +185,7 @@ Partial Public NotInheritable Class ListEditorForm
         sb.Append(")")
         AppHelpers.CurrentKey = InputTextBox.Text
 
-        AppHelpers.TempFolder = sb.ToString
+        AppHelpers.PendingSql = sb.ToString
         Close()
     End Sub
 
@@ -215,15 +215,15 @@ Partial Public NotInheritable Class ListEditorForm
         digfff = Nothing
         ' The options dialog returns its result through TempFolder. If it is empty, the list and
         ' TagArray stay unchanged.
-        If AppHelpers.TempFolder.Length > 0 Then
-            'AppHelpers.TempFolder contains the result from the options dialog (return value)
+        If AppHelpers.PendingSql.Length > 0 Then
+            'AppHelpers.PendingSql contains the result from the options dialog (return value)
 
             ItemList.Items.Add(EditTextBox.Text)
             ItemList.SelectedIndex = ItemList.Items.Count - 1
 
             ' Growing the array to the new count keeps the tag at the same position as its item.
             ReDim Preserve TagArray(ItemList.Items.Count)
-            TagArray(ItemList.Items.Count) = AppHelpers.TempFolder
+            TagArray(ItemList.Items.Count) = AppHelpers.PendingSql
 
             RemoveButton.Enabled = True
 

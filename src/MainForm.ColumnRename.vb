@@ -62,7 +62,7 @@ Partial Public NotInheritable Class MainForm
 
         If AppHelpers.DatabasePath <> String.Empty AndAlso File.Exists(AppHelpers.DatabasePath) Then
             Try
-                AppHelpers.Message = String.Empty
+                AppHelpers.DatabasePassword = String.Empty
                 Me.StatusStrip1.Items(CallerValidator.DecodeString(319821103)).Text = AppHelpers.DatabasePath
                 UpdateFileSizeLabel()
                 AppHelpers.ConnectToDatabase(AppHelpers.DatabasePath)

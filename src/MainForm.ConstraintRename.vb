@@ -661,18 +661,18 @@ Partial Public NotInheritable Class MainForm
         diag.NameBox.Enabled = False
         diag.ShowDialog()
 
-        ' The dialog leaves its script in AppHelpers.UserName. It is run piece by piece and then
+        ' The dialog leaves its script in AppHelpers.OrderEditorSql. It is run piece by piece and then
         ' emptied so the next dialog does not run it again. Whitespace-only text runs nothing.
-        If AppHelpers.UserName.Trim.Length > 0 Then
+        If AppHelpers.OrderEditorSql.Trim.Length > 0 Then
             Dim ary() As String
             Dim i As Integer
-            ary = Split(AppHelpers.UserName, ";" & System.Environment.NewLine)
+            ary = Split(AppHelpers.OrderEditorSql, ";" & System.Environment.NewLine)
             For i = 0 To ary.GetUpperBound(0)
                 If ary(i).Length > 0 Then ExecuteAndCount(ary(i))
                 ' Refresh runs after every piece, including skipped empty ones.
                 AppHelpers.Connection.Refresh()
             Next
-            AppHelpers.UserName = String.Empty
+            AppHelpers.OrderEditorSql = String.Empty
             Me.RebuildTree()
             Me.LoadColumnGrids()
         End If

@@ -180,17 +180,17 @@ Partial Public NotInheritable Class MainForm
     Friend Function LoadNameList() As String()
 
         'Initialise the return array
-        AppHelpers.ColumnNames = Nothing
+        AppHelpers.TableNames = Nothing
 
         Try
             FillDataSet(CallerValidator.brl(319842953), Me.RecordData)
 
-            ReDim AppHelpers.ColumnNames(RecordData.Tables(0).Rows.Count - 1)
+            ReDim AppHelpers.TableNames(RecordData.Tables(0).Rows.Count - 1)
             For i As Integer = 0 To RecordData.Tables(0).Rows.Count - 1
-                AppHelpers.ColumnNames(i) = CStr(RecordData.Tables(0).Rows(i)(CallerValidator.brl(319857756)))
+                AppHelpers.TableNames(i) = CStr(RecordData.Tables(0).Rows(i)(CallerValidator.brl(319857756)))
             Next
 
-            Return AppHelpers.ColumnNames
+            Return AppHelpers.TableNames
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, AppHelpers.Resources.GetString(CallerValidator.brl(319861627)))
@@ -360,7 +360,7 @@ Partial Public NotInheritable Class MainForm
         End Try
 
         AppHelpers.DatabasePath = pfilename
-        AppHelpers.Message = String.Empty
+        AppHelpers.DatabasePassword = String.Empty
 
         If Not ConfirmClearReadOnly(AppHelpers.DatabasePath) Then
 
@@ -413,7 +413,7 @@ Partial Public NotInheritable Class MainForm
 
     Private Sub HandleBackupOption()
 
-        Select Case AppHelpers.ProductVersion
+        Select Case AppHelpers.AutoBackupOption
 
             Case AppHelpers.Resources.GetString(CallerValidator.brl(319828552))
 

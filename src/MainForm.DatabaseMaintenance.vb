@@ -42,8 +42,8 @@ Partial Public NotInheritable Class MainForm
         objFrmLayerSettings.ShowDialog()
         ' An empty TempFolder means nothing was chosen in the dialog. Failures after the statement
         ' runs are swallowed, so the tree may not be rebuilt.
-        If AppHelpers.TempFolder.Length > 0 Then
-            ExecuteAndCount(AppHelpers.TempFolder)
+        If AppHelpers.PendingSql.Length > 0 Then
+            ExecuteAndCount(AppHelpers.PendingSql)
             Try
                 AppHelpers.Connection.ExecuteNonQuery()
                 RebuildTree()
@@ -229,11 +229,11 @@ Partial Public NotInheritable Class MainForm
         Dim sFilePath As String = InputBox(AppHelpers.Resources.GetString("Create New database name") + Environment.NewLine + Environment.NewLine + _
                    AppHelpers.Resources.GetString("(Folder and db name)"), AppHelpers.Resources.GetString("Save New DB File"))
 
-        Dim sConnection As String = "Data Source=" + AppHelpers.DatabasePath + ";Password=" + AppHelpers.Message + _
-                                ";Max Database Size=" + AppHelpers.LastVersion + ";"
+        Dim sConnection As String = "Data Source=" + AppHelpers.DatabasePath + ";Password=" + AppHelpers.DatabasePassword + _
+                                ";Max Database Size=" + AppHelpers.LocaleIdentifier + ";"
         ' With no Data Source, Compact writes its result back over the source file, so the
         ' password change happens in place.
-        Dim sConnection2 As String = "Data Source=;Password=" + sFilePath + ";Max Database Size=" + AppHelpers.LastVersion + ";"
+        Dim sConnection2 As String = "Data Source=;Password=" + sFilePath + ";Max Database Size=" + AppHelpers.LocaleIdentifier + ";"
 
         Dim cnConnSDF As Object
 
@@ -254,11 +254,11 @@ Partial Public NotInheritable Class MainForm
 
             cnConnSDF.LocalConnectionString = sConnection
             cnConnSDF.Compact(sConnection2)
-            ' AppHelpers.Message holds the current password. It must be updated before the
+            ' AppHelpers.DatabasePassword holds the current password. It must be updated before the
             ' connection string below is rebuilt.
-            AppHelpers.Message = sFilePath
-            AppHelpers.Connection.ConnectionString = "Data Source=" + AppHelpers.DatabasePath + ";Password=" + AppHelpers.Message + _
-                                ";Max Database Size=" + AppHelpers.LastVersion + ";"
+            AppHelpers.DatabasePassword = sFilePath
+            AppHelpers.Connection.ConnectionString = "Data Source=" + AppHelpers.DatabasePath + ";Password=" + AppHelpers.DatabasePassword + _
+                                ";Max Database Size=" + AppHelpers.LocaleIdentifier + ";"
             If sFilePath = String.Empty Then
                 ' Icon 9 marks a database without a password and icon 10 one with a password.
                 StatusStrip1.Items(CallerValidator.brl(319821292)).Image = GetTreeIcons().Images(9)
@@ -318,7 +318,7 @@ Partial Public NotInheritable Class MainForm
                 cnConnSDF = AppHelpers.PrimaryAssembly.CreateInstance("System.Data.SqlServerCe.SqlCeEngine")
             End If
 
-            cnConnSDF.LocalConnectionString = String.Format("Data Source ={0};Password={1};Max Database Size={2}", AppHelpers.DatabasePath, AppHelpers.Message, AppHelpers.LastVersion)
+            cnConnSDF.LocalConnectionString = String.Format("Data Source ={0};Password={1};Max Database Size={2}", AppHelpers.DatabasePath, AppHelpers.DatabasePassword, AppHelpers.LocaleIdentifier)
 
             Me.Cursor = Cursors.WaitCursor
 

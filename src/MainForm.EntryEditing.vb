@@ -195,7 +195,7 @@ Partial Public NotInheritable Class MainForm
             prwA.NameTextBox.Enabled = False
             prwA.ShowDialog()
 
-            If AppHelpers.TempFolder.Length > 0 Then
+            If AppHelpers.PendingSql.Length > 0 Then
                 CallByName(AppHelpers.Connection, My.Resources.strRes319861280, CallType.Method)
 
                 ' The parent's index is captured before RebuildTree replaces the nodes. It is
@@ -343,16 +343,16 @@ Partial Public NotInheritable Class MainForm
 
         prwA.ShowDialog()
 
-        If AppHelpers.TempFolder.Length > 0 Then
+        If AppHelpers.PendingSql.Length > 0 Then
             ' Whatever text the dialog left in TempFolder is executed as the statement. An empty
             ' value means the dialog was closed without a change.
-            ExecuteAndCount(AppHelpers.TempFolder)
+            ExecuteAndCount(AppHelpers.PendingSql)
 
             CallByName(AppHelpers.Connection, My.Resources.strRes319861280, CallType.Method)
 
             ' This is cleared after running so a later dialog close that sets nothing is not
             ' mistaken for a pending statement.
-            AppHelpers.TempFolder = String.Empty
+            AppHelpers.PendingSql = String.Empty
 
             ResetView()
             LoadTables()
@@ -408,11 +408,11 @@ Partial Public NotInheritable Class MainForm
         prwA.NameTextBox.Enabled = False
         prwA.ShowDialog()
 
-        If AppHelpers.TempFolder.Length > 0 Then
-            ExecuteAndCount(AppHelpers.TempFolder)
+        If AppHelpers.PendingSql.Length > 0 Then
+            ExecuteAndCount(AppHelpers.PendingSql)
             CallByName(AppHelpers.Connection, My.Resources.strRes319861280, CallType.Method)
 
-            AppHelpers.TempFolder = String.Empty
+            AppHelpers.PendingSql = String.Empty
             ResetView()
 
             LoadTables()
@@ -439,7 +439,7 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
     Private Sub AutoResizeCurrentCell(sender As Object, e As DataGridViewCellEventArgs) Handles RecordsGrid.CellContentClick
-        If Not AppHelpers.IsDemo Then
+        If Not AppHelpers.AutosizeGrid Then
             GetRecordsGrid.AutoResizeRow(GetRecordsGrid.CurrentCell.RowIndex)
             GetRecordsGrid.AutoResizeColumn(GetRecordsGrid.CurrentCell.ColumnIndex)
         End If
@@ -448,7 +448,7 @@ Partial Public NotInheritable Class MainForm
     Private Sub ApplyGridAutoSize()
         ' AllCells measures every row and column. The other mode sizes only displayed cells, and
         ' AutoResizeCurrentCell then handles edited cells one at a time.
-        If AppHelpers.IsDemo Then
+        If AppHelpers.AutosizeGrid Then
             GetRecordsGrid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
             GetRecordsGrid.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
         Else
@@ -591,7 +591,7 @@ Partial Public NotInheritable Class MainForm
 
         ' This runs whether or not the size lookup failed. Image 9 shows when Message is Nothing
         ' or empty, and image 10 otherwise.
-        StatusStrip1.Items(My.Resources.strRes319821292).Image = If(String.IsNullOrEmpty(AppHelpers.Message), GetTreeIcons.Images(9), GetTreeIcons.Images(10))
+        StatusStrip1.Items(My.Resources.strRes319821292).Image = If(String.IsNullOrEmpty(AppHelpers.DatabasePassword), GetTreeIcons.Images(9), GetTreeIcons.Images(10))
 
     End Sub
 

@@ -30,13 +30,13 @@ Partial Public NotInheritable Class MainForm
                     Else
 
                         AppHelpers.DatabasePath = String.Empty
-                        AppHelpers.Message = String.Empty
+                        AppHelpers.DatabasePassword = String.Empty
 
                     End If
                 Catch
 
                     AppHelpers.DatabasePath = String.Empty
-                    AppHelpers.Message = String.Empty
+                    AppHelpers.DatabasePassword = String.Empty
                 Finally
 
                     ' Runs on success and failure alike, showing the path that was kept or

@@ -62,24 +62,24 @@ Partial Public NotInheritable Class MainForm
                 f.GetNameTextBox().Text = CurrentFileName
                 f.GetOptionCheckA().Checked = True
                 f.ShowDialog()
-                ' The dialog returns its statement through AppHelpers.TempFolder. An empty value
+                ' The dialog returns its statement through AppHelpers.PendingSql. An empty value
                 ' means nothing is to be run.
-                If (AppHelpers.TempFolder.Length > 0) Then
+                If (AppHelpers.PendingSql.Length > 0) Then
                     ' When the first marker is present without the second, the marker is removed
                     ' and the statement is run. A second statement is then built from ServerName
                     ' and run as well.
-                    If AppHelpers.TempFolder.Contains(CallerValidator.GetText(319860140)) AndAlso Not AppHelpers.TempFolder.Contains(CallerValidator.GetText(319868794)) Then
-                        AppHelpers.TempFolder = AppHelpers.TempFolder.Replace(CallerValidator.GetText(319860140), String.Empty)
-                        ExecuteAndCount(AppHelpers.TempFolder)
-                        AppHelpers.TempFolder = CallerValidator.GetText(319859739) + AppHelpers.QuoteIdentifier(CurrentFileName) + CallerValidator.GetText(319860212) + AppHelpers.ServerName
-                        ExecuteAndCount(AppHelpers.TempFolder)
+                    If AppHelpers.PendingSql.Contains(CallerValidator.GetText(319860140)) AndAlso Not AppHelpers.PendingSql.Contains(CallerValidator.GetText(319868794)) Then
+                        AppHelpers.PendingSql = AppHelpers.PendingSql.Replace(CallerValidator.GetText(319860140), String.Empty)
+                        ExecuteAndCount(AppHelpers.PendingSql)
+                        AppHelpers.PendingSql = CallerValidator.GetText(319859739) + AppHelpers.QuoteIdentifier(CurrentFileName) + CallerValidator.GetText(319860212) + AppHelpers.ServerName
+                        ExecuteAndCount(AppHelpers.PendingSql)
                     Else
-                        ExecuteAndCount(AppHelpers.TempFolder)
+                        ExecuteAndCount(AppHelpers.PendingSql)
                     End If
                     CallByName(AppHelpers.Connection, CallerValidator.GetText(319861280), CallType.Method)
                     ' Both shared values are reset so a later dialog does not run these statements
                     ' again.
-                    AppHelpers.TempFolder = String.Empty
+                    AppHelpers.PendingSql = String.Empty
                     AppHelpers.ServerName = String.Empty
                     ' The node index is taken before the rebuild. Expanding by index afterwards
                     ' assumes the rebuilt tree keeps the same order under the first two levels.
@@ -121,12 +121,12 @@ Partial Public NotInheritable Class MainForm
 
         SocketPropertiestForm.ShowDialog()
 
-        ' The editor returns its statement through AppHelpers.UserName. An empty value means the
+        ' The editor returns its statement through AppHelpers.OrderEditorSql. An empty value means the
         ' dialog was cancelled.
-        If (AppHelpers.UserName.Length > 0) Then
-            ExecuteAndCount(AppHelpers.UserName)
+        If (AppHelpers.OrderEditorSql.Length > 0) Then
+            ExecuteAndCount(AppHelpers.OrderEditorSql)
             CallByName(AppHelpers.Connection, CallerValidator.GetText(319861280), CallType.Method)
-            AppHelpers.UserName = String.Empty
+            AppHelpers.OrderEditorSql = String.Empty
             RebuildTree()
             LoadColumnGrids()
         End If
@@ -139,10 +139,10 @@ Partial Public NotInheritable Class MainForm
         SocketPropertiestForm.SourceComboBox.Text = CurrentFileName
         SocketPropertiestForm.ShowDialog()
 
-        If (AppHelpers.UserName.Length > 0) Then
-            ExecuteAndCount(AppHelpers.UserName)
+        If (AppHelpers.OrderEditorSql.Length > 0) Then
+            ExecuteAndCount(AppHelpers.OrderEditorSql)
             CallByName(AppHelpers.Connection, CallerValidator.GetText(319861280), CallType.Method)
-            AppHelpers.TempFolder = String.Empty
+            AppHelpers.PendingSql = String.Empty
             LoadColumnGrids()
         End If
     End Sub
@@ -157,10 +157,10 @@ Partial Public NotInheritable Class MainForm
 
         aInsertLayoutForm.ShowDialog()
 
-        If (AppHelpers.TempFolder.Length > 0) Then
-            ExecuteAndCount(AppHelpers.TempFolder)
+        If (AppHelpers.PendingSql.Length > 0) Then
+            ExecuteAndCount(AppHelpers.PendingSql)
             CallByName(AppHelpers.Connection, CallerValidator.GetText(319861280), CallType.Method)
-            AppHelpers.TempFolder = String.Empty
+            AppHelpers.PendingSql = String.Empty
             RebuildTree()
             ResetView()
         End If

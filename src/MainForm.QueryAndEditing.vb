@@ -507,12 +507,12 @@ Partial Public NotInheritable Class MainForm
         Try
             frm.SourceComboBox.Text = CurrentFileName
             frm.ShowDialog()
-            ' The dialog hands back the statement to run through AppHelpers.UserName. An empty
+            ' The dialog hands back the statement to run through AppHelpers.OrderEditorSql. An empty
             ' value means nothing runs and nothing is reloaded.
-            If AppHelpers.UserName.Length > 0 Then
-                Me.ExecuteAndCount(AppHelpers.UserName)
+            If AppHelpers.OrderEditorSql.Length > 0 Then
+                Me.ExecuteAndCount(AppHelpers.OrderEditorSql)
                 AppHelpers.Connection.Close()
-                AppHelpers.TempFolder = String.Empty
+                AppHelpers.PendingSql = String.Empty
                 Me.RebuildTree()
                 Me.LoadColumnGrids()
             End If
@@ -529,22 +529,22 @@ Partial Public NotInheritable Class MainForm
             frm.GetTableLabel().Text = CurrentFileName
             frm.GetOptionCheckA().Checked = True
             frm.ShowDialog()
-            ' The dialog hands back its statement through AppHelpers.TempFolder. An empty value
+            ' The dialog hands back its statement through AppHelpers.PendingSql. An empty value
             ' means nothing to run.
-            If AppHelpers.TempFolder.Length > 0 Then
+            If AppHelpers.PendingSql.Length > 0 Then
                 ' With the first marker present and the second absent, the marker is removed and
                 ' that statement runs first. A follow-up statement built from ServerName then runs
                 ' through the shared call below.
-                If AppHelpers.TempFolder.Contains(CallerValidator.DecodeString(319843784)) AndAlso Not AppHelpers.TempFolder.Contains(CallerValidator.DecodeString(319843800)) Then
-                    AppHelpers.TempFolder = AppHelpers.TempFolder.Replace(CallerValidator.DecodeString(319843784), String.Empty)
-                    Me.ExecuteAndCount(AppHelpers.TempFolder)
-                    AppHelpers.TempFolder = CallerValidator.DecodeString(319859739) & AppHelpers.QuoteIdentifier(CurrentFileName) & CallerValidator.DecodeString(319860212) & AppHelpers.ServerName
+                If AppHelpers.PendingSql.Contains(CallerValidator.DecodeString(319843784)) AndAlso Not AppHelpers.PendingSql.Contains(CallerValidator.DecodeString(319843800)) Then
+                    AppHelpers.PendingSql = AppHelpers.PendingSql.Replace(CallerValidator.DecodeString(319843784), String.Empty)
+                    Me.ExecuteAndCount(AppHelpers.PendingSql)
+                    AppHelpers.PendingSql = CallerValidator.DecodeString(319859739) & AppHelpers.QuoteIdentifier(CurrentFileName) & CallerValidator.DecodeString(319860212) & AppHelpers.ServerName
                 End If
-                Me.ExecuteAndCount(AppHelpers.TempFolder)
+                Me.ExecuteAndCount(AppHelpers.PendingSql)
                 AppHelpers.Connection.Close()
                 ' Both shared values are cleared so the next dialog does not run a leftover
                 ' statement.
-                AppHelpers.TempFolder = String.Empty
+                AppHelpers.PendingSql = String.Empty
                 AppHelpers.ServerName = String.Empty
                 Dim parentIndex As Integer
                 ' The index is taken before RebuildTree replaces the nodes. For a level-3 node its

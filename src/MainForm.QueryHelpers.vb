@@ -23,17 +23,17 @@ Partial Public NotInheritable Class MainForm
             editor.NameBox.Enabled = False
 
             editor.ShowDialog()
-            If AppHelpers.UserName.Trim.Length > 0 Then
+            If AppHelpers.OrderEditorSql.Trim.Length > 0 Then
                 ' After the dialog closes, a non-blank value is split into statements at the
                 ' separator plus newline. Empty pieces are skipped, and the connection is closed
                 ' after each piece.
-                Dim itms As String() = Split(AppHelpers.UserName, CallerValidator.Decrypt(319857878) + Environment.NewLine)
+                Dim itms As String() = Split(AppHelpers.OrderEditorSql, CallerValidator.Decrypt(319857878) + Environment.NewLine)
                 For pics As Integer = 0 To itms.GetUpperBound(0)
                     If itms(pics).Length > 0 Then ExecuteAndCount(itms(pics))
                     AppHelpers.Connection.Close()
                 Next
                 ' Cleared so the same statements are not run again by the next edit.
-                AppHelpers.UserName = String.Empty
+                AppHelpers.OrderEditorSql = String.Empty
                 RebuildTree()
                 LoadColumnGrids()
             End If
@@ -216,8 +216,8 @@ Partial Public NotInheritable Class MainForm
         ' have run at least once.
         selectAll.Length -= 2
         selectAll.Append(CallerValidator.Decrypt(319856267) + AppHelpers.QuoteIdentifier(selTable) + CallerValidator.Decrypt(319833486))
-        ' The generated text is stored in AppHelpers.LastError before SqlCopyForm opens.
-        AppHelpers.LastError = selectAll.ToString()
+        ' The generated text is stored in AppHelpers.StatementToCopy before SqlCopyForm opens.
+        AppHelpers.StatementToCopy = selectAll.ToString()
         Dim RQ As New SqlCopyForm()
         RQ.ShowDialog()
     End Sub
@@ -234,7 +234,7 @@ Partial Public NotInheritable Class MainForm
         Next i
         selectAll.Length -= 2
         selectAll.Append(CallerValidator.Decrypt(319833486))
-        AppHelpers.LastError = selectAll.ToString()
+        AppHelpers.StatementToCopy = selectAll.ToString()
         Dim RQ As New SqlCopyForm()
         RQ.ShowDialog()
     End Sub
@@ -260,12 +260,12 @@ Partial Public NotInheritable Class MainForm
         ' least one column.
         selectAll.Length -= 2
         selectAll.Append(CallerValidator.Decrypt(319859284))
-        AppHelpers.LastError = selectAll.ToString()
+        AppHelpers.StatementToCopy = selectAll.ToString()
         Dim RQ As New SqlCopyForm()
         RQ.ShowDialog()
     End Sub
     Private Sub ShowCountStatement(sender As Object, e As EventArgs) Handles SaveAsItem.Click
-        AppHelpers.LastError = CallerValidator.Decrypt(319853771) + AppHelpers.QuoteIdentifier(GetFolderTree().SelectedNode.Text) + CallerValidator.Decrypt(319833486)
+        AppHelpers.StatementToCopy = CallerValidator.Decrypt(319853771) + AppHelpers.QuoteIdentifier(GetFolderTree().SelectedNode.Text) + CallerValidator.Decrypt(319833486)
         Dim RQ As New SqlCopyForm()
         RQ.ShowDialog()
     End Sub

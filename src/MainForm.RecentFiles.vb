@@ -197,7 +197,7 @@ Partial Public NotInheritable Class MainForm
 
         Try
             ' Set the connection string
-            AppHelpers.Connection.ConnectionString = (String.Format("", AppHelpers.GetShortPath(AppHelpers.DatabasePath, 256), AppHelpers.Message))
+            AppHelpers.Connection.ConnectionString = (String.Format("", AppHelpers.GetShortPath(AppHelpers.DatabasePath, 256), AppHelpers.DatabasePassword))
             ' Opening and at once closing only tests that the path and password work, so the
             ' connection is not left open.
             If AppHelpers.Connection.State <> ConnectionState.Open Then
@@ -219,8 +219,8 @@ Partial Public NotInheritable Class MainForm
                     Try
                         ' Message keeps the last tried value even when it fails, and it is reset
                         ' below if none works.
-                        AppHelpers.Message = AppHelpers.UnprotectString(pass)
-                        AppHelpers.Connection.ConnectionString = (String.Format("", AppHelpers.GetShortPath(AppHelpers.DatabasePath, 256), AppHelpers.Message))
+                        AppHelpers.DatabasePassword = AppHelpers.UnprotectString(pass)
+                        AppHelpers.Connection.ConnectionString = (String.Format("", AppHelpers.GetShortPath(AppHelpers.DatabasePath, 256), AppHelpers.DatabasePassword))
 
                         If AppHelpers.Connection.State <> ConnectionState.Open Then
                             ' Open connection to db
@@ -242,7 +242,7 @@ Partial Public NotInheritable Class MainForm
 
                 If Incorrect = False Then
                     ' Default password to blank
-                    AppHelpers.Message = String.Empty
+                    AppHelpers.DatabasePassword = String.Empty
 
                     ' New password prompt
                     Dim passforma As New InputDialog
@@ -252,12 +252,12 @@ Partial Public NotInheritable Class MainForm
                     ' Cancelling or entering nothing leaves Message empty, which ends in the open
                     ' dialog.
                     If passforma.ShowPrompt(AppHelpers.Resources.GetString("") & Path.GetFileName(AppHelpers.DatabasePath), AppHelpers.DatabasePath, passB) <> DialogResult.Cancel Then
-                        AppHelpers.Message = passB
+                        AppHelpers.DatabasePassword = passB
 
                     End If
 
                     ' Check password prompt result
-                    If AppHelpers.Message <> String.Empty Then
+                    If AppHelpers.DatabasePassword <> String.Empty Then
                         ' Try again
                         ConnectToDatabase()
                         ' The nested call has already read the version property, so this call must
@@ -277,7 +277,7 @@ Partial Public NotInheritable Class MainForm
 
         ' A value of -1 means nothing was read, and LastVersion then stays as it was.
         If int_Temp <> -1 Then
-            AppHelpers.LastVersion = int_Temp
+            AppHelpers.LocaleIdentifier = int_Temp
 
         End If
     End Sub

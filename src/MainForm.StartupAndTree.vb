@@ -170,10 +170,10 @@ Partial Public NotInheritable Class MainForm
         GetMainSplitter().SplitterDistance = SettingsAccess.Settings.SplitterH
         GetDetailSplitter().SplitterDistance = SettingsAccess.Settings.SplitterV
 
-        AppHelpers.LastVersion = SettingsAccess.Settings.LCID
-        AppHelpers.IsLicensed = SettingsAccess.Settings.Highlight
-        AppHelpers.IsDemo = SettingsAccess.Settings.Autosize
-        AppHelpers.ProductVersion = SettingsAccess.Settings.AutoBackUp
+        AppHelpers.LocaleIdentifier = SettingsAccess.Settings.LCID
+        AppHelpers.HighlightEnabled = SettingsAccess.Settings.Highlight
+        AppHelpers.AutosizeGrid = SettingsAccess.Settings.Autosize
+        AppHelpers.AutoBackupOption = SettingsAccess.Settings.AutoBackUp
 
         AppHelpers.Separator = SettingsAccess.Settings.DateTimeFormat
         AppHelpers.UseCache = SettingsAccess.Settings.LimitLines
@@ -362,7 +362,7 @@ Partial Public NotInheritable Class MainForm
 
 
             GetDetailGrid().Refresh()
-            AppHelpers.Message = String.Empty
+            AppHelpers.DatabasePassword = String.Empty
 
             StatusStrip1.Items(CallerValidator.DecodeString(319821103)).Text = AppHelpers.DatabasePath
 

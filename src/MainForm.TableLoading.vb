@@ -316,7 +316,7 @@ Partial Public NotInheritable Class MainForm
 
         For Each dc As DataGridViewColumn In GetRecordsGrid.Columns
             If AppHelpers.Separator <> String.Empty AndAlso dc.ValueType.Name = AppHelpers.Resources.GetString(918) Then dc.DefaultCellStyle.Format = AppHelpers.Separator
-            If AppHelpers.IsDemo AndAlso dc.ValueType.Name = AppHelpers.Resources.GetString(903) Then GetRecordsGrid.AutoSizeRowsMode = Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
+            If AppHelpers.AutosizeGrid AndAlso dc.ValueType.Name = AppHelpers.Resources.GetString(903) Then GetRecordsGrid.AutoSizeRowsMode = Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
         Next
 
 

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Asks what to do with an imported table whose name already exists. The answer is left in
-''' AppHelpers.ServerVersion as "Rename", "Skip", "Cancel" or empty (import into the existing table).
+''' AppHelpers.ExistingTableAction as "Rename", "Skip", "Cancel" or empty (import into the existing table).
 ''' </summary>
 Public NotInheritable Class MessageDialogForm
     Private messageText As String = String.Empty
@@ -26,16 +26,16 @@ Public NotInheritable Class MessageDialogForm
         ' update, read, ignore, cancel.
         MessageLabel.Text = String.Format(AppHelpers.Resources.GetString("MsgReadOnly"), messageText) & Environment.NewLine & Environment.NewLine & AppHelpers.Resources.GetString("MsgReadOnly2") & Environment.NewLine & Environment.NewLine & "1. " & AppHelpers.Resources.GetString("MsgReadOnlyUpdateText") & Environment.NewLine & "2. " & AppHelpers.Resources.GetString("MsgReadOnlyReadText") & Environment.NewLine & "3. " & AppHelpers.Resources.GetString("MsgReadOnlyIgnoreText") & Environment.NewLine & "4. " & AppHelpers.Resources.GetString("MsgReadOnlyCancelText")
         ' The default is Skip, so CloseButton, Esc and the window's close box all leave "Skip".
-        AppHelpers.ServerVersion = "Skip"
+        AppHelpers.ExistingTableAction = "Skip"
     End Sub
 
     Private Sub YesButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles YesButton.Click
-        AppHelpers.ServerVersion = "Rename"
+        AppHelpers.ExistingTableAction = "Rename"
         Me.Close()
     End Sub
 
     Private Sub NoButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NoButton.Click
-        AppHelpers.ServerVersion = String.Empty
+        AppHelpers.ExistingTableAction = String.Empty
         Me.Close()
     End Sub
 
@@ -44,7 +44,7 @@ Public NotInheritable Class MessageDialogForm
     End Sub
 
     Private Sub RetryButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RetryButton.Click
-        AppHelpers.ServerVersion = "Cancel"
+        AppHelpers.ExistingTableAction = "Cancel"
         Me.Close()
     End Sub
 

@@ -21,7 +21,7 @@ Public NotInheritable Class OrderEditorForm
     ''' </summary>
     Private Sub OrderEditorForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Cleared so that closing the form without OK leaves no result.
-        AppHelpers.UserName = String.Empty
+        AppHelpers.OrderEditorSql = String.Empty
         PopulateComboBox()
         ' Called directly because filling the field list selects nothing, so the event does not
         ' fire and the value list would stay empty.
@@ -34,7 +34,7 @@ Public NotInheritable Class OrderEditorForm
     Private Sub PopulateComboBox()
         Try
             SourceComboBox.Items.Clear()
-            For Each sField As String In AppHelpers.ColumnNames
+            For Each sField As String In AppHelpers.TableNames
                 SourceComboBox.Items.Add(sField.ToString)
             Next
         Catch ex As Exception
@@ -195,7 +195,7 @@ Public NotInheritable Class OrderEditorForm
         sqlString.Append(";")
 
         ' set the sql string
-        AppHelpers.UserName = arrSqlFooter & System.Environment.NewLine & arrSqlHeader & sqlString.ToString & System.Environment.NewLine & sSql
+        AppHelpers.OrderEditorSql = arrSqlFooter & System.Environment.NewLine & arrSqlHeader & sqlString.ToString & System.Environment.NewLine & sSql
 
         Me.Close()
 
@@ -292,7 +292,7 @@ Public NotInheritable Class OrderEditorForm
 #Region "Change of Selected Field Group Name"
 
     Private Sub CancelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton.Click
-        AppHelpers.UserName = String.Empty
+        AppHelpers.OrderEditorSql = String.Empty
         Me.Close()
     End Sub
 

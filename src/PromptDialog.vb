@@ -1,10 +1,10 @@
 Partial Class PromptDialog
 
     ''' <summary>
-    ''' This handler only clears AppHelpers.TempFolder and closes; nothing is copied.
+    ''' This handler only clears AppHelpers.PendingSql and closes; nothing is copied.
     ''' </summary>
     Private Sub OkButton_Click(sender As Object, e As EventArgs) Handles OkButton.Click
-        AppHelpers.TempFolder = String.Empty
+        AppHelpers.PendingSql = String.Empty
         Close()
     End Sub
 

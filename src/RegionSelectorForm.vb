@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 
 Public NotInheritable Class RegionSelectorForm
-    Dim _LCID As Integer = AppHelpers.LastVersion
+    Dim _LCID As Integer = AppHelpers.LocaleIdentifier
     Private WithEvents bg As New BackgroundWorker
     Private _cultures As New List(Of RegionItem)
 
@@ -71,7 +71,7 @@ Public NotInheritable Class RegionSelectorForm
             End Select
             Try
                 ' This opens under the old locale id, LastVersion, not the one just picked.
-                objConnection.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Persist Security Info=False;Data Source=" & AppHelpers.DatabasePath & ";Jet OLEDB:Database Password=" & AppHelpers.Message & ";Locale Identifier=" & AppHelpers.LastVersion & ";Connect TimeOut=15"
+                objConnection.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Persist Security Info=False;Data Source=" & AppHelpers.DatabasePath & ";Jet OLEDB:Database Password=" & AppHelpers.DatabasePassword & ";Locale Identifier=" & AppHelpers.LocaleIdentifier & ";Connect TimeOut=15"
                 If objConnection.State = ConnectionState.Closed Then objConnection.Open()
                 objCommand.ActiveConnection = objConnection
             Catch ex As Exception
@@ -80,18 +80,18 @@ Public NotInheritable Class RegionSelectorForm
                 ' On failure the form stays open, but the setting is already saved.
                 Return
             End Try
-            Dim SQL As String = "Provider=Microsoft.ACE.OLEDB.12.0;Persist Security Info=False;Data Source=" & AppHelpers.DatabasePath & ";Jet OLEDB:Database Password=" & AppHelpers.Message & ";Mode=Share Exclusive;Locale Identifier=" & AppHelpers.LastVersion & ";Connect TimeOut=15"
+            Dim SQL As String = "Provider=Microsoft.ACE.OLEDB.12.0;Persist Security Info=False;Data Source=" & AppHelpers.DatabasePath & ";Jet OLEDB:Database Password=" & AppHelpers.DatabasePassword & ";Mode=Share Exclusive;Locale Identifier=" & AppHelpers.LocaleIdentifier & ";Connect TimeOut=15"
             objCommand.CommandText = SQL
 
             Try
-                If AppHelpers.Message.Length = 0 Then
+                If AppHelpers.DatabasePassword.Length = 0 Then
                     objConnection.Execute("Provider=Microsoft.ACE.OLEDB.12.0;Persist Security Info=False;Data Source=" & AppHelpers.DatabasePath & ";Jet OLEDB:Database Password=;Locale Identifier=" & _LCID & ";Connect TimeOut=15")
                 Else
-                    objConnection.Execute("Provider=Microsoft.ACE.OLEDB.12.0;Persist Security Info=False;Data Source=" & AppHelpers.DatabasePath & ";Jet OLEDB:Database Password=" & AppHelpers.Message & ";Locale Identifier=" & _LCID & ";Connect TimeOut=15")
+                    objConnection.Execute("Provider=Microsoft.ACE.OLEDB.12.0;Persist Security Info=False;Data Source=" & AppHelpers.DatabasePath & ";Jet OLEDB:Database Password=" & AppHelpers.DatabasePassword & ";Locale Identifier=" & _LCID & ";Connect TimeOut=15")
                 End If
                 ' LastVersion changes only if Execute did not throw, so a failed rebuild leaves
                 ' the old id as current.
-                AppHelpers.LastVersion = _LCID
+                AppHelpers.LocaleIdentifier = _LCID
             Catch ex As Exception
                 MessageBox.Show(ex.Message, AppHelpers.Resources.GetString("apError"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return

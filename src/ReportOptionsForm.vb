@@ -6,7 +6,7 @@ Public NotInheritable Class ReportOptionsForm
 
     Private Sub CancelButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CancelButton.Click
 
-        AppHelpers.TempFolder = String.Empty
+        AppHelpers.PendingSql = String.Empty
 
         Me.Close()
 
@@ -255,7 +255,7 @@ Public NotInheritable Class ReportOptionsForm
         Else
             alterBuilder.Append(CallerValidator.GetString(319860156))
         End If
-        AppHelpers.TempFolder = alterBuilder.ToString()
+        AppHelpers.PendingSql = alterBuilder.ToString()
 
         If Not originalPath = PathTextBox.Text Then
             alterBuilder.Clear()
@@ -294,8 +294,8 @@ Public NotInheritable Class ReportOptionsForm
 
         End If
 
-        If AppHelpers.TempFolder.Length > 0 Then
-            My.Forms.MainForm.ExecuteAndCount(AppHelpers.TempFolder)
+        If AppHelpers.PendingSql.Length > 0 Then
+            My.Forms.MainForm.ExecuteAndCount(AppHelpers.PendingSql)
         End If
 
         If primaryKeyBuilder.Length > 0 Then
@@ -339,7 +339,7 @@ Public NotInheritable Class ReportOptionsForm
 
     Private Sub ReportOptionsForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        AppHelpers.TempFolder = String.Empty
+        AppHelpers.PendingSql = String.Empty
 
         If AppHelpers.DatabaseType = CallerValidator.GetString(319861262) Then
             KindComboBox.Items.RemoveAt(16)

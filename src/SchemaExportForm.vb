@@ -167,7 +167,7 @@ Partial Public NotInheritable Class SchemaExportForm
             Me.identityColumnName = String.Empty
 
             ' Reset the name clash choice with every table, so it applies to that table only.
-            AppHelpers.ServerVersion = String.Empty
+            AppHelpers.ExistingTableAction = String.Empty
 
             ' Get the selected table.
             strTable = Me.TablesList.Items.Item(CInt(vItemChecked)).ToString
@@ -176,23 +176,23 @@ Partial Public NotInheritable Class SchemaExportForm
             StatusLabel.Text = strTable
             StatusLabel.Refresh()
 
-            ' When the table name appears in AppHelpers.ColumnNames, MessageDialogForm is shown
-            ' and AppHelpers.ServerVersion decides what follows. "Rename" asks for another
+            ' When the table name appears in AppHelpers.TableNames, MessageDialogForm is shown
+            ' and AppHelpers.ExistingTableAction decides what follows. "Rename" asks for another
             ' target name, "Cancel" closes the form and ends the export, and "Skip" bypasses
             ' this table at the check below.
-            If Not AppHelpers.ColumnNames Is Nothing Then
-                For i As Integer = 0 To AppHelpers.ColumnNames.GetUpperBound(0)
-                    If strTable = AppHelpers.ColumnNames(i) Then
+            If Not AppHelpers.TableNames Is Nothing Then
+                For i As Integer = 0 To AppHelpers.TableNames.GetUpperBound(0)
+                    If strTable = AppHelpers.TableNames(i) Then
                         Dim f As New MessageDialogForm
                         f.Message = strTable
                         f.ShowDialog()
-                        If AppHelpers.ServerVersion = "Rename" Then
+                        If AppHelpers.ExistingTableAction = "Rename" Then
                             ' Only strTable changes here. The schema and data reads below still
                             ' use the list item's text, so rows come from the original source
                             ' table and go into the table under the entered name.
                             strTable = InputBox(AppHelpers.Resources.GetString("InputFileName"))
                         End If
-                        If AppHelpers.ServerVersion = "Cancel" Then
+                        If AppHelpers.ExistingTableAction = "Cancel" Then
                             Me.Close()
                             Return
                         End If
@@ -203,7 +203,7 @@ Partial Public NotInheritable Class SchemaExportForm
             ' A simple string to SQL CE table name converter.
             Dim sdfTableName As String = AppHelpers.QuoteIdentifier(strTable)
 
-            If AppHelpers.ServerVersion <> "Skip" Then
+            If AppHelpers.ExistingTableAction <> "Skip" Then
                 ' Append and combine all Access CREATE TABLE statements.
 
                 ' Add the create table text.
@@ -350,7 +350,7 @@ Partial Public NotInheritable Class SchemaExportForm
                 ' ====================================================================================
 
 
-                If AppHelpers.ServerVersion = String.Empty OrElse AppHelpers.ServerVersion = "Rename" Then
+                If AppHelpers.ExistingTableAction = String.Empty OrElse AppHelpers.ExistingTableAction = "Rename" Then
 
                     ' Execute the Access CREATE TABLE statement.
                     My.Forms.MainForm.ExecuteAndCount(sCreate.ToString)

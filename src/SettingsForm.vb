@@ -3,17 +3,17 @@ Partial Public NotInheritable Class SettingsForm
     Private Sub SaveButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveButton.Click
         ' These AppHelpers values must be set before the With block, which reads them back into
         ' the settings.
-        AppHelpers.IsDemo = Me.AutosizeCheckBox.Checked
+        AppHelpers.AutosizeGrid = Me.AutosizeCheckBox.Checked
         AppHelpers.IsEnabledFlag = Me.FormatCutCopyCheckBox.Checked
-        AppHelpers.ProductVersion = Me.AutoBackupCombo.Text
+        AppHelpers.AutoBackupOption = Me.AutoBackupCombo.Text
         AppHelpers.SavedPath = Me.DatabaseLocationBox.Text.Trim
         AppHelpers.Separator = Me.DateFormatCombo.Text.Trim
 
         With SettingsAccess.Settings
             .LimitLines = Me.LimitLinesCheckBox.Checked
-            .Autosize = AppHelpers.IsDemo
+            .Autosize = AppHelpers.AutosizeGrid
             .FormatCutCopy = AppHelpers.IsEnabledFlag
-            .AutoBackUp = AppHelpers.ProductVersion
+            .AutoBackUp = AppHelpers.AutoBackupOption
             ' The label's font holds the pending choice from Sel_font; it is only saved here.
             .Font = Me.FontLabel.Font
             .DefaultDatabaseLoc = AppHelpers.SavedPath
@@ -33,8 +33,8 @@ Partial Public NotInheritable Class SettingsForm
         ' Setting this raises CheckedChanged, but the values already match, so the handler changes
         ' nothing.
         Me.LimitLinesCheckBox.Checked = AppHelpers.UseCache
-        Me.AutoBackupCombo.Text = AppHelpers.ProductVersion
-        Me.AutosizeCheckBox.Checked = AppHelpers.IsDemo
+        Me.AutoBackupCombo.Text = AppHelpers.AutoBackupOption
+        Me.AutosizeCheckBox.Checked = AppHelpers.AutosizeGrid
         Me.FormatCutCopyCheckBox.Checked = AppHelpers.IsEnabledFlag
         Me.DatabaseLocationBox.Text = AppHelpers.SavedPath
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Shows AppHelpers.LastError in an SQL text box so it can be copied.
+''' Shows AppHelpers.StatementToCopy in an SQL text box so it can be copied.
 ''' </summary>
 Public NotInheritable Class SqlCopyForm
     Public Sub New()
@@ -11,7 +11,7 @@ Public NotInheritable Class SqlCopyForm
     End Sub
 
     Private Sub SqlCopyForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.QueryBox.Text = AppHelpers.LastError
+        Me.QueryBox.Text = AppHelpers.StatementToCopy
     End Sub
 
     Private Sub CopyButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyButton.Click

@@ -72,7 +72,7 @@ Partial Public Class SqlScriptExportForm
                 connection.Open()
 
                 ' The first two characters of the product version go into
-                ' AppHelpers.ConnectionString. The export reads them again to choose between
+                ' AppHelpers.SqlServerMajorVersion. The export reads them again to choose between
                 ' catalog views and the older system tables. "15.0.2000.5" gives "15"; "8.00.2039"
                 ' gives "8.", which Val reads as 8.
                 Dim currentCommand = New SqlCommand With {.CommandText = "SELECT CAST(SERVERPROPERTY('ProductVersion') AS nvarchar(128))",
@@ -80,9 +80,9 @@ Partial Public Class SqlScriptExportForm
                                                          .Connection = connection}
 
                 '' Retrieve Current SQL Version
-                AppHelpers.ConnectionString = currentCommand.ExecuteScalar().ToString().Substring(0, 2)
+                AppHelpers.SqlServerMajorVersion = currentCommand.ExecuteScalar().ToString().Substring(0, 2)
 
-                If Val(AppHelpers.ConnectionString) > 8 Then
+                If Val(AppHelpers.SqlServerMajorVersion) > 8 Then
                     ' database_id 1 to 4 are the system databases master, tempdb, model and msdb,
                     ' so only user databases are listed.
                     currentCommand.CommandText = "SELECT name AS database_name FROM sys.databases WHERE database_id > 4 ORDER BY name"
@@ -470,19 +470,19 @@ Partial Public Class SqlScriptExportForm
                 Application.DoEvents()
                 Dim strTable42 As String = FindDatabasePath(Me.TablesList.Items.Item(j).ToString())
                 ' Name clashes are checked only when writing into the local database. The dialog
-                ' leaves its choice in AppHelpers.ServerVersion as "Rename", "Cancel", "Skip" or
+                ' leaves its choice in AppHelpers.ExistingTableAction as "Rename", "Cancel", "Skip" or
                 ' empty.
-                If (Not scriptOnly) AndAlso AppHelpers.ColumnNames IsNot Nothing Then
-                    For lItem42 As Integer = 0 To AppHelpers.ColumnNames.GetUpperBound(0)
-                        If strTable42 = AppHelpers.ColumnNames(lItem42) Then
+                If (Not scriptOnly) AndAlso AppHelpers.TableNames IsNot Nothing Then
+                    For lItem42 As Integer = 0 To AppHelpers.TableNames.GetUpperBound(0)
+                        If strTable42 = AppHelpers.TableNames(lItem42) Then
                             Dim objNameClash As New MessageDialogForm()
                             objNameClash.Message = strTable42
                             objNameClash.ShowDialog()
                             Refresh()
-                            If AppHelpers.ServerVersion = "Rename" Then
+                            If AppHelpers.ExistingTableAction = "Rename" Then
                                 strTable42 = InputBox(AppHelpers.Resources.GetString("EnterNewName"))
                             End If
-                            If AppHelpers.ServerVersion = "Cancel" Then
+                            If AppHelpers.ExistingTableAction = "Cancel" Then
                                 ' Statements already executed stay in the local database when the
                                 ' export is cancelled here.
                                 Me.Close()
@@ -493,7 +493,7 @@ Partial Public Class SqlScriptExportForm
                 End If
 
                 ' A skipped table gets no CREATE TABLE and no rows.
-                If AppHelpers.ServerVersion <> "Skip" Then
+                If AppHelpers.ExistingTableAction <> "Skip" Then
                     strSQLNew.Append("CREATE TABLE [" & strTable42 & "]" & vbCrLf & "(" & vbCrLf)
                     sqlCon42.Open()
                     Using sqlDReader42 As SqlDataReader = sqlCom42.ExecuteReader()
@@ -587,7 +587,7 @@ Partial Public Class SqlScriptExportForm
                     ' the closing parenthesis.
                     strSQLNew.Length -= 2
                     strSQLNew.Append(vbCrLf & ")")
-                    If AppHelpers.ServerVersion = String.Empty OrElse AppHelpers.ServerVersion = "Rename" Then
+                    If AppHelpers.ExistingTableAction = String.Empty OrElse AppHelpers.ExistingTableAction = "Rename" Then
                         If scriptOnly Then
                             strScriptFile.AppendLine(strSQLNew.ToString())
                         Else
@@ -752,7 +752,7 @@ Partial Public Class SqlScriptExportForm
                 End If
                 ' The clash choice is cleared after every table, so a Rename or Skip applies to
                 ' one table only.
-                AppHelpers.ServerVersion = String.Empty
+                AppHelpers.ExistingTableAction = String.Empty
                 If scriptOnly Then
                     My.Computer.FileSystem.WriteAllText(scriptFilePath, strScriptFile.ToString(), True)
                     strScriptFile.Length = 0
@@ -762,7 +762,7 @@ Partial Public Class SqlScriptExportForm
 
             Me.ProgressBar.Visible = False
 
-            If CDbl(AppHelpers.ConnectionString) > 8 Then
+            If CDbl(AppHelpers.SqlServerMajorVersion) > 8 Then
                 ' Both new-type columns are the constant 'int', so a type mismatch on a key is
                 ' resolved by turning the tinyint or smallint side into int.
                 sqlCom42.CommandText = "SELECT fk.name AS constraint_name, OBJECT_NAME(fkc.parent_object_id) AS fk_table, pc.name AS fk_column, OBJECT_NAME(fkc.referenced_object_id) AS pk_table, rc.name AS pk_column, CASE WHEN pc.is_nullable = 1 THEN 'YES' ELSE 'NO' END AS fk_nullable, CASE WHEN rc.is_nullable = 1 THEN 'YES' ELSE 'NO' END AS pk_nullable, 'int' AS fk_new_type, 'int' AS pk_new_type, TYPE_NAME(pc.user_type_id) AS fk_type, TYPE_NAME(rc.user_type_id) AS pk_type, TYPE_NAME(rc.user_type_id) AS pk_type_name FROM sys.foreign_keys fk INNER JOIN sys.foreign_key_columns fkc ON fkc.constraint_object_id = fk.object_id INNER JOIN sys.columns pc ON pc.object_id = fkc.parent_object_id AND pc.column_id = fkc.parent_column_id INNER JOIN sys.columns rc ON rc.object_id = fkc.referenced_object_id AND rc.column_id = fkc.referenced_column_id"
@@ -921,7 +921,7 @@ Partial Public Class SqlScriptExportForm
                 sqlCon42.Close()
             Next
 
-            If Val(AppHelpers.ConnectionString) > 8 Then
+            If Val(AppHelpers.SqlServerMajorVersion) > 8 Then
                 ' Rows come ordered by constraint name, then key column position descending, so
                 ' each multi-column key arrives last column first and ends with column 1. The loop
                 ' below depends on that order.

@@ -34,7 +34,7 @@ Public NotInheritable Class SystemReportForm
     Dim syncTypeString As String = GetSyncTypeString(AppHelpers.DatabaseType)
     ReportTextBox.AppendText(AppHelpers.Resources.GetString("strSynchronizationType") & ": " & syncTypeString & Environment.NewLine)
     ' password
-    ReportTextBox.AppendText(AppHelpers.Resources.GetString("strPassword") & ": " & (AppHelpers.Message <> String.Empty).ToString & Environment.NewLine)
+    ReportTextBox.AppendText(AppHelpers.Resources.GetString("strPassword") & ": " & (AppHelpers.DatabasePassword <> String.Empty).ToString & Environment.NewLine)
     ' balance threshold
     ReportTextBox.AppendText(AppHelpers.Resources.GetString("strBalanceThreshold") & ": " & MainForm.StatusLabel1.Text & Environment.NewLine)
 

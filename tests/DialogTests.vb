@@ -9,7 +9,7 @@ Public Class DialogTests
     ' No main window and no table list is left for the next test.
     Public Sub Dispose() Implements IDisposable.Dispose
         OnUi(Sub() Global.SDFviewer.My.MyProject.Forms.MainForm = Nothing)
-        AppHelpers.ColumnNames = Nothing
+        AppHelpers.TableNames = Nothing
     End Sub
 
     ' Mono raises Shown right after Load; a message box Load opens is answered before it.
@@ -83,7 +83,7 @@ Public Class DialogTests
         Assert.Equal(3, seen.Count) ' the two dialogs and the column dialog's failed query
         Assert.Equal(0, itemsAfter)
         Assert.False(okAfter)
-        Assert.Equal(String.Empty, AppHelpers.TempFolder)
+        Assert.Equal(String.Empty, AppHelpers.PendingSql)
     End Sub
 
     <Fact>
@@ -107,12 +107,12 @@ Public Class DialogTests
         Assert.True(allowNulls)
         Assert.True(openAfterOk)
         Assert.Equal(2, seen.Count) ' the dialog and its failed query; MainForm runs nothing
-        Assert.Equal(String.Empty, AppHelpers.TempFolder)
+        Assert.Equal(String.Empty, AppHelpers.PendingSql)
     End Sub
 
     <Fact>
     Public Sub NewIndex_ListsTheTables_AndOkHandsBackItsStatement()
-        AppHelpers.ColumnNames = {"Customers", "Orders"}
+        AppHelpers.TableNames = {"Customers", "Orders"}
         Dim tables As Integer
         Dim seen = Run(Sub()
                            Dim f As New OrderEditorForm
@@ -129,7 +129,7 @@ Public Class DialogTests
                        End Sub)
         Assert.Equal(2, tables)
         Dim q As Func(Of String, String) = AddressOf AppHelpers.QuoteIdentifier
-        Assert.Equal(Environment.NewLine & " WHERE  (" & q("IX_Qty") & " LIKE '" & q("Orders") & "') " & q("Qty") & ";" & Environment.NewLine, AppHelpers.UserName)
+        Assert.Equal(Environment.NewLine & " WHERE  (" & q("IX_Qty") & " LIKE '" & q("Orders") & "') " & q("Qty") & ";" & Environment.NewLine, AppHelpers.OrderEditorSql)
     End Sub
 
     <Fact>
@@ -150,7 +150,7 @@ Public Class DialogTests
 
     <Fact>
     Public Sub NewRelationship_ListsTheTables_ColumnsStopAtTheirQuery_CancelHandsNothing()
-        AppHelpers.ColumnNames = {"Customers", "Orders"}
+        AppHelpers.TableNames = {"Customers", "Orders"}
         Dim leftTables, rightTables, leftColumns As Integer, okEnabled As Boolean = True
         Dim seen = Run(Sub()
                            Global.SDFviewer.My.MyProject.Forms.MainForm.CurrentFileName = "Orders"
@@ -191,7 +191,7 @@ Public Class DialogTests
         Assert.False(enabledAtOne)
         Assert.True(enabledAtTwo)
         Assert.Equal({"Copy Orders"}, seen)
-        Assert.Equal(String.Empty, AppHelpers.TempFolder)
+        Assert.Equal(String.Empty, AppHelpers.PendingSql)
     End Sub
 
     <Fact>
@@ -245,7 +245,7 @@ Public Class DialogTests
                     choice.Value(d).PerformClick()
                 End Sub)
             Assert.Contains("Orders", text)
-            Assert.Equal(choice.Key, AppHelpers.ServerVersion)
+            Assert.Equal(choice.Key, AppHelpers.ExistingTableAction)
         Next
     End Sub
 
@@ -264,7 +264,7 @@ Public Class DialogTests
                            d.CloseButton.PerformClick()
                        End Sub)
         Assert.Equal("<319853771>" & AppHelpers.QuoteIdentifier("Orders") & "<319833486>", shown)
-        Assert.Equal(shown, AppHelpers.LastError)
+        Assert.Equal(shown, AppHelpers.StatementToCopy)
     End Sub
 
     <Fact>

@@ -17,7 +17,7 @@ Public Class ExportImportTests
         File.Delete(target)
         Dim listed As New List(Of String)
         WithMainForm(Sub(main)
-                         AppHelpers.ColumnNames = New String() {"Orders"}
+                         AppHelpers.TableNames = New String() {"Orders"}
                          AppHelpers.DatabaseType = "4.0"
                          Dim seen = Answering(Sub() RunHandler(main, "OpenAboutDialog"),
                                               Sub(f)
@@ -39,7 +39,7 @@ Public Class ExportImportTests
     Public Sub ScriptExportDisablesSaveWhenThePathIsCleared()
         Dim saveEnabled As Boolean = True
         WithMainForm(Sub(main)
-                         AppHelpers.ColumnNames = New String() {"Orders"}
+                         AppHelpers.TableNames = New String() {"Orders"}
                          AppHelpers.DatabaseType = "4.0"
                          Answering(Sub() RunHandler(main, "OpenAboutDialog"),
                                    Sub(f)
@@ -298,7 +298,7 @@ Public Class ExportImportTests
     Public Sub EveryScreenShowsItsControlsInsideItsWindowWithoutOverlap()
         OnUi(Sub()
                  ' The script export lists the tables of an open database.
-                 AppHelpers.ColumnNames = New String() {"Orders"}
+                 AppHelpers.TableNames = New String() {"Orders"}
                  AppHelpers.DatabaseType = "4.0"
                  Try
                      For Each screen As Form In New Form() {New ExportForm, New ExportForm3, New OptionForm, New ImportForm, New SchemaExportForm, New SystemReportForm, New XmlViewerForm}
@@ -313,7 +313,7 @@ Public Class ExportImportTests
                          End Try
                      Next
                  Finally
-                     AppHelpers.ColumnNames = Nothing
+                     AppHelpers.TableNames = Nothing
                      AppHelpers.DatabaseType = Nothing
                      Global.SDFviewer.My.MyProject.Forms.MainForm = Nothing
                  End Try
@@ -351,7 +351,7 @@ Public Class ExportImportTests
                      test(main)
                  Finally
                      RemoveHandler Application.ThreadException, record
-                     AppHelpers.ColumnNames = Nothing
+                     AppHelpers.TableNames = Nothing
                      AppHelpers.DatabaseType = Nothing
                      Global.SDFviewer.My.MyProject.Forms.MainForm = Nothing
                  End Try

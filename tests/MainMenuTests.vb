@@ -113,7 +113,7 @@ Public Class MainMenuTests
                      Try
                          ' Made by the engine as File > New database makes it.
                          Dim engine As Object = AppHelpers.PrimaryAssembly.CreateInstance(Global.SDFviewer.My.Resources.DatabaseEngine)
-                         engine.ConnectionString = String.Format(Global.SDFviewer.My.Resources.SyntaxStringFormat1, target, AppHelpers.LastVersion, String.Empty)
+                         engine.ConnectionString = String.Format(Global.SDFviewer.My.Resources.SyntaxStringFormat1, target, AppHelpers.LocaleIdentifier, String.Empty)
                          engine.CreateDatabase()
                          Dim enginePath As String = SettingsAccess.Settings.asm40Loc
                          Dim seen = Answering(Sub() main.MenuItem34.PerformClick(),
