@@ -25,7 +25,7 @@ Module AppHelpers
     Public RowNames As String()
     Public LocaleIdentifier As String
     Public DaysRemaining As Integer
-    Public CurrentKey As String
+    Public NewTableName As String
     Public RegisteredName As String
     Public RegistrationKey As String
     Public HighlightEnabled As Boolean
@@ -44,15 +44,15 @@ Module AppHelpers
     Public ReportRows As String()
     Public StatementToCopy As String
     Public Command As Object
-    Public CatalogObject As Object
-    Public TableObject As Object
-    Public ColumnObject As Object
-    Public IndexObject As Object
-    Public KeyObject As Object
-    Public ViewObject As Object
-    Public ProcedureObject As Object
-    Public ForeignKeyObject As Object
-    Public ResultObject As Object
+    Public QueryCommand As Object
+    Public QueryAdapter As Object
+    Public QueryCommandBuilder As Object
+    Public ColumnInfoCommand As Object
+    Public ColumnInfoAdapter As Object
+    Public ColumnInfoCommandBuilder As Object
+    Public IndexKeyCommand As Object
+    Public IndexKeyAdapter As Object
+    Public IndexKeyCommandBuilder As Object
     Public SelectedTables As String()
     Public PendingQuery As String = String.Empty
     Public MatchingFiles As New StringBuilder()
@@ -65,12 +65,12 @@ Module AppHelpers
     Public OutputText As New StringBuilder()
     Public ShowWarnings As Boolean = True
     Public ErrorMessagePattern As New Regex(CallerValidator.brl(319870853), RegexOptions.IgnoreCase Or RegexOptions.Compiled)
-    Public SkipValidation As Boolean = False
-    Public IsDirty As Boolean = False
-    Public Tokens(0) As String
-    Public Separator As String = String.Empty
-    Public UseCache As Boolean = False
-    Public IsEnabledFlag As Boolean = True
+    Public BreakRequested As Boolean = False
+    Public IsBatchRunning As Boolean = False
+    Public StoredPasswords(0) As String
+    Public DateTimeDisplayFormat As String = String.Empty
+    Public LimitGridLines As Boolean = False
+    Public FormatOnCutCopy As Boolean = True
     Public ReservedNamePattern As New Regex(CallerValidator.brl(319870269), RegexOptions.IgnoreCase Or RegexOptions.Compiled)
     Public IdentifierPattern As New Regex(CallerValidator.brl(319870223), RegexOptions.Compiled)
     Public SeparatorPattern As New Regex(CallerValidator.brl(319870437), RegexOptions.Compiled)
@@ -679,15 +679,15 @@ Module AppHelpers
             Select Case DatabaseType
                 Case CallerValidator.brl(319862708)
                     Connection = PrimaryAssembly.CreateInstance(CallerValidator.brl(319861830))
-                    CatalogObject = PrimaryAssembly.CreateInstance(CallerValidator.brl(319873624))
-                    TableObject = PrimaryAssembly.CreateInstance(CallerValidator.brl(319873587))
-                    ColumnObject = PrimaryAssembly.CreateInstance(CallerValidator.brl(319825072))
-                    IndexObject = PrimaryAssembly.CreateInstance(CallerValidator.brl(319873624))
-                    KeyObject = PrimaryAssembly.CreateInstance(CallerValidator.brl(319873587))
-                    ViewObject = PrimaryAssembly.CreateInstance(CallerValidator.brl(319825072))
-                    ProcedureObject = PrimaryAssembly.CreateInstance(CallerValidator.brl(319873624))
-                    ForeignKeyObject = PrimaryAssembly.CreateInstance(CallerValidator.brl(319873587))
-                    ResultObject = PrimaryAssembly.CreateInstance(CallerValidator.brl(319825072))
+                    QueryCommand = PrimaryAssembly.CreateInstance(CallerValidator.brl(319873624))
+                    QueryAdapter = PrimaryAssembly.CreateInstance(CallerValidator.brl(319873587))
+                    QueryCommandBuilder = PrimaryAssembly.CreateInstance(CallerValidator.brl(319825072))
+                    ColumnInfoCommand = PrimaryAssembly.CreateInstance(CallerValidator.brl(319873624))
+                    ColumnInfoAdapter = PrimaryAssembly.CreateInstance(CallerValidator.brl(319873587))
+                    ColumnInfoCommandBuilder = PrimaryAssembly.CreateInstance(CallerValidator.brl(319825072))
+                    IndexKeyCommand = PrimaryAssembly.CreateInstance(CallerValidator.brl(319873624))
+                    IndexKeyAdapter = PrimaryAssembly.CreateInstance(CallerValidator.brl(319873587))
+                    IndexKeyCommandBuilder = PrimaryAssembly.CreateInstance(CallerValidator.brl(319825072))
                     Command = PrimaryAssembly.CreateInstance(CallerValidator.brl(319873624))
                     CallByName(Command, CallerValidator.brl(319876942), CallType.Set, Connection)
                     CallByName(Command, CallerValidator.brl(319867706), CallType.Let, CommandType.Text)
@@ -699,15 +699,15 @@ Module AppHelpers
 
                 Case CallerValidator.brl(319862671)
                     Connection = SecondaryAssembly.CreateInstance(CallerValidator.brl(319861830))
-                    CatalogObject = SecondaryAssembly.CreateInstance(CallerValidator.brl(319873624))
-                    TableObject = SecondaryAssembly.CreateInstance(CallerValidator.brl(319873587))
-                    ColumnObject = SecondaryAssembly.CreateInstance(CallerValidator.brl(319825072))
-                    IndexObject = SecondaryAssembly.CreateInstance(CallerValidator.brl(319873624))
-                    KeyObject = SecondaryAssembly.CreateInstance(CallerValidator.brl(319873587))
-                    ViewObject = SecondaryAssembly.CreateInstance(CallerValidator.brl(319825072))
-                    ProcedureObject = SecondaryAssembly.CreateInstance(CallerValidator.brl(319873624))
-                    ForeignKeyObject = SecondaryAssembly.CreateInstance(CallerValidator.brl(319873587))
-                    ResultObject = SecondaryAssembly.CreateInstance(CallerValidator.brl(319825072))
+                    QueryCommand = SecondaryAssembly.CreateInstance(CallerValidator.brl(319873624))
+                    QueryAdapter = SecondaryAssembly.CreateInstance(CallerValidator.brl(319873587))
+                    QueryCommandBuilder = SecondaryAssembly.CreateInstance(CallerValidator.brl(319825072))
+                    ColumnInfoCommand = SecondaryAssembly.CreateInstance(CallerValidator.brl(319873624))
+                    ColumnInfoAdapter = SecondaryAssembly.CreateInstance(CallerValidator.brl(319873587))
+                    ColumnInfoCommandBuilder = SecondaryAssembly.CreateInstance(CallerValidator.brl(319825072))
+                    IndexKeyCommand = SecondaryAssembly.CreateInstance(CallerValidator.brl(319873624))
+                    IndexKeyAdapter = SecondaryAssembly.CreateInstance(CallerValidator.brl(319873587))
+                    IndexKeyCommandBuilder = SecondaryAssembly.CreateInstance(CallerValidator.brl(319825072))
                     Command = SecondaryAssembly.CreateInstance(CallerValidator.brl(319873624))
                     CallByName(Command, CallerValidator.brl(319876942), CallType.Set, Connection)
                     CallByName(Command, CallerValidator.brl(319867706), CallType.Let, CommandType.Text)
@@ -719,15 +719,15 @@ Module AppHelpers
 
                 Case CallerValidator.brl(319861262)
                     Connection = TertiaryAssembly.CreateInstance(CallerValidator.brl(319861830))
-                    CatalogObject = TertiaryAssembly.CreateInstance(CallerValidator.brl(319873624))
-                    TableObject = TertiaryAssembly.CreateInstance(CallerValidator.brl(319873587))
-                    ColumnObject = TertiaryAssembly.CreateInstance(CallerValidator.brl(319825072))
-                    IndexObject = TertiaryAssembly.CreateInstance(CallerValidator.brl(319873624))
-                    KeyObject = TertiaryAssembly.CreateInstance(CallerValidator.brl(319873587))
-                    ViewObject = TertiaryAssembly.CreateInstance(CallerValidator.brl(319825072))
-                    ProcedureObject = TertiaryAssembly.CreateInstance(CallerValidator.brl(319873624))
-                    ForeignKeyObject = TertiaryAssembly.CreateInstance(CallerValidator.brl(319873587))
-                    ResultObject = TertiaryAssembly.CreateInstance(CallerValidator.brl(319825072))
+                    QueryCommand = TertiaryAssembly.CreateInstance(CallerValidator.brl(319873624))
+                    QueryAdapter = TertiaryAssembly.CreateInstance(CallerValidator.brl(319873587))
+                    QueryCommandBuilder = TertiaryAssembly.CreateInstance(CallerValidator.brl(319825072))
+                    ColumnInfoCommand = TertiaryAssembly.CreateInstance(CallerValidator.brl(319873624))
+                    ColumnInfoAdapter = TertiaryAssembly.CreateInstance(CallerValidator.brl(319873587))
+                    ColumnInfoCommandBuilder = TertiaryAssembly.CreateInstance(CallerValidator.brl(319825072))
+                    IndexKeyCommand = TertiaryAssembly.CreateInstance(CallerValidator.brl(319873624))
+                    IndexKeyAdapter = TertiaryAssembly.CreateInstance(CallerValidator.brl(319873587))
+                    IndexKeyCommandBuilder = TertiaryAssembly.CreateInstance(CallerValidator.brl(319825072))
                     Command = TertiaryAssembly.CreateInstance(CallerValidator.brl(319873624))
                     CallByName(Command, CallerValidator.brl(319876942), CallType.Set, Connection)
                     CallByName(Command, CallerValidator.brl(319867706), CallType.Let, CommandType.Text)

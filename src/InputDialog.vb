@@ -23,8 +23,8 @@ Public NotInheritable Class InputDialog
             apassword = AppHelpers.ProtectString(Me.InputTextBox.Text)
             Dim PasswordAlreadyInList As Boolean
             PasswordAlreadyInList = False
-            If AppHelpers.Tokens.Length > 0 Then
-                For Each us As String In AppHelpers.Tokens
+            If AppHelpers.StoredPasswords.Length > 0 Then
+                For Each us As String In AppHelpers.StoredPasswords
                     If us = apassword Then
                         ' It already exists
                         PasswordAlreadyInList = True
@@ -35,10 +35,10 @@ Public NotInheritable Class InputDialog
             If PasswordAlreadyInList = False Then
                 ' New password, so add it
                 Try
-                    If AppHelpers.Tokens.Length > 0 Then
-                        ReDim Preserve AppHelpers.Tokens(0 To AppHelpers.Tokens.Length)
-                        AppHelpers.Tokens(AppHelpers.Tokens.Length - 1) = apassword
-                        My.Settings.PasswordString = String.Join(CallerValidator.GetText(319873720), AppHelpers.Tokens)
+                    If AppHelpers.StoredPasswords.Length > 0 Then
+                        ReDim Preserve AppHelpers.StoredPasswords(0 To AppHelpers.StoredPasswords.Length)
+                        AppHelpers.StoredPasswords(AppHelpers.StoredPasswords.Length - 1) = apassword
+                        My.Settings.PasswordString = String.Join(CallerValidator.GetText(319873720), AppHelpers.StoredPasswords)
                         My.Settings.Save()
                     End If
                 Catch

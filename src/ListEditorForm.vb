@@ -143,7 +143,7 @@ Partial Public NotInheritable Class ListEditorForm
     Private Sub CancelBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton.Click
         ' An empty TempFolder tells the caller that no definition was built.
         AppHelpers.PendingSql = String.Empty
-        AppHelpers.CurrentKey = String.Empty
+        AppHelpers.NewTableName = String.Empty
         Close()
     End Sub
     Private Sub OKBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OkButton.Click
@@ -183,7 +183,7 @@ Partial Public NotInheritable Class ListEditorForm
         End If
 
         sb.Append(")")
-        AppHelpers.CurrentKey = InputTextBox.Text
+        AppHelpers.NewTableName = InputTextBox.Text
 
         AppHelpers.PendingSql = sb.ToString
         Close()

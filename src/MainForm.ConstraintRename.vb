@@ -578,7 +578,7 @@ Partial Public NotInheritable Class MainForm
             For i = 0 To strsql.GetUpperBound(0)
                 ' Checked before every statement, so a break request stops between statements, not
                 ' during one. The closing statement then runs and no viewer opens.
-                If AppHelpers.SkipValidation = True Then Exit For
+                If AppHelpers.BreakRequested = True Then Exit For
 
                 sql = strsql(i).Trim
 
@@ -591,7 +591,7 @@ Partial Public NotInheritable Class MainForm
                 End If
             Next
 
-            If AppHelpers.SkipValidation = True Then
+            If AppHelpers.BreakRequested = True Then
                 'break request
                 sql = CallerValidator.brl(319833293)
                 ExecuteAndCount(sql)

@@ -246,16 +246,16 @@ Partial Public NotInheritable Class MainForm
         GetStatusLabel.Text = String.Empty
 
         Try
-            AppHelpers.CatalogObject.Connection = AppHelpers.Connection
-            AppHelpers.CatalogObject.CommandType = CommandType.Text
-            AppHelpers.CatalogObject.CommandText = query
-            AppHelpers.TableObject.MissingSchemaAction = MissingSchemaAction.AddWithKey
+            AppHelpers.QueryCommand.Connection = AppHelpers.Connection
+            AppHelpers.QueryCommand.CommandType = CommandType.Text
+            AppHelpers.QueryCommand.CommandText = query
+            AppHelpers.QueryAdapter.MissingSchemaAction = MissingSchemaAction.AddWithKey
             data.Clear()
-            AppHelpers.TableObject.SelectCommand = AppHelpers.CatalogObject
-            AppHelpers.ColumnObject.DataAdapter = AppHelpers.TableObject
-            AppHelpers.ColumnObject.RefreshSchema()
-            AppHelpers.TableObject.FillSchema(data, SchemaType.Source)
-            AppHelpers.TableObject.Fill(data)
+            AppHelpers.QueryAdapter.SelectCommand = AppHelpers.QueryCommand
+            AppHelpers.QueryCommandBuilder.DataAdapter = AppHelpers.QueryAdapter
+            AppHelpers.QueryCommandBuilder.RefreshSchema()
+            AppHelpers.QueryAdapter.FillSchema(data, SchemaType.Source)
+            AppHelpers.QueryAdapter.Fill(data)
 
         Catch ex As Exception
             System.Windows.Forms.MessageBox.Show(ex.Message, AppHelpers.Resources.GetString(CallerValidator.brl(319861627)), System.Windows.Forms.MessageBoxButtons.OK)
@@ -268,16 +268,16 @@ Partial Public NotInheritable Class MainForm
         GetStatusLabel.Text = String.Empty
 
         Try
-            AppHelpers.CatalogObject.Connection = AppHelpers.Connection
-            AppHelpers.CatalogObject.CommandType = CommandType.TableDirect
-            AppHelpers.CatalogObject.CommandText = tableName
-            AppHelpers.TableObject.MissingSchemaAction = MissingSchemaAction.AddWithKey
+            AppHelpers.QueryCommand.Connection = AppHelpers.Connection
+            AppHelpers.QueryCommand.CommandType = CommandType.TableDirect
+            AppHelpers.QueryCommand.CommandText = tableName
+            AppHelpers.QueryAdapter.MissingSchemaAction = MissingSchemaAction.AddWithKey
             data.Clear()
-            AppHelpers.TableObject.SelectCommand = AppHelpers.CatalogObject
-            AppHelpers.ColumnObject.DataAdapter = AppHelpers.TableObject
-            AppHelpers.ColumnObject.RefreshSchema()
-            AppHelpers.TableObject.FillSchema(data, SchemaType.Source)
-            AppHelpers.TableObject.Fill(data)
+            AppHelpers.QueryAdapter.SelectCommand = AppHelpers.QueryCommand
+            AppHelpers.QueryCommandBuilder.DataAdapter = AppHelpers.QueryAdapter
+            AppHelpers.QueryCommandBuilder.RefreshSchema()
+            AppHelpers.QueryAdapter.FillSchema(data, SchemaType.Source)
+            AppHelpers.QueryAdapter.Fill(data)
 
         Catch ex As Exception
             System.Windows.Forms.MessageBox.Show(ex.Message, AppHelpers.Resources.GetString(CallerValidator.brl(319861627)), System.Windows.Forms.MessageBoxButtons.OK)
@@ -290,14 +290,14 @@ Partial Public NotInheritable Class MainForm
         GetStatusLabel.Text = String.Empty
 
         Try
-            AppHelpers.CatalogObject.Connection = AppHelpers.Connection
-            AppHelpers.CatalogObject.CommandType = CommandType.Text
-            AppHelpers.CatalogObject.CommandText = query
-            AppHelpers.TableObject.MissingSchemaAction = MissingSchemaAction.AddWithKey
-            AppHelpers.TableObject.SelectCommand = AppHelpers.CatalogObject
+            AppHelpers.QueryCommand.Connection = AppHelpers.Connection
+            AppHelpers.QueryCommand.CommandType = CommandType.Text
+            AppHelpers.QueryCommand.CommandText = query
+            AppHelpers.QueryAdapter.MissingSchemaAction = MissingSchemaAction.AddWithKey
+            AppHelpers.QueryAdapter.SelectCommand = AppHelpers.QueryCommand
             data.Clear()
-            AppHelpers.TableObject.FillSchema(data, SchemaType.Source)
-            AppHelpers.TableObject.Fill(data)
+            AppHelpers.QueryAdapter.FillSchema(data, SchemaType.Source)
+            AppHelpers.QueryAdapter.Fill(data)
 
         Catch ex As Exception
             System.Windows.Forms.MessageBox.Show(ex.Message, AppHelpers.Resources.GetString(CallerValidator.brl(319861627)), System.Windows.Forms.MessageBoxButtons.OK)

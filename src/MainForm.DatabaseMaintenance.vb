@@ -9,23 +9,23 @@ Partial Public NotInheritable Class MainForm
     Public Sub LoadDataSet()
         Try
 
-            With AppHelpers.ProcedureObject
+            With AppHelpers.IndexKeyCommand
                 .Connection = AppHelpers.Connection   ' Set the command object's connection '
                 .CommandType = CommandType.Text ' Set the command type '
                 .CommandText = "SELECT * FROM Layers"  ' Set the command text '
             End With
 
             ' Set up the data adapter object
-            With AppHelpers.ForeignKeyObject
+            With AppHelpers.IndexKeyAdapter
                 ' AddWithKey brings primary key information into the DataSet, so the table has
                 ' keys for lookups and updates.
                 .MissingSchemaAction = MissingSchemaAction.AddWithKey
-                .SelectCommand = AppHelpers.ProcedureObject  ' Set the select command. '
+                .SelectCommand = AppHelpers.IndexKeyCommand  ' Set the select command. '
             End With
             ' Fill the dataset with the data returned from the dataadapter's query command.
             ConstraintData = New DataSet
-            AppHelpers.ResultObject.DataAdapter = AppHelpers.ForeignKeyObject
-            AppHelpers.ForeignKeyObject.Fill(ConstraintData)
+            AppHelpers.IndexKeyCommandBuilder.DataAdapter = AppHelpers.IndexKeyAdapter
+            AppHelpers.IndexKeyAdapter.Fill(ConstraintData)
         Catch myExcept As Exception
             MessageBox.Show(myExcept.Message, AppHelpers.Resources.GetString("Error message text"), MessageBoxButtons.OK)
         End Try
@@ -47,7 +47,7 @@ Partial Public NotInheritable Class MainForm
             Try
                 AppHelpers.Connection.ExecuteNonQuery()
                 RebuildTree()
-                CurrentFileName = AppHelpers.CurrentKey
+                CurrentFileName = AppHelpers.NewTableName
                 LoadTables()
                 SelectTreeNode(CurrentFileName)
             Catch ex As Exception
@@ -60,7 +60,7 @@ Partial Public NotInheritable Class MainForm
 #Region "Table changes"
     Public Function ExecuteAndCount(ByVal s As String) As Integer
         Dim affectedRows As Integer = 0
-        AppHelpers.SkipValidation = False
+        AppHelpers.BreakRequested = False
 
 
         Try
@@ -74,12 +74,12 @@ Partial Public NotInheritable Class MainForm
             ' that changed no rows.
             affectedRows = AppHelpers.Command.ExecuteNonQuery
         Catch e As Exception
-            If AppHelpers.IsDirty Then
-                ' The continue prompt appears only when AppHelpers.IsDirty is set. Answering No
+            If AppHelpers.IsBatchRunning Then
+                ' The continue prompt appears only when AppHelpers.IsBatchRunning is set. Answering No
                 ' sets SkipValidation, which every call resets to False first.
                 If (MessageBox.Show(String.Format("Problems update values: {0}{1}{2}{3}", e.Message, Environment.NewLine, Environment.NewLine, AppHelpers.Resources.GetString("Do you want to continue?")), _
                  AppHelpers.Resources.GetString("Error message text"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No) Then
-                    AppHelpers.SkipValidation = True
+                    AppHelpers.BreakRequested = True
                 End If
             Else
                 MessageBox.Show(e.Message, AppHelpers.Resources.GetString("Error message text"), MessageBoxButtons.OK)

@@ -58,7 +58,7 @@ Partial Public NotInheritable Class MainForm
         ' Clipboard calls can throw when another process holds the clipboard, and such failures
         ' are ignored.
         Try
-            If AppHelpers.IsEnabledFlag Then
+            If AppHelpers.FormatOnCutCopy Then
                 CopySelectionQuoted()
             Else
                 QueryTextBox.Cut()
@@ -74,7 +74,7 @@ Partial Public NotInheritable Class MainForm
 
     Private Sub OnCopyClick(sender As Object, e As EventArgs) Handles MenuItem32.Click
         Try
-            If AppHelpers.IsEnabledFlag Then
+            If AppHelpers.FormatOnCutCopy Then
                 CopySelectionQuoted()
             Else
                 QueryTextBox.Copy()

@@ -266,9 +266,9 @@ Partial Public NotInheritable Class MainForm
                     Vwsh.Cells(1, VIn + 1).Value = GetRecordsGrid.Columns(VIn).HeaderText
 
                     ' Dates are formatted as dd/MM/yyyy only while they are written out. The loop
-                    ' end below puts back the format held in AppHelpers.Separator, and both steps
+                    ' end below puts back the format held in AppHelpers.DateTimeDisplayFormat, and both steps
                     ' are skipped when that is empty.
-                    If AppHelpers.Separator <> String.Empty Then
+                    If AppHelpers.DateTimeDisplayFormat <> String.Empty Then
                         If GetRecordsGrid.Columns(VIn).ValueType.Name.ToString = "DateTime" Then _
                             GetRecordsGrid.Columns(VIn).DefaultCellStyle.Format = "dd/MM/yyyy"
                     End If
@@ -325,10 +325,10 @@ Partial Public NotInheritable Class MainForm
                         Next
                     End If
 
-                    If AppHelpers.Separator <> String.Empty Then
+                    If AppHelpers.DateTimeDisplayFormat <> String.Empty Then
                         If GetRecordsGrid.Columns(VIn).ValueType.Name.ToString = "DateTime" Then _
                         GetRecordsGrid.Columns(VIn).
-                            DefaultCellStyle.Format = AppHelpers.Separator
+                            DefaultCellStyle.Format = AppHelpers.DateTimeDisplayFormat
                     End If
 
 

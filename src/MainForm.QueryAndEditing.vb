@@ -67,13 +67,13 @@ Partial Public NotInheritable Class MainForm
             ' Reset before the loop so a stop left over from an earlier run does not cancel this
             ' one. The flag is checked before each statement, so once it is set, the remaining
             ' statements are skipped.
-            AppHelpers.SkipValidation = False
+            AppHelpers.BreakRequested = False
 
             Dim stopWatch As New Stopwatch()
             stopWatch.Start()
 
             For i As Integer = 0 To commands.GetUpperBound(0)
-                If AppHelpers.SkipValidation Then
+                If AppHelpers.BreakRequested Then
                     Exit For
                 End If
 

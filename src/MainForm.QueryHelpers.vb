@@ -381,10 +381,10 @@ Partial Public NotInheritable Class MainForm
             If AppHelpers.Connection.State = ConnectionState.Closed Then
                 AppHelpers.Connection.Open()
             End If
-            AppHelpers.TableObject.SelectCommand = AppHelpers.Command
-            ' Sets a property on AppHelpers.ColumnObject by name at run time, before Fill runs.
-            CallByName(AppHelpers.ColumnObject, CallerValidator.Decrypt(319842419), CallType.Set, AppHelpers.TableObject)
-            AppHelpers.TableObject.Fill(_resultDataSet)
+            AppHelpers.QueryAdapter.SelectCommand = AppHelpers.Command
+            ' Sets a property on AppHelpers.QueryCommandBuilder by name at run time, before Fill runs.
+            CallByName(AppHelpers.QueryCommandBuilder, CallerValidator.Decrypt(319842419), CallType.Set, AppHelpers.QueryAdapter)
+            AppHelpers.QueryAdapter.Fill(_resultDataSet)
 
             ' Takes the first result table, so the command must return at least one result set.
             GetRecordsGrid().DataSource = _resultDataSet.Tables(0)

@@ -192,7 +192,7 @@ Partial Public NotInheritable Class MainForm
         If Not String.IsNullOrEmpty(SettingsAccess.Settings.PasswordString) Then
             ' There is one stored password per line, split on carriage return. Each is unprotected
             ' before use.
-            AppHelpers.Tokens = SettingsAccess.Settings.PasswordString.Split(Chr(13))
+            AppHelpers.StoredPasswords = SettingsAccess.Settings.PasswordString.Split(Chr(13))
         End If
 
         Try
@@ -215,7 +215,7 @@ Partial Public NotInheritable Class MainForm
 
                 Dim Incorrect As Boolean = False
 
-                For Each pass As String In AppHelpers.Tokens
+                For Each pass As String In AppHelpers.StoredPasswords
                     Try
                         ' Message keeps the last tried value even when it fails, and it is reset
                         ' below if none works.

@@ -16,7 +16,7 @@ Partial Public NotInheritable Class MainForm
     ''' </summary>
     Public Sub SaveData()
         Try
-            AppHelpers.TableObject.Fill(_resultDataSet)
+            AppHelpers.QueryAdapter.Fill(_resultDataSet)
             GetTimeLabel().Text = AppHelpers.Resources.GetString(CallerValidator.DecodeString(319827419)) & _resultDataSet.Tables(0).Rows.Count
 
         Catch ex As Exception
@@ -60,7 +60,7 @@ Partial Public NotInheritable Class MainForm
                     Try
                         ' A second failure here shows its message, but LoadTables still runs.
                         _resultDataSet = tempSet
-                        AppHelpers.TableObject.Fill(_resultDataSet)
+                        AppHelpers.QueryAdapter.Fill(_resultDataSet)
 
                     Catch
                         System.Windows.Forms.MessageBox.Show(AppHelpers.Resources.GetString(CallerValidator.DecodeString(319828233)), AppHelpers.Resources.GetString(CallerValidator.DecodeString(319861627)), System.Windows.Forms.MessageBoxButtons.OK)
@@ -175,9 +175,9 @@ Partial Public NotInheritable Class MainForm
         AppHelpers.AutosizeGrid = SettingsAccess.Settings.Autosize
         AppHelpers.AutoBackupOption = SettingsAccess.Settings.AutoBackUp
 
-        AppHelpers.Separator = SettingsAccess.Settings.DateTimeFormat
-        AppHelpers.UseCache = SettingsAccess.Settings.LimitLines
-        AppHelpers.IsEnabledFlag = SettingsAccess.Settings.FormatCutCopy
+        AppHelpers.DateTimeDisplayFormat = SettingsAccess.Settings.DateTimeFormat
+        AppHelpers.LimitGridLines = SettingsAccess.Settings.LimitLines
+        AppHelpers.FormatOnCutCopy = SettingsAccess.Settings.FormatCutCopy
 
         Dim currentFont As Font = SettingsAccess.Settings.Font
 

@@ -271,7 +271,7 @@ Partial Public NotInheritable Class MainForm
 
         ' A name that is not in the list clears CurrentFileName and nothing is loaded.
         If LoadNameList()?.Contains(CurrentFileName) Then
-            If AppHelpers.DatabaseType <> AppHelpers.Resources.GetString(999) AndAlso AppHelpers.UseCache Then
+            If AppHelpers.DatabaseType <> AppHelpers.Resources.GetString(999) AndAlso AppHelpers.LimitGridLines Then
 
                 AppHelpers.Command.CommandText = "SELECT COUNT(*) FROM " & AppHelpers.QuoteIdentifier(CurrentFileName)
 
@@ -315,7 +315,7 @@ Partial Public NotInheritable Class MainForm
         GetRecordsGrid.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.None
 
         For Each dc As DataGridViewColumn In GetRecordsGrid.Columns
-            If AppHelpers.Separator <> String.Empty AndAlso dc.ValueType.Name = AppHelpers.Resources.GetString(918) Then dc.DefaultCellStyle.Format = AppHelpers.Separator
+            If AppHelpers.DateTimeDisplayFormat <> String.Empty AndAlso dc.ValueType.Name = AppHelpers.Resources.GetString(918) Then dc.DefaultCellStyle.Format = AppHelpers.DateTimeDisplayFormat
             If AppHelpers.AutosizeGrid AndAlso dc.ValueType.Name = AppHelpers.Resources.GetString(903) Then GetRecordsGrid.AutoSizeRowsMode = Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
         Next
 
@@ -398,17 +398,17 @@ Partial Public NotInheritable Class MainForm
 
         Try
 
-            AppHelpers.IndexObject.Connection = AppHelpers.Connection
-            AppHelpers.IndexObject.CommandType = CommandType.Text
-            AppHelpers.IndexObject.CommandText = String.Concat("PRAGMA TABLE_INFO(", tableName, ")")
+            AppHelpers.ColumnInfoCommand.Connection = AppHelpers.Connection
+            AppHelpers.ColumnInfoCommand.CommandType = CommandType.Text
+            AppHelpers.ColumnInfoCommand.CommandText = String.Concat("PRAGMA TABLE_INFO(", tableName, ")")
 
             ' AddWithKey also loads primary-key information into the filled table's schema.
-            AppHelpers.KeyObject.MissingSchemaAction = MissingSchemaAction.AddWithKey
-            AppHelpers.KeyObject.SelectCommand = AppHelpers.IndexObject
+            AppHelpers.ColumnInfoAdapter.MissingSchemaAction = MissingSchemaAction.AddWithKey
+            AppHelpers.ColumnInfoAdapter.SelectCommand = AppHelpers.ColumnInfoCommand
             RecordData = New DataSet
 
-            AppHelpers.ViewObject.DataAdapter = AppHelpers.KeyObject
-            AppHelpers.KeyObject.Fill(RecordData)
+            AppHelpers.ColumnInfoCommandBuilder.DataAdapter = AppHelpers.ColumnInfoAdapter
+            AppHelpers.ColumnInfoAdapter.Fill(RecordData)
 
         Catch erfill As Exception
             MessageBox.Show(erfill.Message, AppHelpers.Resources.GetString(350), MessageBoxButtons.OK)
@@ -563,16 +563,16 @@ Partial Public NotInheritable Class MainForm
 
         Try
 
-            AppHelpers.ProcedureObject.Connection = AppHelpers.Connection
-            AppHelpers.ProcedureObject.CommandType = CommandType.Text
-            AppHelpers.ProcedureObject.CommandText = String.Concat("PRAGMA INDEX_LIST(", tableName, ")")
+            AppHelpers.IndexKeyCommand.Connection = AppHelpers.Connection
+            AppHelpers.IndexKeyCommand.CommandType = CommandType.Text
+            AppHelpers.IndexKeyCommand.CommandText = String.Concat("PRAGMA INDEX_LIST(", tableName, ")")
 
-            AppHelpers.ForeignKeyObject.MissingSchemaAction = MissingSchemaAction.AddWithKey
-            AppHelpers.ForeignKeyObject.SelectCommand = AppHelpers.ProcedureObject
+            AppHelpers.IndexKeyAdapter.MissingSchemaAction = MissingSchemaAction.AddWithKey
+            AppHelpers.IndexKeyAdapter.SelectCommand = AppHelpers.IndexKeyCommand
             IndexData = New DataSet
 
-            AppHelpers.ResultObject.DataAdapter = AppHelpers.ForeignKeyObject
-            AppHelpers.ForeignKeyObject.Fill(IndexData)
+            AppHelpers.IndexKeyCommandBuilder.DataAdapter = AppHelpers.IndexKeyAdapter
+            AppHelpers.IndexKeyAdapter.Fill(IndexData)
 
         Catch erfill As Exception
             MessageBox.Show(erfill.Message, AppHelpers.Resources.GetString(350), MessageBoxButtons.OK)
@@ -584,18 +584,18 @@ Partial Public NotInheritable Class MainForm
 
         Try
 
-            AppHelpers.ProcedureObject.Connection = AppHelpers.Connection
-            AppHelpers.ProcedureObject.CommandType = CommandType.Text
+            AppHelpers.IndexKeyCommand.Connection = AppHelpers.Connection
+            AppHelpers.IndexKeyCommand.CommandType = CommandType.Text
             ' The result is whatever this statement returns on the current connection. It is not
             ' limited to CurrentFileName.
-            AppHelpers.ProcedureObject.CommandText = "SELECT * FROM pragma_foreign_key_list;"
+            AppHelpers.IndexKeyCommand.CommandText = "SELECT * FROM pragma_foreign_key_list;"
 
-            AppHelpers.ForeignKeyObject.MissingSchemaAction = MissingSchemaAction.AddWithKey
-            AppHelpers.ForeignKeyObject.SelectCommand = AppHelpers.ProcedureObject
+            AppHelpers.IndexKeyAdapter.MissingSchemaAction = MissingSchemaAction.AddWithKey
+            AppHelpers.IndexKeyAdapter.SelectCommand = AppHelpers.IndexKeyCommand
             KeyData = New DataSet
 
-            AppHelpers.ResultObject.DataAdapter = AppHelpers.ForeignKeyObject
-            AppHelpers.ForeignKeyObject.Fill(KeyData)
+            AppHelpers.IndexKeyCommandBuilder.DataAdapter = AppHelpers.IndexKeyAdapter
+            AppHelpers.IndexKeyAdapter.Fill(KeyData)
 
         Catch erfill As Exception
             MessageBox.Show(erfill.Message, AppHelpers.Resources.GetString(350), MessageBoxButtons.OK)

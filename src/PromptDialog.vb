@@ -54,15 +54,15 @@ Partial Class PromptDialog
             ' RemoveEmptyEntries keeps blank lines from being run as statements.
             Dim statements As String() = script.ToString().Split(New String() {"" & Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries)
             ' IsDirty goes back to False only if every statement ran without throwing.
-            AppHelpers.IsDirty = True
+            AppHelpers.IsBatchRunning = True
             For Each statement As String In statements
                 My.Forms.MainForm.ExecuteAndCount(statement)
                 ' When SkipValidation is set, only the first statement runs.
-                If AppHelpers.SkipValidation Then
+                If AppHelpers.BreakRequested Then
                     Exit For
                 End If
             Next
-            AppHelpers.IsDirty = False
+            AppHelpers.IsBatchRunning = False
         Catch ex As Exception
             MessageBox.Show(ex.Message, AppHelpers.Resources.GetString(""), MessageBoxButtons.OK, MessageBoxIcon.Hand)
         Finally

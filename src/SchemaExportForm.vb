@@ -358,7 +358,7 @@ Partial Public NotInheritable Class SchemaExportForm
                     ' With SkipValidation set, the table loop ends after the first CREATE TABLE.
                     ' No data, primary key or index is handled for any table, but the foreign key
                     ' and index steps after the loop still run.
-                    If AppHelpers.SkipValidation Then Exit For
+                    If AppHelpers.BreakRequested Then Exit For
 
                     ' sCreate is cleared only on this branch. Otherwise it keeps its text and the
                     ' next table's definition is appended to it.
@@ -531,7 +531,7 @@ Partial Public NotInheritable Class SchemaExportForm
 
                     My.Forms.MainForm.ExecuteAndCount(alteredFields.ToString)
 
-                    If AppHelpers.SkipValidation Then
+                    If AppHelpers.BreakRequested Then
                         AppHelpers.Connection.Close()
                     End If
 
@@ -634,7 +634,7 @@ Partial Public NotInheritable Class SchemaExportForm
 
             My.Forms.MainForm.ExecuteAndCount(alteredFields.ToString)
 
-            If AppHelpers.SkipValidation Then
+            If AppHelpers.BreakRequested Then
                 AppHelpers.Connection.Close()
             End If
 
@@ -647,7 +647,7 @@ Partial Public NotInheritable Class SchemaExportForm
             If Not String.IsNullOrEmpty(indexStatement) Then
                 My.Forms.MainForm.ExecuteAndCount(indexStatement)
             End If
-            If AppHelpers.SkipValidation Then
+            If AppHelpers.BreakRequested Then
                 AppHelpers.Connection.Close()
             End If
         Next indexStatement

@@ -4,20 +4,20 @@ Partial Public NotInheritable Class SettingsForm
         ' These AppHelpers values must be set before the With block, which reads them back into
         ' the settings.
         AppHelpers.AutosizeGrid = Me.AutosizeCheckBox.Checked
-        AppHelpers.IsEnabledFlag = Me.FormatCutCopyCheckBox.Checked
+        AppHelpers.FormatOnCutCopy = Me.FormatCutCopyCheckBox.Checked
         AppHelpers.AutoBackupOption = Me.AutoBackupCombo.Text
         AppHelpers.SavedPath = Me.DatabaseLocationBox.Text.Trim
-        AppHelpers.Separator = Me.DateFormatCombo.Text.Trim
+        AppHelpers.DateTimeDisplayFormat = Me.DateFormatCombo.Text.Trim
 
         With SettingsAccess.Settings
             .LimitLines = Me.LimitLinesCheckBox.Checked
             .Autosize = AppHelpers.AutosizeGrid
-            .FormatCutCopy = AppHelpers.IsEnabledFlag
+            .FormatCutCopy = AppHelpers.FormatOnCutCopy
             .AutoBackUp = AppHelpers.AutoBackupOption
             ' The label's font holds the pending choice from Sel_font; it is only saved here.
             .Font = Me.FontLabel.Font
             .DefaultDatabaseLoc = AppHelpers.SavedPath
-            .DateTimeFormat = AppHelpers.Separator
+            .DateTimeFormat = AppHelpers.DateTimeDisplayFormat
             .ClearParam = Me.ClearParamCheckBox.Checked
             .Save()
         End With
@@ -32,10 +32,10 @@ Partial Public NotInheritable Class SettingsForm
     Private Sub Options_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Setting this raises CheckedChanged, but the values already match, so the handler changes
         ' nothing.
-        Me.LimitLinesCheckBox.Checked = AppHelpers.UseCache
+        Me.LimitLinesCheckBox.Checked = AppHelpers.LimitGridLines
         Me.AutoBackupCombo.Text = AppHelpers.AutoBackupOption
         Me.AutosizeCheckBox.Checked = AppHelpers.AutosizeGrid
-        Me.FormatCutCopyCheckBox.Checked = AppHelpers.IsEnabledFlag
+        Me.FormatCutCopyCheckBox.Checked = AppHelpers.FormatOnCutCopy
         Me.DatabaseLocationBox.Text = AppHelpers.SavedPath
 
         With SettingsAccess.Settings
@@ -47,13 +47,13 @@ Partial Public NotInheritable Class SettingsForm
         ' Must follow the path being loaded above, since it measures that text.
         AutoSizeBox()
 
-        If Not String.IsNullOrEmpty(AppHelpers.Separator) Then
+        If Not String.IsNullOrEmpty(AppHelpers.DateTimeDisplayFormat) Then
             Try
-                Me.DateSampleLabel.Text = Format(Now, AppHelpers.Separator)
+                Me.DateSampleLabel.Text = Format(Now, AppHelpers.DateTimeDisplayFormat)
             Catch ex As FormatException
                 Me.DateSampleLabel.Text = String.Empty
             End Try
-            Me.DateFormatCombo.Text = AppHelpers.Separator
+            Me.DateFormatCombo.Text = AppHelpers.DateTimeDisplayFormat
         Else
             Me.DateSampleLabel.Text = String.Empty
         End If
@@ -121,8 +121,8 @@ Partial Public NotInheritable Class SettingsForm
 
     Private Sub cboLimitRecords_Checked(sender As Object, e As EventArgs) Handles LimitLinesCheckBox.CheckedChanged
         ' UseCache is updated as soon as the box is ticked, before Save is pressed.
-        If AppHelpers.UseCache <> Me.LimitLinesCheckBox.Checked Then
-            AppHelpers.UseCache = Me.LimitLinesCheckBox.Checked
+        If AppHelpers.LimitGridLines <> Me.LimitLinesCheckBox.Checked Then
+            AppHelpers.LimitGridLines = Me.LimitLinesCheckBox.Checked
         End If
     End Sub
 End Class

@@ -288,7 +288,7 @@ Partial Public Class SqlScriptExportForm
     End Sub
 
     Private Sub frmDisplayViewer_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        AppHelpers.IsDirty = False
+        AppHelpers.IsBatchRunning = False
         If _bHasCommenced AndAlso _cts IsNot Nothing Then
             _cts.Cancel()
         End If
@@ -384,7 +384,7 @@ Partial Public Class SqlScriptExportForm
 
         ' Checks after each ExecuteAndCount stop the current loop once this becomes True, so it starts
         ' False for every export.
-        AppHelpers.SkipValidation = False
+        AppHelpers.BreakRequested = False
 
         Dim scriptFilePath As String = String.Empty
 
@@ -438,7 +438,7 @@ Partial Public Class SqlScriptExportForm
         ' around each reader, because only one reader can be open on it at a time.
         Dim sqlCom42 As New SqlCommand
 
-        AppHelpers.IsDirty = True
+        AppHelpers.IsBatchRunning = True
 
         With Me.ProgressBar
             .Visible = True
@@ -592,7 +592,7 @@ Partial Public Class SqlScriptExportForm
                             strScriptFile.AppendLine(strSQLNew.ToString())
                         Else
                             My.Forms.MainForm.ExecuteAndCount(strSQLNew.ToString())
-                            If AppHelpers.SkipValidation Then
+                            If AppHelpers.BreakRequested Then
                                 ' Exit For leaves the table loop, so the remaining checked tables
                                 ' are not processed. The key and index steps below still run.
                                 Exit For
@@ -694,7 +694,7 @@ Partial Public Class SqlScriptExportForm
                                         My.Forms.MainForm.ExecuteAndCount(String.Format("ALTER TABLE [{0}] ALTER COLUMN [{1}] IDENTITY ({2}, 1)", strTable42, strIdentityColumn, sqlDReader5(intSpecialCase)))
                                     End If
                                     My.Forms.MainForm.ExecuteAndCount(arrInsert(nRow))
-                                    If AppHelpers.SkipValidation Then
+                                    If AppHelpers.BreakRequested Then
                                         sqlCon42.Close()
                                         ' Exit For here also leaves the table loop, so the
                                         ' remaining rows and tables are not copied.
@@ -795,7 +795,7 @@ Partial Public Class SqlScriptExportForm
                                         strScriptFile.AppendLine(strAlter)
                                     Else
                                         My.Forms.MainForm.ExecuteAndCount(strAlter)
-                                        If AppHelpers.SkipValidation Then
+                                        If AppHelpers.BreakRequested Then
                                             ' Exit For leaves only the loop over checked keys; the
                                             ' reader moves on to the next row.
                                             Exit For
@@ -811,7 +811,7 @@ Partial Public Class SqlScriptExportForm
                                         strScriptFile.AppendLine(strAlter)
                                     Else
                                         My.Forms.MainForm.ExecuteAndCount(strAlter)
-                                        If AppHelpers.SkipValidation Then
+                                        If AppHelpers.BreakRequested Then
                                             Exit For
                                         End If
                                     End If
@@ -820,7 +820,7 @@ Partial Public Class SqlScriptExportForm
                                         strScriptFile.AppendLine(strAlter)
                                     Else
                                         My.Forms.MainForm.ExecuteAndCount(strAlter)
-                                        If AppHelpers.SkipValidation Then
+                                        If AppHelpers.BreakRequested Then
                                             Exit For
                                         End If
                                     End If
@@ -831,7 +831,7 @@ Partial Public Class SqlScriptExportForm
                                         strScriptFile.AppendLine(strAlter)
                                     Else
                                         My.Forms.MainForm.ExecuteAndCount(strAlter)
-                                        If AppHelpers.SkipValidation Then
+                                        If AppHelpers.BreakRequested Then
                                             Exit For
                                         End If
                                     End If
@@ -845,7 +845,7 @@ Partial Public Class SqlScriptExportForm
                                         strScriptFile.AppendLine(strAlter)
                                     Else
                                         My.Forms.MainForm.ExecuteAndCount(strAlter)
-                                        If AppHelpers.SkipValidation Then
+                                        If AppHelpers.BreakRequested Then
                                             Exit For
                                         End If
                                     End If
@@ -854,7 +854,7 @@ Partial Public Class SqlScriptExportForm
                                         strScriptFile.AppendLine(strAlter)
                                     Else
                                         My.Forms.MainForm.ExecuteAndCount(strAlter)
-                                        If AppHelpers.SkipValidation Then
+                                        If AppHelpers.BreakRequested Then
                                             Exit For
                                         End If
                                     End If
@@ -887,7 +887,7 @@ Partial Public Class SqlScriptExportForm
                                         Continue For
                                     End If
                                     My.Forms.MainForm.ExecuteAndCount(strPrimarySQL)
-                                    If Not AppHelpers.SkipValidation Then
+                                    If Not AppHelpers.BreakRequested Then
                                         Continue For
                                     End If
                                     sqlDReader4.Close()
@@ -901,7 +901,7 @@ Partial Public Class SqlScriptExportForm
                                         Continue For
                                     End If
                                     My.Forms.MainForm.ExecuteAndCount(strUniqueSQL)
-                                    If Not AppHelpers.SkipValidation Then
+                                    If Not AppHelpers.BreakRequested Then
                                         Continue For
                                     End If
                                     sqlDReader4.Close()
@@ -968,7 +968,7 @@ Partial Public Class SqlScriptExportForm
                                     strScriptFile.AppendLine(strForeignKeySQL)
                                 Else
                                     My.Forms.MainForm.ExecuteAndCount(strForeignKeySQL)
-                                    If AppHelpers.SkipValidation Then
+                                    If AppHelpers.BreakRequested Then
                                         Exit For
                                     End If
                                 End If
@@ -1013,7 +1013,7 @@ Partial Public Class SqlScriptExportForm
         ' Refreshes the main form once all statements have run.
         My.Forms.MainForm.RebuildTree()
         Me.Close()
-        AppHelpers.IsDirty = False
+        AppHelpers.IsBatchRunning = False
         Me.SaveToFileCheck.Enabled = True
     End Sub
 

@@ -118,7 +118,7 @@ Public Class DatabaseToolsTests
                      main = ShowMainForm()
                      Try
                          Assert.Equal(DataGridViewAutoSizeRowsMode.AllCells, main.GetRecordsGrid().AutoSizeRowsMode)
-                         Assert.Equal("yyyy-MM-dd", AppHelpers.Separator)
+                         Assert.Equal("yyyy-MM-dd", AppHelpers.DateTimeDisplayFormat)
                          Assert.Equal(Path.GetTempPath(), AppHelpers.SavedPath)
                          Assert.True(SettingsAccess.Settings.ClearParam)
                      Finally
@@ -136,7 +136,7 @@ Public Class DatabaseToolsTests
     <Fact>
     Public Sub Options_OpenWithASavedDatePatternThatCannotFormat_AndShowNoSample()
         Dim savedPattern As String = SettingsAccess.Settings.DateTimeFormat
-        Dim separatorBefore As String = AppHelpers.Separator
+        Dim separatorBefore As String = AppHelpers.DateTimeDisplayFormat
         Dim pattern As String = Nothing, sample As String = Nothing
         Try
             ' "x" is no date pattern; the main window takes the saved one at start.
@@ -161,7 +161,7 @@ Public Class DatabaseToolsTests
         Finally
             SettingsAccess.Settings.DateTimeFormat = savedPattern
             SettingsAccess.Settings.Save()
-            AppHelpers.Separator = separatorBefore
+            AppHelpers.DateTimeDisplayFormat = separatorBefore
         End Try
     End Sub
 

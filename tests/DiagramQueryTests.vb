@@ -214,8 +214,8 @@ Public Class DiagramQueryTests
         OnUi(Sub()
                  Dim main As MainForm = ShowMainForm()
                  AppHelpers.Connection = catalog
-                 AppHelpers.CatalogObject = New SqliteCommand()
-                 AppHelpers.TableObject = New SqliteDataAdapter()
+                 AppHelpers.QueryCommand = New SqliteCommand()
+                 AppHelpers.QueryAdapter = New SqliteDataAdapter()
                  Try
                      ' The builder's menu item is enabled as a connected database leaves it.
                      main.ResetView()
@@ -262,8 +262,8 @@ Public Class DiagramQueryTests
                                End Sub)
                  Finally
                      AppHelpers.Connection = Nothing
-                     AppHelpers.CatalogObject = Nothing
-                     AppHelpers.TableObject = Nothing
+                     AppHelpers.QueryCommand = Nothing
+                     AppHelpers.QueryAdapter = Nothing
                      AppHelpers.SelectedTables = Nothing
                      CloseMainForm()
                  End Try
@@ -297,8 +297,8 @@ Public Class DiagramQueryTests
         OnUi(Sub()
                  Dim main As MainForm = ShowMainForm()
                  AppHelpers.Connection = catalog
-                 AppHelpers.CatalogObject = New SqliteCommand()
-                 AppHelpers.TableObject = New SqliteDataAdapter()
+                 AppHelpers.QueryCommand = New SqliteCommand()
+                 AppHelpers.QueryAdapter = New SqliteDataAdapter()
                  Try
                      main.ResetView()
                      Answering(Sub() main.MenuEntry28.PerformClick(),
@@ -348,8 +348,8 @@ Public Class DiagramQueryTests
                                End Sub)
                  Finally
                      AppHelpers.Connection = Nothing
-                     AppHelpers.CatalogObject = Nothing
-                     AppHelpers.TableObject = Nothing
+                     AppHelpers.QueryCommand = Nothing
+                     AppHelpers.QueryAdapter = Nothing
                      AppHelpers.SelectedTables = Nothing
                      CloseMainForm()
                  End Try
