@@ -10,7 +10,7 @@ Public NotInheritable Class DiagramForm
 
     Private SchemaHighligthColor As Color = SystemColors.InactiveBorder
     Private selectedPanel As ItemPanel
-    Private mousex As Object
+    Private draggedPanel As Object
     Private mouseStartActive As Boolean
     Private mouseStartX As Integer
     Private mouseStartY As Integer
@@ -34,9 +34,9 @@ Public NotInheritable Class DiagramForm
     Private Relationships() As Relation
     Private drawing_width As Integer
     Private drawing_height As Integer
-    Private drawing_pagesCount As Integer = 0
+    Private pagesAcross As Integer = 0
     Private drawing_pagesTotal As Integer = 0
-    Private drawing_pagesJob As Integer = 0
+    Private printPageIndex As Integer = 0
     Private panelHorizontalShift As Integer = 0
     Private panelVerticalShift As Integer = 0
     Private UndoStack As Stack(Of ItemInfo) = New Stack(Of ItemInfo)
@@ -76,7 +76,7 @@ Public NotInheritable Class DiagramForm
             ' Remove the last separator
             tableList.Remove(tableList.Length - 1, 1)
             Relationships = DefineRelationship(tableList.ToString)
-            SchemaPrepare()
+            DrawRelationLines()
             SchemaAddKeyOptions()
 
         End If
@@ -204,13 +204,13 @@ Public NotInheritable Class DiagramForm
     End Function
 
     ' Enter the method handles to activate the movement and the drawing of the table
-    Private Sub AddScema_event_handling(ByVal newSchemaContoller As ItemPanel)
+    Private Sub AddScema_event_handling(ByVal newTablePanel As ItemPanel)
 
-        AddHandler newSchemaContoller.MouseDown, AddressOf SchemaControl_MouseDown
-        AddHandler newSchemaContoller.MouseUp, AddressOf SchemaControl_MouseUp
-        AddHandler newSchemaContoller.MouseMove, AddressOf SchemaControl_MouseMove
+        AddHandler newTablePanel.MouseDown, AddressOf SchemaControl_MouseDown
+        AddHandler newTablePanel.MouseUp, AddressOf SchemaControl_MouseUp
+        AddHandler newTablePanel.MouseMove, AddressOf SchemaControl_MouseMove
 
-        AddHandler newSchemaContoller.Paint, AddressOf DrawTableOnActivation
+        AddHandler newTablePanel.Paint, AddressOf DrawTableOnActivation
 
     End Sub
 
@@ -218,11 +218,11 @@ Public NotInheritable Class DiagramForm
     Private Sub PlotGrids()
 
         Try
-            If drawing_pagesCount > 0 AndAlso drawing_pagesTotal > 0 Then
+            If pagesAcross > 0 AndAlso drawing_pagesTotal > 0 Then
 
                 ' This is the number of page rows. drawing_pagesTotal is always pages across times
                 ' pages down, so the division is exact.
-                Dim drawing_pagesHorizontal As Integer = CInt(drawing_pagesTotal / drawing_pagesCount)
+                Dim pagesDown As Integer = CInt(drawing_pagesTotal / pagesAcross)
 
                 ' Canvas pixels are drawn one to one as the hundredths of an inch of
                 ' PrintableArea, so a page border here matches a printed page edge.
@@ -232,19 +232,19 @@ Public NotInheritable Class DiagramForm
                 Dim plotpage As Graphics = CanvasPanel.CreateGraphics()
                 Dim plotpen As New Pen(Color.LightBlue, 1)
 
-                For pageIndex As Integer = 1 To drawing_pagesCount
+                For pageIndex As Integer = 1 To pagesAcross
                     If PrintDocument1.DefaultPageSettings.Landscape Then
-                        plotpage.DrawLine(plotpen, pageIndex * gridVertical, 0, pageIndex * gridVertical, drawing_pagesHorizontal * gridHorizontal)
+                        plotpage.DrawLine(plotpen, pageIndex * gridVertical, 0, pageIndex * gridVertical, pagesDown * gridHorizontal)
                     Else
-                        plotpage.DrawLine(plotpen, pageIndex * gridHorizontal, 0, pageIndex * gridHorizontal, drawing_pagesHorizontal * gridVertical)
+                        plotpage.DrawLine(plotpen, pageIndex * gridHorizontal, 0, pageIndex * gridHorizontal, pagesDown * gridVertical)
                     End If
                 Next
 
-                For pageIndex As Integer = 1 To drawing_pagesHorizontal
+                For pageIndex As Integer = 1 To pagesDown
                     If PrintDocument1.DefaultPageSettings.Landscape Then
-                        plotpage.DrawLine(plotpen, 0, pageIndex * gridHorizontal, drawing_pagesCount * gridVertical, pageIndex * gridHorizontal)
+                        plotpage.DrawLine(plotpen, 0, pageIndex * gridHorizontal, pagesAcross * gridVertical, pageIndex * gridHorizontal)
                     Else
-                        plotpage.DrawLine(plotpen, 0, pageIndex * gridVertical, drawing_pagesCount * gridHorizontal, pageIndex * gridVertical)
+                        plotpage.DrawLine(plotpen, 0, pageIndex * gridVertical, pagesAcross * gridHorizontal, pageIndex * gridVertical)
                     End If
                 Next
 
@@ -269,15 +269,15 @@ Public NotInheritable Class DiagramForm
         Dim footerIndex As Integer
         Dim tableActive As ItemPanel
 
-        Dim SwitchColor As New SolidBrush(SchemaHighligthColor)
-        Dim SwitchTitleFore As New SolidBrush(Color.Black)
-        Dim SwitchTitleBack As New SolidBrush(Color.BlanchedAlmond)
+        Dim highlightBrush As New SolidBrush(SchemaHighligthColor)
+        Dim textBrush As New SolidBrush(Color.Black)
+        Dim fieldAreaBrush As New SolidBrush(Color.BlanchedAlmond)
 
         Dim BorderPen As New Pen(Color.Black, 1)
-        Dim BorderOthersPen As New Pen(Color.Gray, 1)
+        Dim rowLinePen As New Pen(Color.Gray, 1)
 
-        drawing.FillRectangle(SwitchColor, New Rectangle(-1, -1, paintSender.Width + 1, paintSender.Height + 1))
-        drawing.FillRectangle(SwitchTitleBack, New Rectangle(20, 21, paintSender.Width - 22, paintSender.Height - 22))
+        drawing.FillRectangle(highlightBrush, New Rectangle(-1, -1, paintSender.Width + 1, paintSender.Height + 1))
+        drawing.FillRectangle(fieldAreaBrush, New Rectangle(20, 21, paintSender.Width - 22, paintSender.Height - 22))
 
         drawing.DrawLine(BorderPen, 0, 0, paintSender.Width - 1, 0)
         drawing.DrawLine(BorderPen, 0, 0, 0, paintSender.Height - 1)
@@ -285,7 +285,7 @@ Public NotInheritable Class DiagramForm
         drawing.DrawLine(BorderPen, 0, paintSender.Height - 1, paintSender.Width - 1, paintSender.Height - 1)
 
         ' Draw the title
-        drawing.DrawString(CStr(paintSender.Name), TableTitleFont, SwitchTitleFore, 2, 2)
+        drawing.DrawString(CStr(paintSender.Name), TableTitleFont, textBrush, 2, 2)
 
         Dim textSize As SizeF = TextRenderer.MeasureText(CStr(paintSender.Name), TableTitleFont)
         tableActive = CType(paintSender, ItemPanel)
@@ -293,8 +293,8 @@ Public NotInheritable Class DiagramForm
         ' Draw fields
         For footerIndex = 0 To tableActive.GetIndex()
 
-            drawing.DrawString(tableActive.GetItems()(footerIndex), RelationshipFont, SwitchTitleFore, 20, 20 * (footerIndex + 1))
-            drawing.DrawLine(BorderOthersPen, 0, 20 * (footerIndex + 1), paintSender.Width, 20 * (footerIndex + 1))
+            drawing.DrawString(tableActive.GetItems()(footerIndex), RelationshipFont, textBrush, 20, 20 * (footerIndex + 1))
+            drawing.DrawLine(rowLinePen, 0, 20 * (footerIndex + 1), paintSender.Width, 20 * (footerIndex + 1))
 
             If tableActive.GetFlags()(footerIndex) Then
                 drawing.DrawImage(gmMonochromeOpenKey, 2, 20 * (footerIndex + 1) + 4, 16, 16)
@@ -305,22 +305,22 @@ Public NotInheritable Class DiagramForm
         ' Divisory line
         drawing.DrawLine(BorderPen, 0, 20, paintSender.Width - 1, 20)
 
-        BorderOthersPen.Dispose()
+        rowLinePen.Dispose()
         BorderPen.Dispose()
-        SwitchTitleBack.Dispose()
-        SwitchTitleFore.Dispose()
-        SwitchColor.Dispose()
+        fieldAreaBrush.Dispose()
+        textBrush.Dispose()
+        highlightBrush.Dispose()
         drawing.Dispose()
 
         ' Painting any table clears the whole canvas and redraws every relation. The grid must be
         ' drawn after that, or the clear would erase it.
-        SchemaPrepare()
+        DrawRelationLines()
         PlotGrids()
 
     End Sub
 
     ' Draw the relations between the tables on the schema panel
-    Private Sub SchemaPrepare()
+    Private Sub DrawRelationLines()
 
         Dim gridpage As Graphics = Me.CanvasPanel.CreateGraphics
         ' Lines are drawn on the canvas itself, so the table boxes (child controls) hide any part
@@ -486,19 +486,19 @@ Public NotInheritable Class DiagramForm
 
                 ' MouseEventArgs are relative to the box being dragged. Since the box moves with
                 ' the mouse, the difference from the grab point is the step to move.
-                mousex.Left += masterEvent.X - mouseStartX
-                mousex.Top += masterEvent.Y - mouseStartY
+                draggedPanel.Left += masterEvent.X - mouseStartX
+                draggedPanel.Top += masterEvent.Y - mouseStartY
 
-                SelectControl(mousex)
+                SelectControl(draggedPanel)
 
                 ' Remember how far the table went out of the panel
-                If mousex.Left < 0 Then
-                    panelHorizontalShift = Math.Abs(mousex.Left)
+                If draggedPanel.Left < 0 Then
+                    panelHorizontalShift = Math.Abs(draggedPanel.Left)
                 Else
                     panelHorizontalShift = 0
                 End If
-                If mousex.Top < 0 Then
-                    panelVerticalShift = Math.Abs(mousex.Top)
+                If draggedPanel.Top < 0 Then
+                    panelVerticalShift = Math.Abs(draggedPanel.Top)
                 Else
                     panelVerticalShift = 0
                 End If
@@ -564,7 +564,7 @@ Public NotInheritable Class DiagramForm
         schemaControl.BringToFront()
         schemaControl.BorderStyle = BorderStyle.FixedSingle
         Me.Cursor = Cursors.Hand
-        mousex = schemaControl
+        draggedPanel = schemaControl
 
     End Sub
 
@@ -592,7 +592,7 @@ Public NotInheritable Class DiagramForm
     End Sub
 
     ' Redraw the tables
-    Private Sub SaveCurrentDrawing(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshItem.Click
+    Private Sub RefreshItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshItem.Click
 
         ' panels keeps entries from before a clear or undo, so a box may be refreshed while it is
         ' not on the canvas.
@@ -631,7 +631,7 @@ Public NotInheritable Class DiagramForm
         If Me.PrinterDialog.ShowDialog = DialogResult.OK Then
             Me.PrintDocument1.PrinterSettings = Me.PrinterDialog.PrinterSettings
             ' Resets the page counter read by the PrintPage handler.
-            drawing_pagesJob = 0
+            printPageIndex = 0
             PrintDocument1.Print()
         End If
 
@@ -639,53 +639,53 @@ Public NotInheritable Class DiagramForm
 
     Private Sub PrintDocument1_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.BeginPrint
         ' Every print or preview run starts from the first page.
-        drawing_pagesJob = 0
+        printPageIndex = 0
     End Sub
 
-    Private Sub TableLayoutPrepare(ByVal masterSender As Object, ByVal Linee As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
+    Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
 
         ' Pages are numbered row by row. With 3 pages across, job 4 is column 1, row 1, and the
         ' drawing is shifted left by one printable width and up by one printable height so that
         ' page's part lands at the origin.
-        Dim PanelBehaviorHorizontal As Integer = drawing_pagesJob Mod drawing_pagesCount
-        Dim PanelBehaviorVertical As Integer = drawing_pagesJob \ drawing_pagesCount
-        drawing_pagesJob += 1
-        Dim UbicarControlBehaviorHorizontal As Integer
-        Dim UbicarControlBehaviorVertical As Integer
+        Dim pageColumn As Integer = printPageIndex Mod pagesAcross
+        Dim pageRow As Integer = printPageIndex \ pagesAcross
+        printPageIndex += 1
+        Dim offsetX As Integer
+        Dim offsetY As Integer
         If PrintDocument1.DefaultPageSettings.Landscape Then
-            UbicarControlBehaviorHorizontal = CInt((0 - PanelBehaviorHorizontal) * PrintDocument1.DefaultPageSettings.PrintableArea.Height)
-            UbicarControlBehaviorVertical = CInt((0 - PanelBehaviorVertical) * PrintDocument1.DefaultPageSettings.PrintableArea.Width)
+            offsetX = CInt((0 - pageColumn) * PrintDocument1.DefaultPageSettings.PrintableArea.Height)
+            offsetY = CInt((0 - pageRow) * PrintDocument1.DefaultPageSettings.PrintableArea.Width)
         Else
-            UbicarControlBehaviorHorizontal = CInt((0 - PanelBehaviorHorizontal) * PrintDocument1.DefaultPageSettings.PrintableArea.Width)
-            UbicarControlBehaviorVertical = CInt((0 - PanelBehaviorVertical) * PrintDocument1.DefaultPageSettings.PrintableArea.Height)
+            offsetX = CInt((0 - pageColumn) * PrintDocument1.DefaultPageSettings.PrintableArea.Width)
+            offsetY = CInt((0 - pageRow) * PrintDocument1.DefaultPageSettings.PrintableArea.Height)
         End If
 
         'Set the look of the tables
-        Dim SwitchColor As New SolidBrush(SchemaHighligthColor)
-        Dim SwitchTitleFore As New SolidBrush(Color.Black)
-        Dim SwitchTitleBack As New SolidBrush(Color.BlanchedAlmond)
+        Dim highlightBrush As New SolidBrush(SchemaHighligthColor)
+        Dim textBrush As New SolidBrush(Color.Black)
+        Dim fieldAreaBrush As New SolidBrush(Color.BlanchedAlmond)
 
         'Line for the title on the table
         Dim BorderPen As New Pen(Color.Black, 1)
-        Dim BorderOthersPen As New Pen(Color.Gray, 1)
+        Dim rowLinePen As New Pen(Color.Gray, 1)
 
         If Not CanvasPanel.Controls.Count = 0 Then
 
             ' Draw the relations first, the tables cover them
             If Relationships IsNot Nothing Then
                 For Each relationshipEntries As Relation In Me.Relationships
-                    DrawRelationships(Linee.Graphics, relationshipEntries, UbicarControlBehaviorHorizontal, UbicarControlBehaviorVertical, BorderPen)
+                    DrawRelationships(e.Graphics, relationshipEntries, offsetX, offsetY, BorderPen)
                 Next
             End If
             For Each schemaControl As ItemPanel In CanvasPanel.Controls.OfType(Of ItemPanel)()
-                Draw(Linee.Graphics, schemaControl, UbicarControlBehaviorHorizontal, UbicarControlBehaviorVertical, SwitchColor, SwitchTitleBack, BorderPen, BorderOthersPen, SwitchTitleFore)
+                Draw(e.Graphics, schemaControl, offsetX, offsetY, highlightBrush, fieldAreaBrush, BorderPen, rowLinePen, textBrush)
             Next
 
         End If
 
-        ' drawing_pagesJob must be reset to 0 before each print or preview run, because this
+        ' printPageIndex must be reset to 0 before each print or preview run, because this
         ' counter decides both the page shown and whether more pages follow.
-        If drawing_pagesJob < drawing_pagesTotal Then Linee.HasMorePages = True
+        If printPageIndex < drawing_pagesTotal Then e.HasMorePages = True
 
     End Sub
 
@@ -697,14 +697,14 @@ Public NotInheritable Class DiagramForm
                      ByVal switchColor1 As SolidBrush, ByVal switchColor2 As SolidBrush, ByVal relationDeterminator As Pen,
                      ByVal relationOthers As Pen, ByVal switchBackColor As SolidBrush)
 
-        Dim rectangleSearch As New Rectangle(schemaController.Left - 1 + offset, schemaController.Top - 1 + jumper,
+        Dim outerRect As New Rectangle(schemaController.Left - 1 + offset, schemaController.Top - 1 + jumper,
                                              schemaController.Width + 1, schemaController.Height + 1)
-        master.FillRectangle(switchColor1, rectangleSearch)
+        master.FillRectangle(switchColor1, outerRect)
         ' The light fill starts 20 px in and 21 px down, leaving the key icon column and the title
         ' band in the highlight colour.
-        Dim rectanguleDraw As New Rectangle(schemaController.Left + 20 + offset, schemaController.Top + 21 + jumper,
+        Dim bodyRect As New Rectangle(schemaController.Left + 20 + offset, schemaController.Top + 21 + jumper,
                                             schemaController.Width - 22, schemaController.Height - 22)
-        master.FillRectangle(switchColor2, rectanguleDraw)
+        master.FillRectangle(switchColor2, bodyRect)
 
         'Draw the border
         master.DrawLine(relationDeterminator, schemaController.Left + offset, schemaController.Top + jumper, schemaController.Left + schemaController.Width - 1 + offset, schemaController.Top + jumper)
@@ -732,17 +732,17 @@ Public NotInheritable Class DiagramForm
 
     ' Draws the lines between the tables on a printed page
     Private Sub DrawRelationships(ByVal master As Graphics, ByVal relationshipDefinition As Relation, ByVal displacement As Integer,
-                                  ByVal jumper As Integer, ByVal relationsDeterminator As Pen)
+                                  ByVal jumper As Integer, ByVal linePen As Pen)
 
         Dim schemaControlFirstTable As ItemPanel = CType(CanvasPanel.Controls.Item(relationshipDefinition.LeftTable), ItemPanel)
         Dim schemacControlSecondTable As ItemPanel = CType(CanvasPanel.Controls.Item(relationshipDefinition.RightTable), ItemPanel)
-        Dim jumptoShift, jumptoShift2, controlFirstX1, controlSecondX1, controlFirstWidth, controlSecondWidth As Integer
+        Dim leftRowY, rightRowY, controlFirstX1, controlSecondX1, controlFirstWidth, controlSecondWidth As Integer
         Dim firstTableMoved, secondTableMoved As Boolean
 
         If Not schemaControlFirstTable Is Nothing AndAlso Not schemacControlSecondTable Is Nothing Then
 
-            jumptoShift = GetTextOffset(relationshipDefinition.LeftY, relationshipDefinition.LeftColumns(0), schemaControlFirstTable)
-            jumptoShift2 = GetTextOffset(relationshipDefinition.RightY, relationshipDefinition.RightColumns(0), schemacControlSecondTable)
+            leftRowY = GetTextOffset(relationshipDefinition.LeftY, relationshipDefinition.LeftColumns(0), schemaControlFirstTable)
+            rightRowY = GetTextOffset(relationshipDefinition.RightY, relationshipDefinition.RightColumns(0), schemacControlSecondTable)
 
             controlFirstX1 = schemaControlFirstTable.Left
             controlSecondX1 = schemacControlSecondTable.Left
@@ -752,21 +752,21 @@ Public NotInheritable Class DiagramForm
 
             'Calculate the position of the vertical line between the two tables and
             'on which side each table is joined
-            Dim lineaVertical As Integer = CalculateVerticalBarPosition(controlFirstX1, controlFirstWidth,
+            Dim verticalLineX As Integer = CalculateVerticalBarPosition(controlFirstX1, controlFirstWidth,
                                       controlSecondX1, controlSecondWidth, 50,
                                       firstTableMoved, secondTableMoved)
 
-            DrawRelationship(master, relationsDeterminator, schemaControlFirstTable, relationshipDefinition.LeftColumns, jumptoShift, controlFirstX1, firstTableMoved, displacement, jumper)
-            DrawRelationship(master, relationsDeterminator, schemacControlSecondTable, relationshipDefinition.RightColumns, jumptoShift2, controlSecondX1, secondTableMoved, displacement, jumper)
+            DrawRelationship(master, linePen, schemaControlFirstTable, relationshipDefinition.LeftColumns, leftRowY, controlFirstX1, firstTableMoved, displacement, jumper)
+            DrawRelationship(master, linePen, schemacControlSecondTable, relationshipDefinition.RightColumns, rightRowY, controlSecondX1, secondTableMoved, displacement, jumper)
 
             ' Draw the lines
-            master.DrawLine(relationsDeterminator, controlFirstX1 + displacement, jumptoShift + jumper, lineaVertical + displacement, jumptoShift + jumper)
-            master.DrawLine(relationsDeterminator, lineaVertical + displacement, jumptoShift + jumper, lineaVertical + displacement, jumptoShift2 + jumper)
-            master.DrawLine(relationsDeterminator, lineaVertical + displacement, jumptoShift2 + jumper, controlSecondX1 + displacement, jumptoShift2 + jumper)
+            master.DrawLine(linePen, controlFirstX1 + displacement, leftRowY + jumper, verticalLineX + displacement, leftRowY + jumper)
+            master.DrawLine(linePen, verticalLineX + displacement, leftRowY + jumper, verticalLineX + displacement, rightRowY + jumper)
+            master.DrawLine(linePen, verticalLineX + displacement, rightRowY + jumper, controlSecondX1 + displacement, rightRowY + jumper)
 
             ' Make the end markers
-            DrawRelationshipEnd(master, schemacControlSecondTable, relationshipDefinition.RightColumns, jumptoShift2, controlSecondX1, secondTableMoved, gmMonochromeOpenKey, gmMonochromeStopKey, displacement, jumper)
-            DrawRelationshipEnd(master, schemaControlFirstTable, relationshipDefinition.LeftColumns, jumptoShift, controlFirstX1, firstTableMoved, gmMonochromeForeignKey, gmMonochromeForeignKey, displacement, jumper)
+            DrawRelationshipEnd(master, schemacControlSecondTable, relationshipDefinition.RightColumns, rightRowY, controlSecondX1, secondTableMoved, gmMonochromeOpenKey, gmMonochromeStopKey, displacement, jumper)
+            DrawRelationshipEnd(master, schemaControlFirstTable, relationshipDefinition.LeftColumns, leftRowY, controlFirstX1, firstTableMoved, gmMonochromeForeignKey, gmMonochromeForeignKey, displacement, jumper)
 
         End If
 
@@ -898,14 +898,14 @@ Public NotInheritable Class DiagramForm
             Using drawing As Graphics = Graphics.FromImage(picture)
                 drawing.Clear(Color.White)
                 Dim BorderPen As New Pen(Color.Black, 1)
-                Dim BorderOthersPen As New Pen(Color.Gray, 1)
+                Dim rowLinePen As New Pen(Color.Gray, 1)
                 If Relationships IsNot Nothing Then
                     For Each relationshipEntries As Relation In Me.Relationships
                         DrawRelationships(drawing, relationshipEntries, shiftX, shiftY, BorderPen)
                     Next
                 End If
                 For Each schemaControl As ItemPanel In canvas.Controls.OfType(Of ItemPanel)()
-                    Draw(drawing, schemaControl, shiftX, shiftY, New SolidBrush(SchemaHighligthColor), New SolidBrush(Color.BlanchedAlmond), BorderPen, BorderOthersPen, New SolidBrush(Color.Black))
+                    Draw(drawing, schemaControl, shiftX, shiftY, New SolidBrush(SchemaHighligthColor), New SolidBrush(Color.BlanchedAlmond), BorderPen, rowLinePen, New SolidBrush(Color.Black))
                 Next
             End Using
             picture.Save(fileName, format)
@@ -989,9 +989,9 @@ Public NotInheritable Class DiagramForm
 
         Dim panelUndoStack As ItemPanel
         Dim OpenFileDialogForm As OpenFileDialog
-        Dim schemaInfo As String(), strs2 As String()
+        Dim schemaInfo As String(), fileLines As String()
         Dim seed As StringBuilder
-        Dim indiceUndoStack, fieldCount As Integer
+        Dim lineIndex, fieldCount As Integer
         Dim defaultPath As String
         Dim lastLine, contentTableWidth As Integer
 
@@ -1009,10 +1009,10 @@ Public NotInheritable Class DiagramForm
 
             If OpenFileDialogForm.ShowDialog() = DialogResult.OK Then
 
-                strs2 = File.ReadAllText(OpenFileDialogForm.FileName).Split(New String() {Environment.NewLine}, StringSplitOptions.None)
+                fileLines = File.ReadAllText(OpenFileDialogForm.FileName).Split(New String() {Environment.NewLine}, StringSplitOptions.None)
 
                 ' The diagram was saved for another database
-                If strs2(0) <> AppHelpers.DatabasePath AndAlso MessageBox.Show(String.Format("{0}{1}{2}", AppHelpers.Resources.GetString("DiagramOtherDatabase"), Environment.NewLine, strs2(0)), AppHelpers.Resources.GetString("DiagramOpenCaption"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.No Then
+                If fileLines(0) <> AppHelpers.DatabasePath AndAlso MessageBox.Show(String.Format("{0}{1}{2}", AppHelpers.Resources.GetString("DiagramOtherDatabase"), Environment.NewLine, fileLines(0)), AppHelpers.Resources.GetString("DiagramOpenCaption"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.No Then
                     Return
                 End If
 
@@ -1027,10 +1027,10 @@ Public NotInheritable Class DiagramForm
                 seed = New StringBuilder
 
                 ' Read one table per line
-                lastLine = strs2.Length - 2
-                For indiceUndoStack = 1 To lastLine
+                lastLine = fileLines.Length - 2
+                For lineIndex = 1 To lastLine
 
-                    Dim tableRecord As String() = strs2(indiceUndoStack).Split("|"c)
+                    Dim tableRecord As String() = fileLines(lineIndex).Split("|"c)
                     ' Names are quoted and single quotes doubled for the IN lists in
                     ' DefineRelationship.
                     seed.Append("'" & tableRecord(0).Replace("'", "''") & "',")
@@ -1075,7 +1075,7 @@ Public NotInheritable Class DiagramForm
                 seed.Remove(seed.Length - 1, 1)
                 Relationships = DefineRelationship(seed.ToString)
 
-                SchemaPrepare()
+                DrawRelationLines()
                 SchemaAddKeyOptions()
 
                 ' Remember the file
@@ -1100,7 +1100,7 @@ Public NotInheritable Class DiagramForm
 
             ' Same reason as in printing: locations must be measured at scroll 0.
             CanvasPanel.AutoScrollPosition = Point.Empty
-            drawing_pagesJob = 0
+            printPageIndex = 0
             If Not AppHelpers.IsTrialExpired Then
                 PageSetup()
             End If
@@ -1170,8 +1170,8 @@ Public NotInheritable Class DiagramForm
             ' Pages across times pages down. For example, a drawing 2000 by 700 on an 800 by 1050
             ' printable area needs 3 by 1 = 3 pages in portrait. In landscape it needs
             ' ceil(2000/1050) = 2 by ceil(700/800) = 1 = 2 pages, so landscape is chosen.
-            drawing_pagesCount = CInt(Math.Ceiling(drawing_width / DeviceWidth))
-            drawing_pagesTotal = CInt(Math.Ceiling(drawing_height / DeviceHeight) * drawing_pagesCount)
+            pagesAcross = CInt(Math.Ceiling(drawing_width / DeviceWidth))
+            drawing_pagesTotal = CInt(Math.Ceiling(drawing_height / DeviceHeight) * pagesAcross)
 
             ' In landscape the printable width and height are swapped, because the code treats
             ' PrintableArea as portrait measures.
@@ -1183,7 +1183,7 @@ Public NotInheritable Class DiagramForm
                 PrintDocument1.DefaultPageSettings.Landscape = True
 
                 ' Update the number of required pages in landscape
-                drawing_pagesCount = CInt(drawLandscapePagesHorizontal)
+                pagesAcross = CInt(drawLandscapePagesHorizontal)
                 drawing_pagesTotal = CInt(drawLandscapePagesTotal)
             End If
 
@@ -1215,8 +1215,8 @@ Public NotInheritable Class DiagramForm
             Dim landstyle As Boolean = PrintDocument1.DefaultPageSettings.Landscape
             ' In landscape, pages across are counted against the printable height and pages down
             ' against the width.
-            drawing_pagesCount = CInt(If(landstyle, Math.Ceiling(drawing_width / deviceHeight), Math.Ceiling(drawing_width / deviceWidth)))
-            drawing_pagesTotal = CInt(Math.Ceiling(drawing_height / If(landstyle, deviceWidth, deviceHeight)) * drawing_pagesCount)
+            pagesAcross = CInt(If(landstyle, Math.Ceiling(drawing_width / deviceHeight), Math.Ceiling(drawing_width / deviceWidth)))
+            drawing_pagesTotal = CInt(Math.Ceiling(drawing_height / If(landstyle, deviceWidth, deviceHeight)) * pagesAcross)
 
         Catch
 
@@ -1292,7 +1292,7 @@ Public NotInheritable Class DiagramForm
             ' Save to RedoStack
             RedoStack.Push(newdrawing)
             ' Redraw the schema
-            SchemaPrepare()
+            DrawRelationLines()
 
         End If
 
@@ -1329,7 +1329,7 @@ Public NotInheritable Class DiagramForm
             UndoStack.Push(newdrawing)
 
             ' Redraw the schema
-            SchemaPrepare()
+            DrawRelationLines()
 
         End If
 
