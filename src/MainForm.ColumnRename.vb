@@ -103,10 +103,10 @@ Partial Public NotInheritable Class MainForm
         Dim tableName = Me.GetFolderTree.SelectedNode.Parent.Text
         Dim columnName = CStr(Me.GetFolderTree.SelectedNode.Tag)
 
-        ExportSchemaScript(tableName, columnName)
+        RenameColumn(tableName, columnName)
     End Sub
 
-    Private Sub ExportSchemaScript(ByVal tableName As String, ByVal columnName As String)
+    Private Sub RenameColumn(ByVal tableName As String, ByVal columnName As String)
         Dim newColumnName = InputBox(String.Format(AppHelpers.Resources.GetString(CallerValidator.DecodeString(319828322)), columnName), AppHelpers.Resources.GetString(CallerValidator.DecodeString(319827226)), columnName)
 
         If Not String.IsNullOrEmpty(newColumnName) Then
@@ -357,7 +357,7 @@ Partial Public NotInheritable Class MainForm
     Private Sub OnLoadNodeClicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles LogMenuItem.Click
         Dim nodeText = Me.GetFolderTree.SelectedNode.Text
         Dim nodeTag = CStr(Me.GetFolderTree.SelectedNode.Tag)
-        ScriptTableObject(nodeTag, nodeText)
+        RenameColumnWithKeys(nodeTag, nodeText)
     End Sub
 
 

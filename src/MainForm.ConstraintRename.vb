@@ -10,7 +10,7 @@ Partial Public NotInheritable Class MainForm
     ''' statements that drop, add, change and recreate them with oldName replaced, runs them, then
     ''' reloads the tree and grids.
     ''' </summary>
-    Private Sub ScriptTableObject(ByVal sourceName As String, ByVal oldName As String)
+    Private Sub RenameColumnWithKeys(ByVal sourceName As String, ByVal oldName As String)
         Dim ds As DataSet
         Dim i, j, z, k As Integer
         Dim line As String
@@ -262,7 +262,7 @@ Partial Public NotInheritable Class MainForm
 
         mycol = GetFolderTree.SelectedNode.Text
 
-        ScriptTableData(mycol)
+        RenameForeignKeys(mycol)
     End Sub
 
 
@@ -270,7 +270,7 @@ Partial Public NotInheritable Class MainForm
     ''' For each foreign key on tableName, builds a drop statement and an add statement using the
     ''' new name. All drops run first, then all adds.
     ''' </summary>
-    Private Sub ScriptTableData(ByVal tableName As String)
+    Private Sub RenameForeignKeys(ByVal tableName As String)
         Dim newname As String
         Dim i As Integer
         Dim sql As System.Text.StringBuilder
@@ -296,7 +296,7 @@ Partial Public NotInheritable Class MainForm
 
         childs = New System.Text.StringBuilder
         oldChilds = New System.Text.StringBuilder
-        ' Same pairing as in ScriptTableObject: row i is the referenced column and row i + 1 the
+        ' Same pairing as in RenameColumnWithKeys: row i is the referenced column and row i + 1 the
         ' referencing one. Extra key columns must arrive before the position-1 row.
         For i = 0 To ds.Tables(0).Rows.Count - 1 Step 2
             If ds.Tables(0).Rows(i).Item("COLUMN_POSITION") > 1 Then
@@ -349,7 +349,7 @@ Partial Public NotInheritable Class MainForm
 
         mycol = GetLogGrid.Rows(GetRecordsGrid.CurrentCell.ColumnIndex).Cells(CallerValidator.brl(319857672)).Value
 
-        Me.ExportSchemaScript(Me.CurrentFileName, mycol)
+        Me.RenameColumn(Me.CurrentFileName, mycol)
 
 
     End Sub
@@ -360,7 +360,7 @@ Partial Public NotInheritable Class MainForm
 
         mycol = GetLogGrid.Rows(GetLogGrid.CurrentRow.Index).Cells(CallerValidator.brl(319857672)).Value
 
-        Me.ExportSchemaScript(Me.CurrentFileName, mycol)
+        Me.RenameColumn(Me.CurrentFileName, mycol)
     End Sub
 
     Private Sub OnGridRowDataScript(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteMenuItem.Click
@@ -369,7 +369,7 @@ Partial Public NotInheritable Class MainForm
 
         mycol = SummaryGrid.Rows(SummaryGrid.CurrentRow.Index).Cells(CallerValidator.brl(319843815)).Value
 
-        Me.ScriptTableObject(Me.CurrentFileName, mycol)
+        Me.RenameColumnWithKeys(Me.CurrentFileName, mycol)
 
     End Sub
 
@@ -379,7 +379,7 @@ Partial Public NotInheritable Class MainForm
 
         mycol = GetDetailGrid.Rows(GetDetailGrid.CurrentRow.Index).Cells(CallerValidator.brl(319859507)).Value
 
-        Me.ScriptTableData(mycol)
+        Me.RenameForeignKeys(mycol)
     End Sub
 
     Private Sub OnDeleteRowsClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem10.Click
