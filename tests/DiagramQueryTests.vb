@@ -199,10 +199,10 @@ Public Class DiagramQueryTests
         Directory.Delete(folder, True)
     End Sub
 
-    <Fact>
-    Public Sub Builder_FieldsAndAJoinEnteredByHand_BuildTheStatement_ItsOneLinePreview_AndTheResultWindow()
-        ' The builder asks the open database which of the tables hold a column name (one: the name
-        ' stands alone, more: it is qualified); an in-memory catalog answers in place of the engine.
+    ''' <summary>
+    ''' An in-memory catalog that answers, in place of the engine, which tables hold a column name.
+    ''' </summary>
+    Private Shared Function OpenCatalog() As SqliteConnection
         Dim catalog As New SqliteConnection("Data Source=:memory:")
         catalog.Open()
         Using command = catalog.CreateCommand()
@@ -210,6 +210,30 @@ Public Class DiagramQueryTests
                                   "INSERT INTO INFORMATION_SCHEMA.COLUMNS VALUES ('Orders', 'Id'), ('Orders', 'CustomerId'), ('Orders', 'Total'), ('Customers', 'Id'), ('Customers', 'Name');"
             command.ExecuteNonQuery()
         End Using
+        Return catalog
+    End Function
+
+    ''' <summary>
+    ''' Joins Orders.CustomerId to Customers.Id in the join editor. The column lists come from the
+    ''' database; the names are picked as if it had listed them.
+    ''' </summary>
+    Private Shared Sub JoinOrdersToCustomers(ByVal j As QueryJoin)
+        j.CBtable1.Text = "Orders"
+        j.CBtable2.Text = "Customers"
+        j.CBcolumn1.Items.Add("CustomerId")
+        j.CBcolumn1.SelectedIndex = 0
+        j.ButAddLeft.PerformClick()
+        j.CBcolumn2.Items.Add("Id")
+        j.CBcolumn2.SelectedIndex = 0
+        j.ButAddRt.PerformClick()
+        j.ButOK.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub Builder_FieldsAndAJoinEnteredByHand_BuildTheStatement_ItsOneLinePreview_AndTheResultWindow()
+        ' The builder asks the open database which of the tables hold a column name (one: the name
+        ' stands alone, more: it is qualified); an in-memory catalog answers in place of the engine.
+        Dim catalog As SqliteConnection = OpenCatalog()
         Dim sql As String = Nothing, preview As String = Nothing, resultName As String = Nothing
         OnUi(Sub()
                  Dim main As MainForm = ShowMainForm()
@@ -242,20 +266,7 @@ Public Class DiagramQueryTests
                                                                     w.Close()
                                                                 End Sub))
                                    ElseIf TypeOf f Is QueryJoin Then
-                                       f.BeginInvoke(New Action(Sub()
-                                                                    ' The column lists come from the database; the names are
-                                                                    ' picked as if it had listed them.
-                                                                    Dim j = DirectCast(f, QueryJoin)
-                                                                    j.CBtable1.Text = "Orders"
-                                                                    j.CBtable2.Text = "Customers"
-                                                                    j.CBcolumn1.Items.Add("CustomerId")
-                                                                    j.CBcolumn1.SelectedIndex = 0
-                                                                    j.ButAddLeft.PerformClick()
-                                                                    j.CBcolumn2.Items.Add("Id")
-                                                                    j.CBcolumn2.SelectedIndex = 0
-                                                                    j.ButAddRt.PerformClick()
-                                                                    j.ButOK.PerformClick()
-                                                                End Sub))
+                                       f.BeginInvoke(New Action(Sub() JoinOrdersToCustomers(DirectCast(f, QueryJoin))))
                                    Else
                                        f.Close()
                                    End If
@@ -282,14 +293,8 @@ Public Class DiagramQueryTests
 
     <Fact>
     Public Sub Builder_ADoubleClickOffAnyJoin_Clear_AndDistinctOnAndOff_LeaveAJoinedStatement_AndTheOpenResultWindowIsRefreshedQuietly()
-        ' The in-memory catalog of the test above answers in place of the engine.
-        Dim catalog As New SqliteConnection("Data Source=:memory:")
-        catalog.Open()
-        Using command = catalog.CreateCommand()
-            command.CommandText = "ATTACH ':memory:' AS INFORMATION_SCHEMA; CREATE TABLE INFORMATION_SCHEMA.COLUMNS (TABLE_NAME TEXT, COLUMN_NAME TEXT); " &
-                                  "INSERT INTO INFORMATION_SCHEMA.COLUMNS VALUES ('Orders', 'Id'), ('Orders', 'CustomerId'), ('Orders', 'Total'), ('Customers', 'Id'), ('Customers', 'Name');"
-            command.ExecuteNonQuery()
-        End Using
+        ' The same in-memory catalog answers in place of the engine.
+        Dim catalog As SqliteConnection = OpenCatalog()
         Dim doubleClick As Exception = Nothing
         Dim sql As String = Nothing
         Dim resultOpen As Boolean = False
@@ -329,18 +334,7 @@ Public Class DiagramQueryTests
                                                                     w.Close()
                                                                 End Sub))
                                    ElseIf TypeOf f Is QueryJoin Then
-                                       f.BeginInvoke(New Action(Sub()
-                                                                    Dim j = DirectCast(f, QueryJoin)
-                                                                    j.CBtable1.Text = "Orders"
-                                                                    j.CBtable2.Text = "Customers"
-                                                                    j.CBcolumn1.Items.Add("CustomerId")
-                                                                    j.CBcolumn1.SelectedIndex = 0
-                                                                    j.ButAddLeft.PerformClick()
-                                                                    j.CBcolumn2.Items.Add("Id")
-                                                                    j.CBcolumn2.SelectedIndex = 0
-                                                                    j.ButAddRt.PerformClick()
-                                                                    j.ButOK.PerformClick()
-                                                                End Sub))
+                                       f.BeginInvoke(New Action(Sub() JoinOrdersToCustomers(DirectCast(f, QueryJoin))))
                                    Else
                                        If resultOpen Then afterResultOpened.Add(MessageOf(f))
                                        f.Close()
