@@ -200,9 +200,13 @@ Public Class DiagramQueryTests
     End Sub
 
     ''' <summary>
-    ''' An in-memory catalog that answers, in place of the engine, which tables hold a column name.
+    ''' Opens the query builder from its menu with an in-memory catalog as the open database (it
+    ''' answers, in place of the engine, which tables hold a column name) and runs steps in it. The
+    ''' join editor joins Orders.CustomerId to Customers.Id (the column lists come from the
+    ''' database; the names are picked as if it had listed them); every other dialog goes to other,
+    ''' which closes it.
     ''' </summary>
-    Private Shared Function OpenCatalog() As SqliteConnection
+    Private Shared Sub RunBuilder(ByVal steps As Action(Of QueryWizardForm), ByVal other As Action(Of Form))
         Dim catalog As New SqliteConnection("Data Source=:memory:")
         catalog.Open()
         Using command = catalog.CreateCommand()
@@ -210,31 +214,6 @@ Public Class DiagramQueryTests
                                   "INSERT INTO INFORMATION_SCHEMA.COLUMNS VALUES ('Orders', 'Id'), ('Orders', 'CustomerId'), ('Orders', 'Total'), ('Customers', 'Id'), ('Customers', 'Name');"
             command.ExecuteNonQuery()
         End Using
-        Return catalog
-    End Function
-
-    ''' <summary>
-    ''' Joins Orders.CustomerId to Customers.Id in the join editor. The column lists come from the
-    ''' database; the names are picked as if it had listed them.
-    ''' </summary>
-    Private Shared Sub JoinOrdersToCustomers(ByVal j As QueryJoin)
-        j.CBtable1.Text = "Orders"
-        j.CBtable2.Text = "Customers"
-        j.CBcolumn1.Items.Add("CustomerId")
-        j.CBcolumn1.SelectedIndex = 0
-        j.ButAddLeft.PerformClick()
-        j.CBcolumn2.Items.Add("Id")
-        j.CBcolumn2.SelectedIndex = 0
-        j.ButAddRt.PerformClick()
-        j.ButOK.PerformClick()
-    End Sub
-
-    <Fact>
-    Public Sub Builder_FieldsAndAJoinEnteredByHand_BuildTheStatement_ItsOneLinePreview_AndTheResultWindow()
-        ' The builder asks the open database which of the tables hold a column name (one: the name
-        ' stands alone, more: it is qualified); an in-memory catalog answers in place of the engine.
-        Dim catalog As SqliteConnection = OpenCatalog()
-        Dim sql As String = Nothing, preview As String = Nothing, resultName As String = Nothing
         OnUi(Sub()
                  Dim main As MainForm = ShowMainForm()
                  AppHelpers.Connection = catalog
@@ -246,29 +225,22 @@ Public Class DiagramQueryTests
                      Answering(Sub() main.MenuEntry28.PerformClick(),
                                Sub(f)
                                    If TypeOf f Is QueryWizardForm Then
-                                       f.BeginInvoke(New Action(Sub()
-                                                                    Dim w = DirectCast(f, QueryWizardForm)
-                                                                    AppHelpers.SelectedTables = {"Orders", "Customers"}
-                                                                    w.JoinGrid.Rows.Add("Total", Nothing, "Orders", Nothing, True)
-                                                                    w.JoinGrid.Rows.Add("Name", Nothing, "Customers", Nothing, True)
-                                                                    w.AddCriteriaMenuItem.PerformClick()
-                                                                    ' The editor reports its new text after a short delay.
-                                                                    For waited As Integer = 1 To 50
-                                                                        Application.DoEvents()
-                                                                        Threading.Thread.Sleep(20)
-                                                                    Next
-                                                                    sql = w.SqlEditor.Text
-                                                                    preview = w.SqlPreviewBox.Text
-                                                                    w.ViewDataButton.PerformClick()
-                                                                    Dim result = Application.OpenForms.OfType(Of DataGridForm)().Single()
-                                                                    resultName = result.Name
-                                                                    result.Close()
-                                                                    w.Close()
-                                                                End Sub))
+                                       f.BeginInvoke(New Action(Sub() steps(DirectCast(f, QueryWizardForm))))
                                    ElseIf TypeOf f Is QueryJoin Then
-                                       f.BeginInvoke(New Action(Sub() JoinOrdersToCustomers(DirectCast(f, QueryJoin))))
+                                       f.BeginInvoke(New Action(Sub()
+                                                                    Dim j = DirectCast(f, QueryJoin)
+                                                                    j.CBtable1.Text = "Orders"
+                                                                    j.CBtable2.Text = "Customers"
+                                                                    j.CBcolumn1.Items.Add("CustomerId")
+                                                                    j.CBcolumn1.SelectedIndex = 0
+                                                                    j.ButAddLeft.PerformClick()
+                                                                    j.CBcolumn2.Items.Add("Id")
+                                                                    j.CBcolumn2.SelectedIndex = 0
+                                                                    j.ButAddRt.PerformClick()
+                                                                    j.ButOK.PerformClick()
+                                                                End Sub))
                                    Else
-                                       f.Close()
+                                       other(f)
                                    End If
                                End Sub)
                  Finally
@@ -280,6 +252,38 @@ Public Class DiagramQueryTests
                  End Try
              End Sub)
         catalog.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Selects Orders and Customers, enters their fields Total and Name and lets the editor
+    ''' report its new text, which it does after a short delay.
+    ''' </summary>
+    Private Shared Sub EnterTotalAndName(ByVal w As QueryWizardForm)
+        AppHelpers.SelectedTables = {"Orders", "Customers"}
+        w.JoinGrid.Rows.Add("Total", Nothing, "Orders", Nothing, True)
+        w.JoinGrid.Rows.Add("Name", Nothing, "Customers", Nothing, True)
+        w.AddCriteriaMenuItem.PerformClick()
+        For waited As Integer = 1 To 50
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Builder_FieldsAndAJoinEnteredByHand_BuildTheStatement_ItsOneLinePreview_AndTheResultWindow()
+        ' The builder asks the open database which of the tables hold a column name (one: the name
+        ' stands alone, more: it is qualified).
+        Dim sql As String = Nothing, preview As String = Nothing, resultName As String = Nothing
+        RunBuilder(Sub(w)
+                       EnterTotalAndName(w)
+                       sql = w.SqlEditor.Text
+                       preview = w.SqlPreviewBox.Text
+                       w.ViewDataButton.PerformClick()
+                       Dim result = Application.OpenForms.OfType(Of DataGridForm)().Single()
+                       resultName = result.Name
+                       result.Close()
+                       w.Close()
+                   End Sub, Sub(f) f.Close())
         Dim q = Function(name As String) AppHelpers.QuoteIdentifier(name)
         Dim nl As String = Environment.NewLine
         Assert.Equal("SELECT" & nl & "    " & q("Total") & ", " & nl & "    " & q("Name") & nl & "FROM" & nl & vbTab & q("Orders") & " " & nl &
@@ -293,62 +297,29 @@ Public Class DiagramQueryTests
 
     <Fact>
     Public Sub Builder_ADoubleClickOffAnyJoin_Clear_AndDistinctOnAndOff_LeaveAJoinedStatement_AndTheOpenResultWindowIsRefreshedQuietly()
-        ' The same in-memory catalog answers in place of the engine.
-        Dim catalog As SqliteConnection = OpenCatalog()
         Dim doubleClick As Exception = Nothing
         Dim sql As String = Nothing
         Dim resultOpen As Boolean = False
         Dim afterResultOpened As New List(Of String)
-        OnUi(Sub()
-                 Dim main As MainForm = ShowMainForm()
-                 AppHelpers.Connection = catalog
-                 AppHelpers.QueryCommand = New SqliteCommand()
-                 AppHelpers.QueryAdapter = New SqliteDataAdapter()
-                 Try
-                     main.ResetView()
-                     Answering(Sub() main.MenuEntry28.PerformClick(),
-                               Sub(f)
-                                   If TypeOf f Is QueryWizardForm Then
-                                       f.BeginInvoke(New Action(Sub()
-                                                                    Dim w = DirectCast(f, QueryWizardForm)
-                                                                    ' No join is drawn yet, so a double-click on the diagram opens nothing.
-                                                                    doubleClick = Record.Exception(Sub() Raise(w.DiagramPanel, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)))
-                                                                    w.ClearMenuItem.PerformClick()
-                                                                    AppHelpers.SelectedTables = {"Orders", "Customers"}
-                                                                    w.JoinGrid.Rows.Add("Total", Nothing, "Orders", Nothing, True)
-                                                                    w.JoinGrid.Rows.Add("Name", Nothing, "Customers", Nothing, True)
-                                                                    w.AddCriteriaMenuItem.PerformClick()
-                                                                    For waited As Integer = 1 To 50
-                                                                        Application.DoEvents()
-                                                                        Threading.Thread.Sleep(20)
-                                                                    Next
-                                                                    ' The tables are not in the catalog: the result window opens empty
-                                                                    ' after the engine's message, and each rebuild refreshes it so.
-                                                                    w.ViewDataButton.PerformClick()
-                                                                    resultOpen = True
-                                                                    w.DistinctCheckBox.Checked = True
-                                                                    w.DistinctCheckBox.Checked = False
-                                                                    sql = w.SqlEditor.Text
-                                                                    resultOpen = False
-                                                                    Application.OpenForms.OfType(Of DataGridForm)().Single().Close()
-                                                                    w.Close()
-                                                                End Sub))
-                                   ElseIf TypeOf f Is QueryJoin Then
-                                       f.BeginInvoke(New Action(Sub() JoinOrdersToCustomers(DirectCast(f, QueryJoin))))
-                                   Else
-                                       If resultOpen Then afterResultOpened.Add(MessageOf(f))
-                                       f.Close()
-                                   End If
-                               End Sub)
-                 Finally
-                     AppHelpers.Connection = Nothing
-                     AppHelpers.QueryCommand = Nothing
-                     AppHelpers.QueryAdapter = Nothing
-                     AppHelpers.SelectedTables = Nothing
-                     CloseMainForm()
-                 End Try
-             End Sub)
-        catalog.Dispose()
+        RunBuilder(Sub(w)
+                       ' No join is drawn yet, so a double-click on the diagram opens nothing.
+                       doubleClick = Record.Exception(Sub() Raise(w.DiagramPanel, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)))
+                       w.ClearMenuItem.PerformClick()
+                       EnterTotalAndName(w)
+                       ' The tables are not in the catalog: the result window opens empty after the
+                       ' engine's message, and each rebuild refreshes it so.
+                       w.ViewDataButton.PerformClick()
+                       resultOpen = True
+                       w.DistinctCheckBox.Checked = True
+                       w.DistinctCheckBox.Checked = False
+                       sql = w.SqlEditor.Text
+                       resultOpen = False
+                       Application.OpenForms.OfType(Of DataGridForm)().Single().Close()
+                       w.Close()
+                   End Sub, Sub(f)
+                                If resultOpen Then afterResultOpened.Add(MessageOf(f))
+                                f.Close()
+                            End Sub)
         Assert.Null(doubleClick)
         Assert.Contains("INNER JOIN " & AppHelpers.QuoteIdentifier("Customers"), sql)
         Assert.DoesNotContain("DISTINCT", sql)
