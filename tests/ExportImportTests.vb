@@ -100,60 +100,59 @@ Public Class ExportImportTests
         Assert.Equal("B,ob", rows(1).Element("Name").Value)
     End Sub
 
-    <Fact>
-    Public Sub XmlExportOfQueryResultsKeepsTheQueryAndTheColumnHeaders()
-        Dim target As String = Path.Combine(Folder, "query.xml")
+    ''' <summary>
+    ''' Exports the grid, as prepare leaves the main window, to fileName through the export's own
+    ''' handler and returns the document's root; the export must end without its "could not be
+    ''' written" message. The export file setting is put back and the file deleted.
+    ''' </summary>
+    Private Function ExportedXmlRoot(ByVal fileName As String, ByVal prepare As Action(Of MainForm)) As XElement
+        Dim target As String = Path.Combine(Folder, fileName)
         Dim exportFile As String = SettingsAccess.Settings.ExpFilename
         Try
             Dim seen As List(Of String) = Nothing
             WithMainForm(Sub(main)
-                             FillGrid(main)
-                             main.GetRecordsGrid().Columns(0).HeaderText = "Unit (kg)"
-                             main.GetRecordsGrid().Columns(1).HeaderText = "2nd"
-                             main.GetStatusLabel2().Text = AppHelpers.Resources.GetString("1003")
-                             main.QueryTextBox.Text = "SELECT 1 -- note"
+                             prepare(main)
                              seen = Answering(Sub() RunHandler(main, "ExportToXml"), Sub(f) TypeFileName(f, target))
                          End Sub)
             Assert.DoesNotContain(seen, Function(m) m.StartsWith(AppHelpers.Resources.GetString("1002")))
-            Dim root As XElement = XDocument.Load(target).Root
-            Assert.Equal("SQLTable", root.Name.LocalName)
-            Assert.Contains("note", root.Nodes().OfType(Of XComment).Single().Value)
-            Dim headers = root.Element("SubRecord").Elements().Select(Function(x) Xml.XmlConvert.DecodeName(x.Name.LocalName))
-            Assert.Equal(New String() {"Unit_(kg)", "2nd"}, headers)
+            Return XDocument.Load(target).Root
         Finally
             SettingsAccess.Settings.ExpFilename = exportFile
             SettingsAccess.Settings.Save()
             File.Delete(target)
         End Try
+    End Function
+
+    <Fact>
+    Public Sub XmlExportOfQueryResultsKeepsTheQueryAndTheColumnHeaders()
+        Dim root As XElement = ExportedXmlRoot("query.xml", Sub(main)
+                                                                FillGrid(main)
+                                                                main.GetRecordsGrid().Columns(0).HeaderText = "Unit (kg)"
+                                                                main.GetRecordsGrid().Columns(1).HeaderText = "2nd"
+                                                                main.GetStatusLabel2().Text = AppHelpers.Resources.GetString("1003")
+                                                                main.QueryTextBox.Text = "SELECT 1 -- note"
+                                                            End Sub)
+        Assert.Equal("SQLTable", root.Name.LocalName)
+        Assert.Contains("note", root.Nodes().OfType(Of XComment).Single().Value)
+        Dim headers = root.Element("SubRecord").Elements().Select(Function(x) Xml.XmlConvert.DecodeName(x.Name.LocalName))
+        Assert.Equal(New String() {"Unit_(kg)", "2nd"}, headers)
     End Sub
 
     <Fact>
     Public Sub XmlExportOfATableWithoutRowsWritesAnEmptyDocument()
-        Dim target As String = Path.Combine(Folder, "empty.xml")
-        Dim exportFile As String = SettingsAccess.Settings.ExpFilename
-        Try
-            Dim seen As List(Of String) = Nothing
-            WithMainForm(Sub(main)
-                             Dim table As New DataTable
-                             table.Columns.Add("Name", GetType(String))
-                             Dim grid As DataGridView = main.GetRecordsGrid()
-                             grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
-                             grid.DataSource = table
-                             ' As a table opened from the tree leaves them (query results leave another status).
-                             main.CurrentFileName = "2019 Sales (old)"
-                             main.GetStatusLabel2().Text = ": " & main.CurrentFileName
-                             seen = Answering(Sub() RunHandler(main, "ExportToXml"), Sub(f) TypeFileName(f, target))
-                         End Sub)
-            Assert.DoesNotContain(seen, Function(m) m.StartsWith(AppHelpers.Resources.GetString("1002")))
-            Dim root As XElement = XDocument.Load(target).Root
-            ' The whole name is encoded, so the digits after the prefix stay as they are.
-            Assert.Equal(Xml.XmlConvert.EncodeLocalName("sdfviewtable2019_Sales_(old)"), root.Name.LocalName)
-            Assert.Empty(root.Elements("SubRecord"))
-        Finally
-            SettingsAccess.Settings.ExpFilename = exportFile
-            SettingsAccess.Settings.Save()
-            File.Delete(target)
-        End Try
+        Dim root As XElement = ExportedXmlRoot("empty.xml", Sub(main)
+                                                                Dim table As New DataTable
+                                                                table.Columns.Add("Name", GetType(String))
+                                                                Dim grid As DataGridView = main.GetRecordsGrid()
+                                                                grid.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
+                                                                grid.DataSource = table
+                                                                ' As a table opened from the tree leaves them (query results leave another status).
+                                                                main.CurrentFileName = "2019 Sales (old)"
+                                                                main.GetStatusLabel2().Text = ": " & main.CurrentFileName
+                                                            End Sub)
+        ' The whole name is encoded, so the digits after the prefix stay as they are.
+        Assert.Equal(Xml.XmlConvert.EncodeLocalName("sdfviewtable2019_Sales_(old)"), root.Name.LocalName)
+        Assert.Empty(root.Elements("SubRecord"))
     End Sub
 
     <Fact>
