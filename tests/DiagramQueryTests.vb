@@ -328,36 +328,54 @@ Public Class DiagramQueryTests
         Assert.DoesNotContain("Cannot find table 0.", afterResultOpened)
     End Sub
 
+    ''' <summary>
+    ''' Shows the main window with the query "... where id = @id" and the database databaseName
+    ''' open, and no parameter values kept; steps runs the query as often as it needs.
+    ''' </summary>
+    Private Shared Sub WithParameterQuery(ByVal databaseName As String, ByVal steps As Action(Of MainForm))
+        OnUi(Sub()
+                 Dim main As MainForm = ShowMainForm()
+                 Try
+                     AppHelpers.DatabasePath = Path.Combine(Path.GetTempPath(), databaseName)
+                     SettingsAccess.Settings.ParamXML = String.Empty
+                     main.QueryTextBox.Text = "select name from customer where id = @id"
+                     steps(main)
+                 Finally
+                     AppHelpers.DatabasePath = String.Empty
+                     CloseMainForm()
+                 End Try
+             End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Runs the query once: the parameter dialog goes to answer, every other dialog is closed.
+    ''' Returns what the dialogs said.
+    ''' </summary>
+    Private Shared Function RunWithParameters(ByVal main As MainForm, ByVal answer As Action(Of ParamsForm)) As List(Of String)
+        Return Answering(Sub() main.CancelButton.PerformClick(),
+                         Sub(f)
+                             If TypeOf f Is ParamsForm Then
+                                 f.BeginInvoke(New Action(Sub() answer(DirectCast(f, ParamsForm))))
+                             Else
+                                 f.Close()
+                             End If
+                         End Sub)
+    End Function
+
     <Fact>
     Public Sub Parameters_ForADatabaseNamedWithAnApostrophe_AreShownAndTheRunEndsAsForAnyName()
         Dim savedParams As String = SettingsAccess.Settings.ParamXML
         Dim shown As String = Nothing
         Dim seen As List(Of String) = Nothing
         Try
-            OnUi(Sub()
-                     Dim main As MainForm = ShowMainForm()
-                     Try
-                         AppHelpers.DatabasePath = Path.Combine(Path.GetTempPath(), "o'neil.sdf")
-                         SettingsAccess.Settings.ParamXML = String.Empty
-                         main.QueryTextBox.Text = "select name from customer where id = @id"
-                         seen = Answering(Sub() main.CancelButton.PerformClick(),
-                                          Sub(f)
-                                              If TypeOf f Is ParamsForm Then
-                                                  f.BeginInvoke(New Action(Sub()
-                                                                               Dim p = DirectCast(f, ParamsForm)
-                                                                               shown = String.Join("|", p.ParamsGrid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(1).Value)))
-                                                                               p.ParamsGrid.Rows(0).Cells(2).Value = "seven"
-                                                                               p.OkButton.PerformClick()
-                                                                           End Sub))
-                                              Else
-                                                  f.Close()
-                                              End If
-                                          End Sub)
-                     Finally
-                         AppHelpers.DatabasePath = String.Empty
-                         CloseMainForm()
-                     End Try
-                 End Sub)
+            WithParameterQuery("o'neil.sdf",
+                               Sub(main)
+                                   seen = RunWithParameters(main, Sub(p)
+                                                                      shown = String.Join("|", p.ParamsGrid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(1).Value)))
+                                                                      p.ParamsGrid.Rows(0).Cells(2).Value = "seven"
+                                                                      p.OkButton.PerformClick()
+                                                                  End Sub)
+                               End Sub)
             Assert.Equal("@id", shown)
             ' The same end as for shop.sdf in the test below.
             Assert.Equal({"Parameter values", "Cannot find column [param]."}, seen.Skip(seen.Count - 2))
@@ -370,42 +388,18 @@ Public Class DiagramQueryTests
     <Fact>
     Public Sub Parameters_ValuesEnteredWhenAQueryRuns_AreKeptAndShownAtTheNextRun()
         Dim shownAgain As String = Nothing
-        Dim first, second As List(Of String)
-        OnUi(Sub()
-                 Dim main As MainForm = ShowMainForm()
-                 Try
-                     AppHelpers.DatabasePath = Path.Combine(Path.GetTempPath(), "shop.sdf")
-                     SettingsAccess.Settings.ParamXML = String.Empty
-                     main.QueryTextBox.Text = "select name from customer where id = @id"
-                     first = Answering(Sub() main.CancelButton.PerformClick(),
-                                       Sub(f)
-                                           If TypeOf f Is ParamsForm Then
-                                               f.BeginInvoke(New Action(Sub()
-                                                                            Dim p = DirectCast(f, ParamsForm)
-                                                                            p.ParamsGrid.Rows(0).Cells(2).Value = "seven"
-                                                                            p.OkButton.PerformClick()
-                                                                        End Sub))
-                                           Else
-                                               f.Close()
-                                           End If
-                                       End Sub)
-                     second = Answering(Sub() main.CancelButton.PerformClick(),
-                                        Sub(f)
-                                            If TypeOf f Is ParamsForm Then
-                                                f.BeginInvoke(New Action(Sub()
-                                                                             Dim p = DirectCast(f, ParamsForm)
-                                                                             shownAgain = String.Join("|", p.ParamsGrid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(1).Value & "=" & r.Cells(2).Value))
-                                                                             p.CancelParamsButton.PerformClick()
-                                                                         End Sub))
-                                            Else
-                                                f.Close()
-                                            End If
-                                        End Sub)
-                 Finally
-                     AppHelpers.DatabasePath = String.Empty
-                     CloseMainForm()
-                 End Try
-             End Sub)
+        Dim first As List(Of String) = Nothing
+        WithParameterQuery("shop.sdf",
+                           Sub(main)
+                               first = RunWithParameters(main, Sub(p)
+                                                                   p.ParamsGrid.Rows(0).Cells(2).Value = "seven"
+                                                                   p.OkButton.PerformClick()
+                                                               End Sub)
+                               RunWithParameters(main, Sub(p)
+                                                           shownAgain = String.Join("|", p.ParamsGrid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells(1).Value & "=" & r.Cells(2).Value))
+                                                           p.CancelParamsButton.PerformClick()
+                                                       End Sub)
+                           End Sub)
         Assert.Equal("@id=seven", shownAgain)
         Assert.Contains(">seven<", SettingsAccess.Settings.ParamXML)
         ' RunQuery looks the value up in the table AppHelpers.ResetTables names with hidden strings,
