@@ -72,17 +72,7 @@ Public Class DeviceTests
             OnUi(Sub()
                      Dim main As MainForm = ShowMainForm()
                      Try
-                         seen = Answering(Sub() main.MenuEntry35.PerformClick(),
-                                          Sub(f)
-                                              Dim browser = TryCast(f, FileBrowserForm)
-                                              If browser Is Nothing Then f.Close() : Return
-                                              ' Deferred: a failed load opens a message box, answered on a later tick.
-                                              WhenReady(Function() True, Sub()
-                                                                             browser.LoadButton.PerformClick()
-                                                                             listed.AddRange(browser.ResultsList.Items.Cast(Of String)())
-                                                                             browser.Close()
-                                                                         End Sub)
-                                          End Sub)
+                         seen = LoadFromDevice(main, Sub(browser) listed.AddRange(browser.ResultsList.Items.Cast(Of String)()))
                      Finally
                          CloseMainForm()
                      End Try
@@ -187,6 +177,24 @@ Public Class DeviceTests
         Return seen
     End Function
 
+    ''' <summary>
+    ''' Opens the device browser from its menu item, presses Load, hands the browser to afterLoad
+    ''' and closes it; other dialogs are closed. Returns what the dialogs said.
+    ''' </summary>
+    Private Shared Function LoadFromDevice(ByVal main As MainForm, ByVal afterLoad As Action(Of FileBrowserForm)) As List(Of String)
+        Return Answering(Sub() main.MenuEntry35.PerformClick(),
+                         Sub(f)
+                             Dim browser = TryCast(f, FileBrowserForm)
+                             If browser Is Nothing Then f.Close() : Return
+                             ' Deferred: a failed load opens a message box, answered on a later tick.
+                             WhenReady(Function() True, Sub()
+                                                            browser.LoadButton.PerformClick()
+                                                            afterLoad(browser)
+                                                            browser.Close()
+                                                        End Sub)
+                         End Sub)
+    End Function
+
     <Fact>
     Public Sub WithoutDevice_BothScreensShowTheirNoDeviceMessage()
         Environment.SetEnvironmentVariable(DeviceVariable, Nothing)
@@ -195,16 +203,8 @@ Public Class DeviceTests
         OnUi(Sub()
                  Dim main As MainForm = ShowMainForm()
                  Try
-                     openSeen = Answering(Sub() main.MenuEntry35.PerformClick(),
-                                          Sub(f)
-                                              Dim browser = TryCast(f, FileBrowserForm)
-                                              If browser Is Nothing Then f.Close() : Return
-                                              ' Deferred: the click opens a message box, answered on a later tick.
-                                              WhenReady(Function() True, Sub()
-                                                                             browser.LoadButton.PerformClick()
-                                                                             browser.Close()
-                                                                         End Sub)
-                                          End Sub)
+                     openSeen = LoadFromDevice(main, Sub(browser)
+                                                     End Sub)
                      main.RecentFile2Item.Enabled = True
                      copySeen = Answering(Sub() main.RecentFile2Item.PerformClick(),
                                           Sub(f)
