@@ -497,24 +497,11 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Builds the query from quoted identifiers and sets the command text and reads the result
-    ''' through CallByName. The member is resolved at run time. Only a count of exactly 1 returns
-    ''' True, so 0 or 2 or more give False. The connection is closed afterwards even if it was
-    ''' already open.
+    ''' Builds the query from quoted identifiers and counts its rows with CountIsOne.
     ''' </summary>
     Friend Function HasRecord(ByVal tableName As String, ByVal columnName As String) As Boolean
         Dim query As String = CallerValidator.DecodeString(319841875) & AppHelpers.QuoteIdentifier(tableName) & CallerValidator.DecodeString(319842160) & AppHelpers.QuoteIdentifier(columnName) & CallerValidator.DecodeString(319861375)
-        AppHelpers.Command.Connection = AppHelpers.Connection
-        AppHelpers.Command.CommandType = CommandType.Text
-        CallByName(AppHelpers.Command, CallerValidator.DecodeString(319873259), CallType.Let, query)
-        Dim count As Integer
-        Try
-            If AppHelpers.Connection.State <> ConnectionState.Open Then AppHelpers.Connection.Open()
-            count = CInt(CallByName(AppHelpers.Command, CallerValidator.DecodeString(319879228), CallType.Get))
-        Finally
-            AppHelpers.Connection.Close()
-        End Try
-        Return count = 1
+        Return CountIsOne(query)
     End Function
 
     ''' <summary>
@@ -522,17 +509,7 @@ Partial Public NotInheritable Class MainForm
     ''' </summary>
     Friend Function HasObject(ByVal objectName As String) As Boolean
         Dim query As String = CallerValidator.DecodeString(319842140) & AppHelpers.QuoteIdentifier(objectName) & CallerValidator.DecodeString(319841385)
-        AppHelpers.Command.Connection = AppHelpers.Connection
-        AppHelpers.Command.CommandType = CommandType.Text
-        CallByName(AppHelpers.Command, CallerValidator.DecodeString(319873259), CallType.Let, query)
-        Dim count As Integer
-        Try
-            If AppHelpers.Connection.State <> ConnectionState.Open Then AppHelpers.Connection.Open()
-            count = CInt(CallByName(AppHelpers.Command, CallerValidator.DecodeString(319879228), CallType.Get))
-        Finally
-            AppHelpers.Connection.Close()
-        End Try
-        Return count = 1
+        Return CountIsOne(query)
     End Function
 
     ''' <summary>
@@ -540,17 +517,7 @@ Partial Public NotInheritable Class MainForm
     ''' </summary>
     Friend Function HasSchemaItem(ByVal itemName As String) As Boolean
         Dim query As String = CallerValidator.DecodeString(319841369) & AppHelpers.QuoteIdentifier(itemName) & CallerValidator.DecodeString(319841335)
-        AppHelpers.Command.Connection = AppHelpers.Connection
-        AppHelpers.Command.CommandType = CommandType.Text
-        CallByName(AppHelpers.Command, CallerValidator.DecodeString(319873259), CallType.Let, query)
-        Dim count As Integer
-        Try
-            If AppHelpers.Connection.State <> ConnectionState.Open Then AppHelpers.Connection.Open()
-            count = CInt(CallByName(AppHelpers.Command, CallerValidator.DecodeString(319879228), CallType.Get))
-        Finally
-            AppHelpers.Connection.Close()
-        End Try
-        Return count = 1
+        Return CountIsOne(query)
     End Function
 
     ''' <summary>
@@ -558,6 +525,15 @@ Partial Public NotInheritable Class MainForm
     ''' </summary>
     Friend Function HasConstraint(ByVal constraintName As String) As Boolean
         Dim query As String = CallerValidator.DecodeString(319841517) & AppHelpers.QuoteIdentifier(constraintName) & CallerValidator.DecodeString(319841464)
+        Return CountIsOne(query)
+    End Function
+
+    ''' <summary>
+    ''' Sets the command text and reads the result through CallByName. The member is resolved at
+    ''' run time. Only a count of exactly 1 returns True, so 0 or 2 or more give False. The
+    ''' connection is closed afterwards even if it was already open, or the query failed.
+    ''' </summary>
+    Private Function CountIsOne(ByVal query As String) As Boolean
         AppHelpers.Command.Connection = AppHelpers.Connection
         AppHelpers.Command.CommandType = CommandType.Text
         CallByName(AppHelpers.Command, CallerValidator.DecodeString(319873259), CallType.Let, query)
