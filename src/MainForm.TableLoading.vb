@@ -306,6 +306,9 @@ Partial Public NotInheritable Class MainForm
             GetRecordsGrid.DataSource = _resultDataSet.Tables(0)
         Else
             CurrentFileName = String.Empty
+            GetRecordsGrid.ResumeLayout()
+            GetRecordsGrid.Visible = True
+            Me.Cursor = Cursors.Default
             Return
         End If
 

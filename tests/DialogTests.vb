@@ -303,6 +303,24 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub ClickingAColumnWithoutADatabase_IsReported_AndLeavesTheGridShownAndTheCursorUsable()
+        OnUi(Sub()
+                 Dim main As MainForm = ShowMainForm()
+                 Try
+                     Dim tree = main.GetFolderTree()
+                     tree.Nodes.Clear()
+                     Dim id = tree.Nodes.Add("shop.sdf").Nodes.Add(AppHelpers.Resources.GetString(133)).Nodes.Add("Orders").Nodes.Add("Id")
+                     Dim seen = Answering(Sub() CallMain("OnTreeNodeClicked", tree, New TreeNodeMouseClickEventArgs(id, MouseButtons.Left, 1, 0, 0)))
+                     Assert.NotEmpty(seen)
+                     Assert.Equal(Cursors.Default, main.Cursor)
+                     Assert.True(main.GetRecordsGrid().Visible)
+                 Finally
+                     CloseMainForm()
+                 End Try
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub FailedQuery_IsReported_AndTheRecordsGridShownAgain()
         OnUi(Sub()
                  Dim main As MainForm = ShowMainForm()
