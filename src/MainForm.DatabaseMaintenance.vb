@@ -137,7 +137,7 @@ Partial Public NotInheritable Class MainForm
                              "1. Click the Open button to open a file in the Open File" & _
                              "dialog box.{0}{1}{0} 2.Select file and then click the Open button.{0} 3. Do" & _
                              "not include a backslash or slash within the brackets if the file is in the current directory."), _
-                             Environment.NewLine + dlgOpen.FileName + Environment.NewLine), _
+                             Environment.NewLine, dlgOpen.FileName), _
                               AppHelpers.Resources.GetString("Error Message Title"), _
                              MessageBoxButtons.OK)
                     Return
@@ -160,7 +160,6 @@ Partial Public NotInheritable Class MainForm
                 If _activeDatabase.State = ConnectionState.Closed Then
                     _activeDatabase.open()
                 End If
-                _activeDatabase.open()
             Catch
                 ' The database might have a password
                 dataBase = InputBox(AppHelpers.Resources.GetString("Database password is requested"), Path.GetFileName(dlgOpen.FileName), String.Empty)
@@ -174,7 +173,6 @@ Partial Public NotInheritable Class MainForm
                 If _activeDatabase.State = ConnectionState.Closed Then
                     _activeDatabase.open()
                 End If
-                _activeDatabase.open()
             Catch
             End Try
 
@@ -327,14 +325,14 @@ Partial Public NotInheritable Class MainForm
                 ' Upgrade converts the file in place to the engine version of the chosen assembly.
                 cnConnSDF.Upgrade()
 
-                ' Recovery of corrupted rows is tried first. Deleting them is used only if the
-                ' file still fails Verify.
+                ' Recovery of corrupted rows (repair option 1) is tried first. Deleting them (0) is
+                ' used only if the file still fails Verify.
                 If Not cnConnSDF.Verify() Then
-                    cnConnSDF.Repair(Nothing, cnConnSDF.Options.RecoverCorruptedRows)
+                    cnConnSDF.Repair(Nothing, 1)
                 End If
 
                 If Not cnConnSDF.Verify() Then
-                    cnConnSDF.Repair(Nothing, cnConnSDF.Options.DeleteCorruptedRows)
+                    cnConnSDF.Repair(Nothing, 0)
                 End If
 
                 System.IO.File.Delete(Path.Combine(System.IO.Path.GetDirectoryName(AppHelpers.DatabasePath), System.IO.Path.GetFileNameWithoutExtension(AppHelpers.DatabasePath) + ".tmp"))

@@ -16,24 +16,6 @@ Namespace System.Data.SqlServerCe
         RecoverCorruptedRows = 1
     End Enum
 
-    ''' <summary>The repair choices, as the program reads them from the engine's Options.</summary>
-    Public NotInheritable Class RepairOptions
-        Friend Sub New()
-        End Sub
-
-        Public ReadOnly Property DeleteCorruptedRows As RepairOption
-            Get
-                Return RepairOption.DeleteCorruptedRows
-            End Get
-        End Property
-
-        Public ReadOnly Property RecoverCorruptedRows As RepairOption
-            Get
-                Return RepairOption.RecoverCorruptedRows
-            End Get
-        End Property
-    End Class
-
     Public NotInheritable Class SqlCeEngine
         Implements IDisposable
 
@@ -61,12 +43,6 @@ Namespace System.Data.SqlServerCe
             Set(ByVal value As String)
                 LocalConnectionString = value
             End Set
-        End Property
-
-        Public ReadOnly Property Options As RepairOptions
-            Get
-                Return New RepairOptions()
-            End Get
         End Property
 
         ''' <summary>Creates the database file; fails when it already exists.</summary>
