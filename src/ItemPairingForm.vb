@@ -292,7 +292,7 @@ Public NotInheritable Class ItemPairingForm
     Private Sub Form_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
         If LookupTextBox.Enabled Then Exit Sub
         Try
-            Dim cmd = String.Concat(sql9, LookupTextBox.Text, sql_where_name, sqlEnd)
+            Dim cmd = String.Concat(sql9, LookupTextBox.Text.Replace("'", "''"), sql_where_name, sqlEnd)
             My.Forms.MainForm.FillDataSet(cmd, pairDataSet)
             Dim data_row = pairDataSet.Tables(0).Rows(0)
             RightCategoryComboBox.Text = data_row(taxon).ToString
@@ -305,7 +305,7 @@ Public NotInheritable Class ItemPairingForm
                 If properties(z) = data_row(structure_calced).ToString Then FirstFormatComboBox.SelectedIndex = z
             Next
             pairDataSet.Reset()
-            cmd = String.Concat(sql10, LookupTextBox.Text, sql_where_name, sqlEnd)
+            cmd = String.Concat(sql10, LookupTextBox.Text.Replace("'", "''"), sql_where_name, sqlEnd)
             My.Forms.MainForm.FillDataSet(cmd, pairDataSet)
             LeftCategoryComboBox.Text = pairDataSet.Tables(0).Rows(0)(type).ToString
             For Each component As DataRow In pairDataSet.Tables(0).Rows
