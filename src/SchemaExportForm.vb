@@ -688,13 +688,13 @@ Partial Public NotInheritable Class SchemaExportForm
                 ' Int16 (Short) and Int32 (Int).
                 columnDef = If(columnMaximumLength = -2, "int IDENTITY", "int")
             Case 4
-                columnDef = "float"
-            Case 5
-                columnDef = "money"
-            Case 6
                 columnDef = "real"
+            Case 5
+                columnDef = "float"
+            Case 6
+                columnDef = "money"
             Case 7
-                columnDef = "uniqueidentifier"
+                columnDef = "datetime"
             Case 11
                 columnDef = "bit"
             Case 17
@@ -748,13 +748,13 @@ Partial Public NotInheritable Class SchemaExportForm
                     columnDef = "int"
                 End If
             Case 4
-                columnDef = "float"
-            Case 5
-                columnDef = "money"
-            Case 6
                 columnDef = "real"
+            Case 5
+                columnDef = "float"
+            Case 6
+                columnDef = "money"
             Case 7
-                columnDef = "uniqueidentifier"
+                columnDef = "datetime"
             Case 11, 17
                 columnDef = "bit"
             Case 72
