@@ -69,7 +69,7 @@ Public NotInheritable Class SystemReportForm
     If tableNames Is Nothing Then Me.Cursor = Cursors.Default : Return
     Dim tabCount As Integer = tableNames.Length
     AppendSection(New Font("Arial", 10, FontStyle.Regular, GraphicsUnit.Point), _
-                  Environment.NewLine & AppHelpers.Resources.GetString("strNumberOfTables") & (tabCount + 1) & Environment.NewLine & Environment.NewLine, _
+                  Environment.NewLine & AppHelpers.Resources.GetString("strNumberOfTables") & tabCount & Environment.NewLine & Environment.NewLine, _
                   HorizontalAlignment.Left, 20)
     For Each tableName As String In tableNames
       AppendSection(New Font("Arial", 12, FontStyle.Regular, GraphicsUnit.Point), _
