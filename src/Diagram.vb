@@ -729,8 +729,8 @@ Partial Public Class Diagram
         ' Landscape swaps the roles of printable width and height, matching how SetPageProperties
         ' counted the pages.
         If Me.PrintDocument1.DefaultPageSettings.Landscape Then
-            offsetX = -intLastHorizPage * Me.PrintDocument1.DefaultPageSettings.PrintableArea.Height
-            offsetY = -intLastPageDown * Me.PrintDocument1.DefaultPageSettings.PrintableArea.Width
+            offsetX = -intLastHorizPage * Me.PrintDocument1.PrinterSettings.DefaultPageSettings.PrintableArea.Height
+            offsetY = -intLastPageDown * Me.PrintDocument1.PrinterSettings.DefaultPageSettings.PrintableArea.Width
         Else
             offsetX = -intLastHorizPage * Me.PrintDocument1.DefaultPageSettings.PrintableArea.Width
             offsetY = -intLastPageDown * Me.PrintDocument1.DefaultPageSettings.PrintableArea.Height

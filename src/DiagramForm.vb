@@ -653,8 +653,8 @@ Public NotInheritable Class DiagramForm
         Dim offsetX As Integer
         Dim offsetY As Integer
         If PrintDocument1.DefaultPageSettings.Landscape Then
-            offsetX = CInt((0 - pageColumn) * PrintDocument1.DefaultPageSettings.PrintableArea.Height)
-            offsetY = CInt((0 - pageRow) * PrintDocument1.DefaultPageSettings.PrintableArea.Width)
+            offsetX = CInt((0 - pageColumn) * PrintDocument1.PrinterSettings.DefaultPageSettings.PrintableArea.Height)
+            offsetY = CInt((0 - pageRow) * PrintDocument1.PrinterSettings.DefaultPageSettings.PrintableArea.Width)
         Else
             offsetX = CInt((0 - pageColumn) * PrintDocument1.DefaultPageSettings.PrintableArea.Width)
             offsetY = CInt((0 - pageRow) * PrintDocument1.DefaultPageSettings.PrintableArea.Height)
