@@ -33,45 +33,45 @@ Partial Public Class DiffScript
         Select Case SharedUtils.activeDBEngine
             Case constEngine2000
                 If chkCompSchemaOnly.Checked Then
-                    objDBXCommandSchema = constDBEngine2000.CreateInstance("DBXConnection")
-                    objDBXCommandSchemaData = constDBEngine2000.CreateInstance("DBXConnection")
-                    objDBXAdapterSchema = constDBEngine2000.CreateInstance("DBXCommand")
-                    objDBXAdapterSchemaData = constDBEngine2000.CreateInstance("DBXCommand")
+                    objDBXCommandSchema = constDBEngine2000.CreateInstance("DBXCommand")
+                    objDBXCommandSchemaData = constDBEngine2000.CreateInstance("DBXCommand")
+                    objDBXAdapterSchema = constDBEngine2000.CreateInstance("DBXDataAdapter")
+                    objDBXAdapterSchemaData = constDBEngine2000.CreateInstance("DBXDataAdapter")
                 Else
-                    objDBXCommandTarget = constDBEngine2000.CreateInstance("DBXConnection")
-                    objDBXCommandTargetData = constDBEngine2000.CreateInstance("DBXConnection")
-                    objDBXAdapterTarget = constDBEngine2000.CreateInstance("DBXCommand")
-                    objDBXAdapterTargetData = constDBEngine2000.CreateInstance("DBXCommand")
-                    objDBXCommandTargetDiff = constDBEngine2000.CreateInstance("DBXConnection")
-                    objDBXAdapterTargetDiff = constDBEngine2000.CreateInstance("DBXCommand")
+                    objDBXCommandTarget = constDBEngine2000.CreateInstance("DBXCommand")
+                    objDBXCommandTargetData = constDBEngine2000.CreateInstance("DBXCommand")
+                    objDBXAdapterTarget = constDBEngine2000.CreateInstance("DBXDataAdapter")
+                    objDBXAdapterTargetData = constDBEngine2000.CreateInstance("DBXDataAdapter")
+                    objDBXCommandTargetDiff = constDBEngine2000.CreateInstance("DBXCommand")
+                    objDBXAdapterTargetDiff = constDBEngine2000.CreateInstance("DBXDataAdapter")
                 End If
             Case constEngineSQLCE30
                 If chkCompSchemaOnly.Checked Then
-                    objDBXCommandSchema = constDBEngineSQLCE30.CreateInstance("DBXConnection")
-                    objDBXCommandSchemaData = constDBEngineSQLCE30.CreateInstance("DBXConnection")
-                    objDBXAdapterSchema = constDBEngineSQLCE30.CreateInstance("DBXCommand")
-                    objDBXAdapterSchemaData = constDBEngineSQLCE30.CreateInstance("DBXCommand")
+                    objDBXCommandSchema = constDBEngineSQLCE30.CreateInstance("DBXCommand")
+                    objDBXCommandSchemaData = constDBEngineSQLCE30.CreateInstance("DBXCommand")
+                    objDBXAdapterSchema = constDBEngineSQLCE30.CreateInstance("DBXDataAdapter")
+                    objDBXAdapterSchemaData = constDBEngineSQLCE30.CreateInstance("DBXDataAdapter")
                 Else
-                    objDBXCommandTarget = constDBEngineSQLCE30.CreateInstance("DBXConnection")
-                    objDBXCommandTargetData = constDBEngineSQLCE30.CreateInstance("DBXConnection")
-                    objDBXAdapterTarget = constDBEngineSQLCE30.CreateInstance("DBXCommand")
-                    objDBXAdapterTargetData = constDBEngineSQLCE30.CreateInstance("DBXCommand")
-                    objDBXCommandTargetDiff = constDBEngineSQLCE30.CreateInstance("DBXConnection")
-                    objDBXAdapterTargetDiff = constDBEngineSQLCE30.CreateInstance("DBXCommand")
+                    objDBXCommandTarget = constDBEngineSQLCE30.CreateInstance("DBXCommand")
+                    objDBXCommandTargetData = constDBEngineSQLCE30.CreateInstance("DBXCommand")
+                    objDBXAdapterTarget = constDBEngineSQLCE30.CreateInstance("DBXDataAdapter")
+                    objDBXAdapterTargetData = constDBEngineSQLCE30.CreateInstance("DBXDataAdapter")
+                    objDBXCommandTargetDiff = constDBEngineSQLCE30.CreateInstance("DBXCommand")
+                    objDBXAdapterTargetDiff = constDBEngineSQLCE30.CreateInstance("DBXDataAdapter")
                 End If
             Case constEngineSQLCE35
                 If chkCompSchemaOnly.Checked Then
-                    objDBXCommandSchema = constDBEngineSQLCE35.CreateInstance("DBXConnection")
-                    objDBXCommandSchemaData = constDBEngineSQLCE35.CreateInstance("DBXConnection")
-                    objDBXAdapterSchema = constDBEngineSQLCE35.CreateInstance("DBXCommand")
-                    objDBXAdapterSchemaData = constDBEngineSQLCE35.CreateInstance("DBXCommand")
+                    objDBXCommandSchema = constDBEngineSQLCE35.CreateInstance("DBXCommand")
+                    objDBXCommandSchemaData = constDBEngineSQLCE35.CreateInstance("DBXCommand")
+                    objDBXAdapterSchema = constDBEngineSQLCE35.CreateInstance("DBXDataAdapter")
+                    objDBXAdapterSchemaData = constDBEngineSQLCE35.CreateInstance("DBXDataAdapter")
                 Else
-                    objDBXCommandTarget = constDBEngineSQLCE35.CreateInstance("DBXConnection")
-                    objDBXCommandTargetData = constDBEngineSQLCE35.CreateInstance("DBXConnection")
-                    objDBXAdapterTarget = constDBEngineSQLCE35.CreateInstance("DBXCommand")
-                    objDBXAdapterTargetData = constDBEngineSQLCE35.CreateInstance("DBXCommand")
-                    objDBXCommandTargetDiff = constDBEngineSQLCE35.CreateInstance("DBXConnection")
-                    objDBXAdapterTargetDiff = constDBEngineSQLCE35.CreateInstance("DBXCommand")
+                    objDBXCommandTarget = constDBEngineSQLCE35.CreateInstance("DBXCommand")
+                    objDBXCommandTargetData = constDBEngineSQLCE35.CreateInstance("DBXCommand")
+                    objDBXAdapterTarget = constDBEngineSQLCE35.CreateInstance("DBXDataAdapter")
+                    objDBXAdapterTargetData = constDBEngineSQLCE35.CreateInstance("DBXDataAdapter")
+                    objDBXCommandTargetDiff = constDBEngineSQLCE35.CreateInstance("DBXCommand")
+                    objDBXAdapterTargetDiff = constDBEngineSQLCE35.CreateInstance("DBXDataAdapter")
                 End If
         End Select
 
@@ -85,47 +85,47 @@ Partial Public Class DiffScript
             Case constEngine2000
                 objConnSDF = constDBEngine2000.CreateInstance("DBXConnectionSDF")
                 If chkCompSchemaOnly.Checked Then
-                    objDBXCommandTarget = constDBEngine2000.CreateInstance("DBXConnection")
-                    objDBXCommandTargetData = constDBEngine2000.CreateInstance("DBXConnection")
-                    objDBXAdapterTarget = constDBEngine2000.CreateInstance("DBXCommand")
-                    objDBXAdapterTargetData = constDBEngine2000.CreateInstance("DBXCommand")
-                    objDBXCommandTargetDiff = constDBEngine2000.CreateInstance("DBXConnection")
-                    objDBXAdapterTargetDiff = constDBEngine2000.CreateInstance("DBXCommand")
+                    objDBXCommandTarget = constDBEngine2000.CreateInstance("DBXCommand")
+                    objDBXCommandTargetData = constDBEngine2000.CreateInstance("DBXCommand")
+                    objDBXAdapterTarget = constDBEngine2000.CreateInstance("DBXDataAdapter")
+                    objDBXAdapterTargetData = constDBEngine2000.CreateInstance("DBXDataAdapter")
+                    objDBXCommandTargetDiff = constDBEngine2000.CreateInstance("DBXCommand")
+                    objDBXAdapterTargetDiff = constDBEngine2000.CreateInstance("DBXDataAdapter")
                 Else
-                    objDBXCommandSchema = constDBEngine2000.CreateInstance("DBXConnection")
-                    objDBXCommandSchemaData = constDBEngine2000.CreateInstance("DBXConnection")
-                    objDBXAdapterSchema = constDBEngine2000.CreateInstance("DBXCommand")
-                    objDBXAdapterSchemaData = constDBEngine2000.CreateInstance("DBXCommand")
+                    objDBXCommandSchema = constDBEngine2000.CreateInstance("DBXCommand")
+                    objDBXCommandSchemaData = constDBEngine2000.CreateInstance("DBXCommand")
+                    objDBXAdapterSchema = constDBEngine2000.CreateInstance("DBXDataAdapter")
+                    objDBXAdapterSchemaData = constDBEngine2000.CreateInstance("DBXDataAdapter")
                 End If
             Case constEngineSQLCE30
                 objConnSDF = constDBEngineSQLCE30.CreateInstance("DBXConnectionSDF")
                 If chkCompSchemaOnly.Checked Then
-                    objDBXCommandTarget = constDBEngineSQLCE30.CreateInstance("DBXConnection")
-                    objDBXCommandTargetData = constDBEngineSQLCE30.CreateInstance("DBXConnection")
-                    objDBXAdapterTarget = constDBEngineSQLCE30.CreateInstance("DBXCommand")
-                    objDBXAdapterTargetData = constDBEngineSQLCE30.CreateInstance("DBXCommand")
-                    objDBXCommandTargetDiff = constDBEngineSQLCE30.CreateInstance("DBXConnection")
-                    objDBXAdapterTargetDiff = constDBEngineSQLCE30.CreateInstance("DBXCommand")
+                    objDBXCommandTarget = constDBEngineSQLCE30.CreateInstance("DBXCommand")
+                    objDBXCommandTargetData = constDBEngineSQLCE30.CreateInstance("DBXCommand")
+                    objDBXAdapterTarget = constDBEngineSQLCE30.CreateInstance("DBXDataAdapter")
+                    objDBXAdapterTargetData = constDBEngineSQLCE30.CreateInstance("DBXDataAdapter")
+                    objDBXCommandTargetDiff = constDBEngineSQLCE30.CreateInstance("DBXCommand")
+                    objDBXAdapterTargetDiff = constDBEngineSQLCE30.CreateInstance("DBXDataAdapter")
                 Else
-                    objDBXCommandSchema = constDBEngineSQLCE30.CreateInstance("DBXConnection")
-                    objDBXCommandSchemaData = constDBEngineSQLCE30.CreateInstance("DBXConnection")
-                    objDBXAdapterSchema = constDBEngineSQLCE30.CreateInstance("DBXCommand")
-                    objDBXAdapterSchemaData = constDBEngineSQLCE30.CreateInstance("DBXCommand")
+                    objDBXCommandSchema = constDBEngineSQLCE30.CreateInstance("DBXCommand")
+                    objDBXCommandSchemaData = constDBEngineSQLCE30.CreateInstance("DBXCommand")
+                    objDBXAdapterSchema = constDBEngineSQLCE30.CreateInstance("DBXDataAdapter")
+                    objDBXAdapterSchemaData = constDBEngineSQLCE30.CreateInstance("DBXDataAdapter")
                 End If
             Case constEngineSQLCE35
                 objConnSDF = constDBEngineSQLCE35.CreateInstance("DBXConnectionSDF")
                 If chkCompSchemaOnly.Checked Then
-                    objDBXCommandTarget = constDBEngineSQLCE35.CreateInstance("DBXConnection")
-                    objDBXCommandTargetData = constDBEngineSQLCE35.CreateInstance("DBXConnection")
-                    objDBXAdapterTarget = constDBEngineSQLCE35.CreateInstance("DBXCommand")
-                    objDBXAdapterTargetData = constDBEngineSQLCE35.CreateInstance("DBXCommand")
-                    objDBXCommandTargetDiff = constDBEngineSQLCE35.CreateInstance("DBXConnection")
-                    objDBXAdapterTargetDiff = constDBEngineSQLCE35.CreateInstance("DBXCommand")
+                    objDBXCommandTarget = constDBEngineSQLCE35.CreateInstance("DBXCommand")
+                    objDBXCommandTargetData = constDBEngineSQLCE35.CreateInstance("DBXCommand")
+                    objDBXAdapterTarget = constDBEngineSQLCE35.CreateInstance("DBXDataAdapter")
+                    objDBXAdapterTargetData = constDBEngineSQLCE35.CreateInstance("DBXDataAdapter")
+                    objDBXCommandTargetDiff = constDBEngineSQLCE35.CreateInstance("DBXCommand")
+                    objDBXAdapterTargetDiff = constDBEngineSQLCE35.CreateInstance("DBXDataAdapter")
                 Else
-                    objDBXCommandSchema = constDBEngineSQLCE35.CreateInstance("DBXConnection")
-                    objDBXCommandSchemaData = constDBEngineSQLCE35.CreateInstance("DBXConnection")
-                    objDBXAdapterSchema = constDBEngineSQLCE35.CreateInstance("DBXCommand")
-                    objDBXAdapterSchemaData = constDBEngineSQLCE35.CreateInstance("DBXCommand")
+                    objDBXCommandSchema = constDBEngineSQLCE35.CreateInstance("DBXCommand")
+                    objDBXCommandSchemaData = constDBEngineSQLCE35.CreateInstance("DBXCommand")
+                    objDBXAdapterSchema = constDBEngineSQLCE35.CreateInstance("DBXDataAdapter")
+                    objDBXAdapterSchemaData = constDBEngineSQLCE35.CreateInstance("DBXDataAdapter")
                 End If
             ' A 4.0 file is refused as the second file. Load ends here with nothing created for it
             ' and no command linked.
