@@ -17,10 +17,11 @@ Partial Public Class SDFviewer
 
     ''' <summary>
     ''' DebuggerStepThrough makes the debugger step over this whole method. Breakpoints set inside
-    ''' it are still honoured, but stepping into it from a caller skips its body.
+    ''' it are still honoured, but stepping into it from a caller skips its body. The constructor
+    ''' the compiler writes for this designer-generated form calls it once.
     ''' </summary>
     <System.Diagnostics.DebuggerStepThrough()>
-    Private Sub ben() Handles Me.KeyDown, Me.FormClosing
+    Private Sub InitializeComponent()
         ' The components container owns only the parts created with it: the image list and the
         ' seven context menu strips. The dialogs are not added to it.
         Me.components = New System.ComponentModel.Container()

@@ -38,7 +38,7 @@ Partial Public Class SDFviewer
 
 
 #Region " recent files "
-    Private Sub NewToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.FormClosing, Me.KeyDown
+    Private Sub NewToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewToolStripMenuItem.Click
         SaveIfDirty()
         NewQueryFile("")
         RecentFile(Filename)
@@ -64,9 +64,9 @@ Partial Public Class SDFviewer
         mnu = sender
         want = Trim(mnu.Text.Substring(0, 2))
 
-        If want >= "1" AndAlso want <= "5" Then
+        If want >= "&1" AndAlso want <= "&5" Then
             ' The file name is taken from after the menu prefix built in RecentFileMenus.
-            fname = Trim(mnu.Text).Substring(5, Trim(mnu.Text).Length - 5)
+            fname = Trim(mnu.Text).Substring(3, Trim(mnu.Text).Length - 3)
 
             If File.Exists(fname) Then
                 SaveIfDirty()
