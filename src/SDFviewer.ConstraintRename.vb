@@ -185,7 +185,7 @@ Partial Public Class SDFviewer
                     For ncol As Integer = 0 To cpk.GetUpperBound(0)
                         pkref = pkref & cpk(ncol) & ","
                     Next
-                    pkref = Mid(pkref, 1, Len(pkref) - 2)
+                    pkref = Mid(pkref, 1, Len(pkref) - 1)
                     pkref = pkref & ")"
                 End If
             End If
