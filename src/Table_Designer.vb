@@ -144,7 +144,7 @@ Public Class Table_Designer
             If arr(i).EndsWith(" IDENTITY(1,1)") Then
                 ReDim Preserve xarr(cnt)
                 xarr(cnt) = ListCols.Items(i - 1).ToString
-                arr(i) = arr(i).Remove(arr(i).IndexOf(" NOT NULL"))
+                arr(i) = arr(i).Remove(arr(i).IndexOf(" NOT NULL"), " NOT NULL".Length)
                 cnt += 1
             End If
             outstr &= arr(i)
