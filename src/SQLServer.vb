@@ -585,7 +585,7 @@ Public Class SQLServer
                                     If BetweenTables Then
                                         SqlReader.Close()
                                         ConnectionSqlServer.Close()
-                                        Exit For
+                                        Exit While
                                     End If
                                 End If
                             Else
@@ -605,7 +605,7 @@ Public Class SQLServer
                                     If BetweenTables Then
                                         SqlReader.Close()
                                         ConnectionSqlServer.Close()
-                                        Exit For
+                                        Exit While
                                     End If
                                 End If
                             End If
