@@ -720,10 +720,12 @@ Partial Public Class SqlScriptExportForm
                                 If scriptOnly Then
                                     sqlCom42.CommandText = String.Format("SELECT MAX([{0}]) FROM ", strIdentityColumn) & AppHelpers.QuoteNameParts(Me.TablesList.Items.Item(j).ToString())
                                     sqlCon42.Open()
-                                    Dim nNextSeed As Integer = CInt(sqlCom42.ExecuteScalar())
+                                    Dim maxValue As Object = sqlCom42.ExecuteScalar()
+                                    Dim nNextSeed As Integer = CInt(If(IsDBNull(maxValue), 0, maxValue))
                                     ' The next identity value follows the highest copied value.
                                     ' With a maximum of 120 and an increment of 1, the column
-                                    ' becomes IDENTITY(121, 1).
+                                    ' becomes IDENTITY(121, 1); an empty table (no maximum)
+                                    ' starts at the increment.
                                     nNextSeed += nIncrID
                                     sqlCon42.Close()
                                     strScriptFile.AppendLine(String.Format("SET IDENTITY_INSERT [{0}] OFF", strTable42))
@@ -737,7 +739,8 @@ Partial Public Class SqlScriptExportForm
                                     Dim nTargetSeed As Integer
                                     Try
                                         AppHelpers.Command.CommandText = String.Format("SELECT MAX([{0}]) FROM [{1}]", strIdentityColumn, strTable42)
-                                        nTargetSeed = CInt(AppHelpers.Command.ExecuteScalar())
+                                        Dim maxValue As Object = AppHelpers.Command.ExecuteScalar()
+                                        nTargetSeed = CInt(If(IsDBNull(maxValue), 0, maxValue))
                                     Catch ex As Exception
                                         ' No open local database (or no such table there): reported as ExecuteAndCount does.
                                         MessageBox.Show(ex.Message, AppHelpers.Resources.GetString("Error message text"), MessageBoxButtons.OK)
@@ -913,7 +916,7 @@ Partial Public Class SqlScriptExportForm
                                 strIndexKeys = strIndexKeys.Replace("(-)", " DESC")
                                 ' Plain indexes are collected here and run only after the foreign
                                 ' keys have been added.
-                                strSQLScript.Append("CREATE INDEX [" & strIndexName & "] ON [" & FindDatabasePath(Me.TablesList.Items.Item(j).ToString()) & "]" & vbCrLf & "(" & vbCrLf & strIndexKeys & vbCrLf & ")")
+                                strSQLScript.Append("CREATE INDEX [" & strIndexName & "] ON [" & FindDatabasePath(Me.TablesList.Items.Item(j).ToString()) & "]" & vbCrLf & "(" & vbCrLf & strIndexKeys & vbCrLf & ");")
                             End If
                         Next
                     End While

@@ -48,9 +48,9 @@ Public Class SqlServerImportTests
             End Using
 
             Assert.Equal({"Archive", "Shop"}, databases)
-            Assert.Equal({"dbo.Customers", "dbo.Orders"}, tables)
+            Assert.Equal({"dbo.Customers", "dbo.Orders", "dbo.Returns"}, tables)
             ' Primary keys are left out of the index list.
-            Assert.Equal({"IX_Orders_Customer", "UQ_Customers_Email"}, indexes.OrderBy(Function(x) x).ToArray())
+            Assert.Equal({"IX_Orders_Amount", "IX_Orders_Customer", "UQ_Customers_Email"}, indexes.OrderBy(Function(x) x).ToArray())
             Assert.Equal({"FK_Orders_Customers"}, keys)
 
             Dim text As String = File.ReadAllText(script)
@@ -64,9 +64,12 @@ Public Class SqlServerImportTests
             Assert.Contains("INSERT INTO [Orders] ([OrderNo], [CustomerId], [Amount], [Note]) VALUES (10,1,9.5,", text)
             Assert.Contains("INSERT INTO [Orders] ([OrderNo], [CustomerId], [Amount], [Note]) VALUES (11,2,3.25,", text)
             Assert.Contains("SET IDENTITY_INSERT [Customers] OFF" & Environment.NewLine & "ALTER TABLE [Customers] ALTER COLUMN [Id] IDENTITY (3, 1)", text)
-            ' The unique key, the foreign key, then the index.
+            ' A table without rows has no maximum and starts at the increment.
+            Assert.Contains("SET IDENTITY_INSERT [Returns] OFF" & Environment.NewLine & "ALTER TABLE [Returns] ALTER COLUMN [Id] IDENTITY (1, 1)", text)
+            ' The unique key, the foreign key, then the indexes, each a statement of its own.
             Assert.Contains("ADD CONSTRAINT [UQ_Customers_Email] UNIQUE (Email", text)
             Assert.Matches("ALTER TABLE \S*Orders\S* ADD CONSTRAINT \S*FK_Orders_Customers\S* FOREIGN KEY \(\S*CustomerId\S*\) REFERENCES \S*Customers\S* \(\S*Id\S*\) ON DELETE CASCADE ON UPDATE NO ACTION;", text)
+            Assert.Contains("CREATE INDEX [IX_Orders_Amount] ON [Orders]" & vbCrLf & "(" & vbCrLf & "Amount" & vbCrLf & ");" & Environment.NewLine, text)
             Assert.EndsWith("CREATE INDEX [IX_Orders_Customer] ON [Orders]" & vbCrLf & "(" & vbCrLf & "CustomerId" & vbCrLf & ");" & Environment.NewLine, text)
         Finally
             Directory.Delete(folder, True)
@@ -105,14 +108,15 @@ Public Class SqlServerImportTests
     End Sub
 
     ' Two databases for the stand-in: Shop (an identity key, a plain primary key, several types,
-    ' a unique key, an index, a foreign key and a few rows) and Archive.
+    ' a unique key, two indexes, a foreign key, a few rows and an empty identity table) and Archive.
     Private Shared Function MakeDatabases() As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), "sqlserver-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         RunSqlite(Path.Combine(folder, "Shop.db"),
                   "CREATE TABLE Customers (Id INTEGER PRIMARY KEY, Name NVARCHAR(50) NOT NULL, Email NVARCHAR(100), Joined DATETIME, Balance DECIMAL(10,2) DEFAULT 0, Photo BLOB, CONSTRAINT UQ_Customers_Email UNIQUE (Email));" &
                   "CREATE TABLE Orders (OrderNo INT NOT NULL PRIMARY KEY, CustomerId INT NOT NULL, Amount FLOAT, Note TEXT, CONSTRAINT FK_Orders_Customers FOREIGN KEY (CustomerId) REFERENCES Customers (Id) ON DELETE CASCADE);" &
-                  "CREATE INDEX IX_Orders_Customer ON Orders (CustomerId);" &
+                  "CREATE INDEX IX_Orders_Customer ON Orders (CustomerId); CREATE INDEX IX_Orders_Amount ON Orders (Amount);" &
+                  "CREATE TABLE Returns (Id INTEGER PRIMARY KEY, Reason TEXT);" &
                   "INSERT INTO Customers VALUES (1, 'Ann', 'ann@example.com', '2020-01-02 03:04:05', 12.5, NULL), (2, 'Bob', NULL, NULL, 0, x'0102');" &
                   "INSERT INTO Orders VALUES (10, 1, 9.5, 'first'), (11, 2, 3.25, NULL);")
         RunSqlite(Path.Combine(folder, "Archive.db"), "CREATE TABLE Notes (Id INTEGER PRIMARY KEY, Body TEXT); INSERT INTO Notes VALUES (1, 'kept');")
