@@ -45,7 +45,6 @@ Partial Public NotInheritable Class MainForm
         If AppHelpers.PendingSql.Length > 0 Then
             ExecuteAndCount(AppHelpers.PendingSql)
             Try
-                AppHelpers.Connection.ExecuteNonQuery()
                 RebuildTree()
                 CurrentFileName = AppHelpers.NewTableName
                 LoadTables()
@@ -173,7 +172,9 @@ Partial Public NotInheritable Class MainForm
                 If _activeDatabase.State = ConnectionState.Closed Then
                     _activeDatabase.open()
                 End If
-            Catch
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, AppHelpers.Resources.GetString("Error message text"), MessageBoxButtons.OK)
+                Return
             End Try
 
             cnConnSDF.LocalConnectionString = sConnection

@@ -87,6 +87,26 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub NewTable_OkRunsItsStatement_ThenRebuildsTheTree()
+        Dim rootAfter As String = Nothing
+        Run(Sub()
+                Dim tree = Global.SDFviewer.My.MyProject.Forms.MainForm.GetFolderTree()
+                tree.Nodes.Clear()
+                tree.Nodes.Add("stale")
+                CallMain("HandleConnectionSelected", Nothing, EventArgs.Empty)
+                rootAfter = tree.Nodes(0).Text
+            End Sub,
+            Sub(f)
+                Dim t = DirectCast(f, ListEditorForm)
+                t.InputTextBox.Text = "Orders"
+                t.OkButton.Enabled = True
+                t.OkButton.PerformClick()
+            End Sub)
+        AppHelpers.PendingSql = String.Empty
+        Assert.NotEqual("stale", rootAfter)
+    End Sub
+
+    <Fact>
     Public Sub AddColumn_TableAndNullOptionComeFromMainForm_OkStopsAtItsQuery()
         Dim table As String = Nothing, allowNulls As Boolean, openAfterOk As Boolean
         Dim seen = Run(Sub()
