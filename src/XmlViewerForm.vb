@@ -110,8 +110,9 @@ Partial Public NotInheritable Class XmlViewerForm
         ' Manage keyboard Ctrl + C 
         If e.Control AndAlso e.KeyCode = Keys.C Then
             ' KeyPreview lets the form see Ctrl+C first. The whole text is copied, not the
-            ' selection, and SuppressKeyPress keeps the box from also handling the key.
-            Clipboard.SetText(Me.XmlTextBox.Text)
+            ' selection, and SuppressKeyPress keeps the box from also handling the key. An empty
+            ' box (content that did not parse) has nothing to copy.
+            If Me.XmlTextBox.TextLength > 0 Then Clipboard.SetText(Me.XmlTextBox.Text)
             e.SuppressKeyPress = True
         End If
     End Sub
@@ -157,8 +158,8 @@ Partial Public NotInheritable Class XmlViewerForm
         Dim LineFr As Integer
 
 
-        ' Screen horizontal DPI of this form, used for both axes.
-        ChrFit = GetPrintCharWid(Me)
+        ' The print bounds come in hundredths of an inch, on both axes.
+        ChrFit = 100
         LineFr = ChrFit
 
         Dim marginBounds As Rectangle = e.MarginBounds
@@ -166,7 +167,7 @@ Partial Public NotInheritable Class XmlViewerForm
 
         nPages._pageRect.Left = 0
         nPages._pageRect.Top = 0
-        ' Example: a page width of 850 with ChrFit 96 gives 850 * 1440 / 96 = 12750.
+        ' Example: a page width of 850 gives 850 * 1440 / 100 = 12240 twips.
         nPages._pageRect.Right = CInt(e.PageBounds.Width * 1440 / ChrFit)
         nPages._pageRect.Bottom = CInt(e.PageBounds.Height * 1440 / LineFr)
 

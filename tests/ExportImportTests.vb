@@ -294,6 +294,22 @@ Public Class ExportImportTests
     End Sub
 
     <Fact>
+    Public Sub PlanViewerWithXmlThatDoesNotParse_ReportsIt_AndCtrlCCopiesNothing()
+        OnUi(Sub()
+                 Dim viewer As New XmlViewerForm
+                 viewer.SetXmlContent("<plan>")
+                 Dim seen = Answering(AddressOf viewer.Show)
+                 Try
+                     Assert.Single(seen)
+                     Assert.Equal(String.Empty, viewer.XmlTextBox.Text)
+                     viewer.GetType().GetMethod("QuickCopyKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(viewer, New Object() {viewer, New KeyEventArgs(Keys.Control Or Keys.C)})
+                 Finally
+                     viewer.Close()
+                 End Try
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub EveryScreenShowsItsControlsInsideItsWindowWithoutOverlap()
         OnUi(Sub()
                  ' The script export lists the tables of an open database.
