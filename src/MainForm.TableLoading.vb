@@ -403,7 +403,7 @@ Partial Public NotInheritable Class MainForm
 
             AppHelpers.ColumnInfoCommand.Connection = AppHelpers.Connection
             AppHelpers.ColumnInfoCommand.CommandType = CommandType.Text
-            AppHelpers.ColumnInfoCommand.CommandText = String.Concat("PRAGMA TABLE_INFO(", tableName, ")")
+            AppHelpers.ColumnInfoCommand.CommandText = String.Concat("PRAGMA TABLE_INFO(", AppHelpers.QuoteIdentifier(tableName), ")")
 
             ' AddWithKey also loads primary-key information into the filled table's schema.
             AppHelpers.ColumnInfoAdapter.MissingSchemaAction = MissingSchemaAction.AddWithKey
@@ -568,7 +568,7 @@ Partial Public NotInheritable Class MainForm
 
             AppHelpers.IndexKeyCommand.Connection = AppHelpers.Connection
             AppHelpers.IndexKeyCommand.CommandType = CommandType.Text
-            AppHelpers.IndexKeyCommand.CommandText = String.Concat("PRAGMA INDEX_LIST(", tableName, ")")
+            AppHelpers.IndexKeyCommand.CommandText = String.Concat("PRAGMA INDEX_LIST(", AppHelpers.QuoteIdentifier(tableName), ")")
 
             AppHelpers.IndexKeyAdapter.MissingSchemaAction = MissingSchemaAction.AddWithKey
             AppHelpers.IndexKeyAdapter.SelectCommand = AppHelpers.IndexKeyCommand
@@ -589,9 +589,10 @@ Partial Public NotInheritable Class MainForm
 
             AppHelpers.IndexKeyCommand.Connection = AppHelpers.Connection
             AppHelpers.IndexKeyCommand.CommandType = CommandType.Text
-            ' The result is whatever this statement returns on the current connection. It is not
-            ' limited to CurrentFileName.
-            AppHelpers.IndexKeyCommand.CommandText = "SELECT * FROM pragma_foreign_key_list;"
+            ' The foreign keys of CurrentFileName, the table being shown.
+            AppHelpers.IndexKeyCommand.CommandText = "SELECT * FROM pragma_foreign_key_list(@table);"
+            AppHelpers.IndexKeyCommand.Parameters.Clear()
+            AppHelpers.IndexKeyCommand.Parameters.AddWithValue("@table", CurrentFileName)
 
             AppHelpers.IndexKeyAdapter.MissingSchemaAction = MissingSchemaAction.AddWithKey
             AppHelpers.IndexKeyAdapter.SelectCommand = AppHelpers.IndexKeyCommand
