@@ -409,7 +409,7 @@ Public Class ImportAccess
             Case 17
                 result = "TINYINT"
             Case 72
-                result = "NTEXT"
+                result = "UNIQUEIDENTIFIER"
             Case 130
                 If _Maxlength = 0 Then
                     result = "NTEXT"
@@ -597,7 +597,7 @@ Public Class ImportAccess
             Case 17
                 result = "BIT"
             Case 72
-                result = "NTEXT"
+                result = "UNIQUEIDENTIFIER"
             Case 130
                 If _Maxlength = 0 Then
                     result = "NTEXT"

@@ -495,7 +495,9 @@ Partial Public NotInheritable Class SchemaExportForm
                             ' of 250 gives IDENTITY (251, 1).
                             My.Forms.MainForm.ExecuteAndCount(String.Format("SET IDENTITY_INSERT {0} OFF", sdfTableName))
                             AppHelpers.Command.CommandText = String.Format("SELECT MAX([{0}]) FROM {1}", Me.identityColumnName, sdfTableName)
-                            Dim nextSeed As Integer = CInt(AppHelpers.Command.ExecuteScalar() + 1)
+                            ' An empty table has no maximum (NULL) and starts again at 1.
+                            Dim maxValue As Object = AppHelpers.Command.ExecuteScalar()
+                            Dim nextSeed As Integer = CInt(If(IsDBNull(maxValue), 0, maxValue) + 1)
                             My.Forms.MainForm.ExecuteAndCount(String.Format("ALTER TABLE {0} ALTER COLUMN [{1}] IDENTITY ({2}, 1)", sdfTableName, Me.identityColumnName, nextSeed))
                         End If
                     End If
@@ -701,7 +703,7 @@ Partial Public NotInheritable Class SchemaExportForm
                 ' Byte.
                 columnDef = "tinyint"
             Case 72
-                columnDef = "ntext"
+                columnDef = "uniqueidentifier"
             Case 128
                 ' Bytes.
                 columnDef = "image"
@@ -758,7 +760,7 @@ Partial Public NotInheritable Class SchemaExportForm
             Case 11, 17
                 columnDef = "bit"
             Case 72
-                columnDef = "ntext"
+                columnDef = "uniqueidentifier"
             Case 128, 130
                 If columnMaximumLength <= 0 Then
                     ' Use ntext if the maximum length is not defined.
@@ -900,8 +902,8 @@ Partial Public NotInheritable Class SchemaExportForm
                             End Try
                         End Try
 
-                        ' Wait until the runtime is installed.
-                        Do While Not runtimeInstalled
+                        ' Wait until the runtime is installed or the screen is closed.
+                        Do While Not runtimeInstalled AndAlso Me.DialogResult = DialogResult.None
                             If Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Microsoft SQL Server Compact Edition") IsNot Nothing Then
                                 runtimeInstalled = True
                             End If
