@@ -302,17 +302,16 @@ Public NotInheritable Class SystemReportForm
     Dim nPageOffset As Integer
     Dim rectBounds As Rectangle
 
-    ' The page and margin bounds are translated into twips
-    ' using the resolution of the form.
-    leftMargin = ghRichTextBox_GetDC(Me)
+    ' The page and margin bounds, in hundredths of an inch, are translated into twips.
+    leftMargin = 100
     topMargin = leftMargin
 
     Dim bounds As New PageRect
     rectBounds = ev.MarginBounds
     bounds.Left = 0
     bounds.Top = 0
-    ' Converts to twips, 1440 per inch; a width of 850 with a DPI of 96 gives 850 * 1440 / 96 =
-    ' 12750.
+    ' Converts to twips, 1440 per inch; a width of 850 (8.5 inches) gives 850 * 1440 / 100 =
+    ' 12240.
     bounds.Right = CInt(ev.PageBounds.Width * 1440 / leftMargin)
     bounds.Bottom = CInt(ev.PageBounds.Height * 1440 / topMargin)
 
