@@ -470,7 +470,7 @@ Partial Public Class SDFviewer
 
     Private Sub btnCompile_Click(ByVal sender As Object, ByVal e As EventArgs)
         'show the query plan of the selected text or of the query in the window
-        If rtbSearch.SelectedText.Trim.Length > 0 Then
+        If rtbSearch.Text.Trim.Length > 0 Then
             Dim qtext As String
             Try
                 ' Every statement runs inside this transaction, and both paths below roll it back,
@@ -529,6 +529,8 @@ Partial Public Class SDFviewer
                     dlg.ShowDialog()
                 End If
             Catch ex As Exception
+                ExcNQ("rollback")
+                MsgBox(ex.Message)
             End Try
         End If
 

@@ -212,17 +212,17 @@ Partial Public Class SDFviewer
                     NewToolStripMenuItem.Enabled = True
                     GetPasswordIfEncripted()
                 Case "System.Data.SqlClient"
-                    DataAdptType = AssemblySqlClient.CreateInstance("System.Data.SqlServerCe.SqlCeDataAdapter")
-                    dataCmd = AssemblySqlClient.CreateInstance("System.Data.SqlServerCe.SqlCeCommand")
+                    DataAdptType = AssemblySqlClient.CreateInstance("System.Data.SqlClient.SqlDataAdapter")
+                    dataCmd = AssemblySqlClient.CreateInstance("System.Data.SqlClient.SqlCommand")
                     dataReader = AssemblySqlClient.CreateInstance("System.Data.SqlServerCe.SqlCeDataReader")
-                    dataParam = AssemblySqlClient.CreateInstance("System.Data.SqlServerCe.SqlCeParameter")
-                    dataCmd_view = AssemblySqlClient.CreateInstance("System.Data.SqlServerCe.SqlCeCommand")
+                    dataParam = AssemblySqlClient.CreateInstance("System.Data.SqlClient.SqlParameter")
+                    dataCmd_view = AssemblySqlClient.CreateInstance("System.Data.SqlClient.SqlCommand")
                     dataReader_view = AssemblySqlClient.CreateInstance("System.Data.SqlServerCe.SqlCeDataReader")
-                    dataParam_view = AssemblySqlClient.CreateInstance("System.Data.SqlServerCe.SqlCeParameter")
-                    dataCmd_edit = AssemblySqlClient.CreateInstance("System.Data.SqlServerCe.SqlCeCommand")
+                    dataParam_view = AssemblySqlClient.CreateInstance("System.Data.SqlClient.SqlParameter")
+                    dataCmd_edit = AssemblySqlClient.CreateInstance("System.Data.SqlClient.SqlCommand")
                     dataReader_edit = AssemblySqlClient.CreateInstance("System.Data.SqlServerCe.SqlCeDataReader")
-                    dataParam_edit = AssemblySqlClient.CreateInstance("System.Data.SqlServerCe.SqlCeParameter")
-                    sqlDirectCmd = AssemblySqlClient.CreateInstance("System.Data.SqlServerCe.SqlCeCommand")
+                    dataParam_edit = AssemblySqlClient.CreateInstance("System.Data.SqlClient.SqlParameter")
+                    sqlDirectCmd = AssemblySqlClient.CreateInstance("System.Data.SqlClient.SqlCommand")
                     MenuStrip1.Items("ConnectDatabaseToolStripMenuItem").Text = "disconnect_40"
                     cbNew.Enabled = True
                     tsbSaveNew.Enabled = True
