@@ -347,15 +347,20 @@ Public Class ImportAccess
         dr.Sort = "FK_NAME"
         dtfk = dr.ToTable
         ' Foreign keys run after all tables so the referenced tables already exist. A key over
-        ' several columns appears once per column.
+        ' several columns appears once per column; it is created once, with all its columns in
+        ' ORDINAL order.
+        Dim createdKeys As New HashSet(Of String)
         For Each Item In ChkFK.CheckedIndices
             Label1.Text = dtfk.Rows(Item)("FK_NAME").ToString
             Label1.Refresh()
+            Dim keyName As String = dtfk.Rows(Item)("FK_NAME").ToString
+            If Not createdKeys.Add(keyName) Then Continue For
+            Dim keyRows As DataRow() = dtfk.Select("FK_NAME = '" & keyName.Replace("'", "''") & "'", "ORDINAL")
             Dim altSQLsyntax As String = "ALTER TABLE " & mainForm.CheckForKeyWord(dtfk.Rows(Item)("FK_TABLE_NAME").ToString) _
             & Chr(9) & " ADD CONSTRAINT " & mainForm.CheckForKeyWord(dtfk.Rows(Item)("FK_NAME").ToString) & Chr(9) _
-            & "FOREIGN KEY (" + mainForm.CheckForKeyWord(dtfk.Rows(Item)("FK_COLUMN_NAME").ToString) + ")" _
+            & "FOREIGN KEY (" + String.Join(", ", keyRows.Select(Function(keyRow) mainForm.CheckForKeyWord(keyRow("FK_COLUMN_NAME").ToString))) + ")" _
             & Chr(9) & "REFERENCES " & mainForm.CheckForKeyWord(dtfk.Rows(Item)("PK_TABLE_NAME").ToString) _
-            & Chr(9) + "(" + mainForm.CheckForKeyWord(dtfk.Rows(Item)("PK_COLUMN_NAME").ToString) + ")" _
+            & Chr(9) + "(" + String.Join(", ", keyRows.Select(Function(keyRow) mainForm.CheckForKeyWord(keyRow("PK_COLUMN_NAME").ToString))) + ")" _
             & Chr(9) & "ON UPDATE " & dtfk.Rows(Item)("UPDATE_RULE").ToString _
             & Chr(9) & "ON DELETE " & dtfk.Rows(Item)("DELETE_RULE").ToString
             My.Forms.ViewerForm.ExcNQ(altSQLsyntax)

@@ -619,18 +619,23 @@ Partial Public NotInheritable Class SchemaExportForm
         Me.dtblForeignKeys = dvIndexes.ToTable
 
         ' Foreign keys are added only after every selected table exists. They are not checked
-        ' against which tables were selected.
+        ' against which tables were selected. A key over several columns has one row (and one list
+        ' entry) per column; it is created once, with all its columns in ORDINAL order.
+        Dim createdKeys As New HashSet(Of String)
         For Each vItemChecked As Object In Me.KeysList.CheckedIndices
 
             Me.StatusLabel.Text = Me.dtblForeignKeys.Rows(CInt(vItemChecked)).Item("FK_NAME").ToString
             Me.StatusLabel.Refresh()
+            Dim keyName As String = Me.dtblForeignKeys.Rows(CInt(vItemChecked)).Item("FK_NAME").ToString
+            If Not createdKeys.Add(keyName) Then Continue For
+            Dim keyRows As DataRow() = Me.dtblForeignKeys.Select("FK_NAME = '" & keyName.Replace("'", "''") & "'", "ORDINAL")
 
             alteredFields.Length = 0
             alteredFields.Append("ALTER TABLE " & AppHelpers.QuoteIdentifier(Me.dtblForeignKeys.Rows(CInt(vItemChecked)).Item("FK_TABLE_NAME").ToString) &
                                  " ADD CONSTRAINT " & AppHelpers.QuoteIdentifier(Me.dtblForeignKeys.Rows(CInt(vItemChecked)).Item("FK_NAME").ToString) &
-                                 " FOREIGN KEY (" & AppHelpers.QuoteIdentifier(Me.dtblForeignKeys.Rows(CInt(vItemChecked)).Item("FK_COLUMN_NAME").ToString) &
+                                 " FOREIGN KEY (" & String.Join(", ", keyRows.Select(Function(keyRow) AppHelpers.QuoteIdentifier(keyRow("FK_COLUMN_NAME").ToString))) &
                                  ") REFERENCES " & AppHelpers.QuoteIdentifier(Me.dtblForeignKeys.Rows(CInt(vItemChecked)).Item("PK_TABLE_NAME").ToString) &
-                                 " (" & AppHelpers.QuoteIdentifier(Me.dtblForeignKeys.Rows(CInt(vItemChecked)).Item("PK_COLUMN_NAME").ToString) &
+                                 " (" & String.Join(", ", keyRows.Select(Function(keyRow) AppHelpers.QuoteIdentifier(keyRow("PK_COLUMN_NAME").ToString))) &
                                  ") ON UPDATE " & Me.dtblForeignKeys.Rows(CInt(vItemChecked)).Item("UPDATE_RULE").ToString &
                                  " ON DELETE " & Me.dtblForeignKeys.Rows(CInt(vItemChecked)).Item("DELETE_RULE").ToString)
 
