@@ -337,10 +337,10 @@ Partial Public NotInheritable Class MainForm
         Me.Cursor = Cursors.Default
 
         ' Columns exist only after the DataSource is set, so each Apply*ColumnOrder call must
-        ' follow its binding.
+        ' follow its binding. A fill that failed (and said so) leaves no table, and the grid empty.
         RecordData.Clear()
         FillSchemaData(CurrentFileName)
-        GetLogGrid.DataSource = RecordData.Tables(0)
+        GetLogGrid.DataSource = If(RecordData.Tables.Count > 0, RecordData.Tables(0), Nothing)
         ApplySchemaColumnOrder()
         GetLogGrid.Refresh()
         For Each dc As DataGridViewColumn In GetLogGrid.Columns
@@ -350,7 +350,7 @@ Partial Public NotInheritable Class MainForm
 
         IndexData.Clear()
         FillIndexData(CurrentFileName)
-        GetIndexGrid.DataSource = IndexData.Tables(0)
+        GetIndexGrid.DataSource = If(IndexData.Tables.Count > 0, IndexData.Tables(0), Nothing)
         ApplyIndexColumnOrder()
         GetIndexGrid.Refresh()
         For Each dc As DataGridViewColumn In GetIndexGrid.Columns
