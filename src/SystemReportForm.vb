@@ -364,19 +364,5 @@ Public NotInheritable Class SystemReportForm
     End If
   End Sub
 
-  ''' <summary>
-  ''' get horizontal dots per inch of the form's display
-  ''' </summary>
-  ''' <param name="form"></param>
-  ''' <returns></returns>
-  ''' <remarks></remarks>
-  Private Function ghRichTextBox_GetDC(ByVal form As Form) As Integer
-    Dim dpi As Integer
-    Using fg As Drawing.Graphics = form.CreateGraphics()
-      dpi = fg.DpiX
-    End Using
-    Return dpi
-  End Function
-
 #End Region
 End Class

@@ -207,14 +207,6 @@ Partial Public NotInheritable Class XmlViewerForm
     End Sub
 
 
-    Private Function GetPrintCharWid(ByVal cFrm As Form) As Integer
-        Dim iRtn As Integer
-        Using g As Graphics = cFrm.CreateGraphics()
-            iRtn = g.DpiX
-        End Using
-        Return iRtn
-    End Function
-
     Private Structure PageRect
         Public Left As Integer
         Public Top As Integer
