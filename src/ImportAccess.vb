@@ -351,9 +351,9 @@ Public Class ImportAccess
         ' ORDINAL order.
         Dim createdKeys As New HashSet(Of String)
         For Each Item In ChkFK.CheckedIndices
-            Label1.Text = dtfk.Rows(Item)("FK_NAME").ToString
-            Label1.Refresh()
             Dim keyName As String = dtfk.Rows(Item)("FK_NAME").ToString
+            Label1.Text = keyName
+            Label1.Refresh()
             If Not createdKeys.Add(keyName) Then Continue For
             Dim keyRows As DataRow() = dtfk.Select("FK_NAME = '" & keyName.Replace("'", "''") & "'", "ORDINAL")
             Dim altSQLsyntax As String = "ALTER TABLE " & mainForm.CheckForKeyWord(dtfk.Rows(Item)("FK_TABLE_NAME").ToString) _

@@ -624,9 +624,9 @@ Partial Public NotInheritable Class SchemaExportForm
         Dim createdKeys As New HashSet(Of String)
         For Each vItemChecked As Object In Me.KeysList.CheckedIndices
 
-            Me.StatusLabel.Text = Me.dtblForeignKeys.Rows(CInt(vItemChecked)).Item("FK_NAME").ToString
-            Me.StatusLabel.Refresh()
             Dim keyName As String = Me.dtblForeignKeys.Rows(CInt(vItemChecked)).Item("FK_NAME").ToString
+            Me.StatusLabel.Text = keyName
+            Me.StatusLabel.Refresh()
             If Not createdKeys.Add(keyName) Then Continue For
             Dim keyRows As DataRow() = Me.dtblForeignKeys.Select("FK_NAME = '" & keyName.Replace("'", "''") & "'", "ORDINAL")
 
