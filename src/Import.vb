@@ -234,8 +234,7 @@ Public Class Import
                         Try
                             CurrentRow = MyReader.ReadFields()
                             ' The first line fixes the field count. Extra fields on later lines
-                            ' are dropped, and a shorter line throws in the loop below, so the
-                            ' outer Catch returns Nothing for the whole file.
+                            ' are dropped, and a shorter line leaves its missing fields empty.
                             If JMax = 0 Then
                                 IMax = CurrentRow.GetUpperBound(0)
                                 ReDim StrArr(IMax, 1)
@@ -246,7 +245,7 @@ Public Class Import
                             ' added along the second index and transposed afterwards.
                             ReDim Preserve StrArr(IMax, JMax)
 
-                            For I = 0 To IMax
+                            For I = 0 To Math.Min(IMax, CurrentRow.GetUpperBound(0))
                                 StrArr(I, JMax) = CurrentRow(I)
                             Next I
                         Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException

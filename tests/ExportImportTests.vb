@@ -170,7 +170,7 @@ Public Class ExportImportTests
     <Fact>
     Public Sub ImportShowsTheColumnsOfACsvFile()
         Dim source As String = Path.Combine(Folder, "people.csv")
-        File.WriteAllLines(source, {"Id;Name", "1;Ann", "2;Bob"})
+        File.WriteAllLines(source, {"Id;Name", "1;Ann", "2;Bob", "3"})
         Dim grid As List(Of String()) = Nothing
         WithMainForm(Sub(main)
                          ImportFromFolder(source)
@@ -186,6 +186,7 @@ Public Class ExportImportTests
                      End Sub)
         Assert.Equal(New String() {"Id", "Name"}, grid(1))
         Assert.Equal(New String() {"2", "Bob"}, grid(3))
+        Assert.Equal(New String() {"3", Nothing}, grid(4))
     End Sub
 
     <Fact>
