@@ -128,10 +128,10 @@ Public Class ImportAccess
                         ' becomes "abc".
                         If colDefault.StartsWith("'") AndAlso colDefault.EndsWith("'") Then colDefault = """" + Mid(colDefault, 2, (Len(colDefault) - 2)) + """"
                         ' Boolean defaults become "0", or "-1" when the source text reads true in
-                        ' any letter case, because ColdefaultTest is lower case.
+                        ' any letter case, because ColdefaultTest is lower case, or reads -1.
                         If colsyscoltype = 11 Then
                             colDefault = 0
-                            If ColdefaultTest = "true" OrElse ColdefaultTest = "True" OrElse ColdefaultTest = "TRUE" Then colDefault = -1
+                            If ColdefaultTest = "true" OrElse ColdefaultTest = "True" OrElse ColdefaultTest = "TRUE" OrElse ColdefaultTest = "-1" Then colDefault = -1
                         End If
                     End If
 

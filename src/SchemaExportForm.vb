@@ -242,6 +242,7 @@ Partial Public NotInheritable Class SchemaExportForm
                         If defaultValue.StartsWith("=") Then
                             ' For example, "=Now()" becomes "Now()".
                             defaultValue = defaultValue.Substring(1, defaultValue.Length - 1)
+                            defaultValueNormalized = defaultValue.ToLower
                         End If
 
                         ' For code 7, a "guid" or "newid" default becomes newid(), and a value
@@ -265,15 +266,15 @@ Partial Public NotInheritable Class SchemaExportForm
                             defaultValue = "'" & defaultValue.Substring(1, defaultValue.Length - 2) & "'"
                         End If
 
-                        ' For code 11, any non-empty default becomes 0 unless it reads true, yes
-                        ' or y, which becomes -1.
+                        ' For code 11, any non-empty default becomes 0 unless it reads true, yes,
+                        ' y or -1, which becomes -1.
                         If typeCode = 11 Then
 
                             ' Handle DB boolean defaults.
 
                             defaultValue = CStr(0)
 
-                            If defaultValueNormalized = "true" OrElse defaultValueNormalized = "yes" OrElse defaultValueNormalized = "y" Then
+                            If defaultValueNormalized = "true" OrElse defaultValueNormalized = "yes" OrElse defaultValueNormalized = "y" OrElse defaultValueNormalized = "-1" Then
                                 defaultValue = CStr(-1)
                             End If
 
