@@ -264,7 +264,8 @@ Partial Public NotInheritable Class MainForm
             Else
                 StatusStrip1.Items(CallerValidator.brl(319821292)).Image = GetTreeIcons().Images(10)
             End If
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, AppHelpers.Resources.GetString("Error message text"), MessageBoxButtons.OK)
         End Try
         Me.Cursor = Cursors.Default
 
