@@ -184,7 +184,7 @@ Public Class frmSQLServer
             '  retrieve all of the foreign key names, if any
             Dim fkeyName As String
             For Each Row As DataRow In dTable.Rows
-                fkeyName = Row(14)
+                fkeyName = Row("CONSTRAINT_NAME")
                 ReDim Preserve Table(Count)
                 Table(Count) = fkeyName
                 Count += 1
@@ -692,9 +692,9 @@ Public Class frmSQLServer
                 objConnection.Close()
             Next iIdx
             If Val(SLanguage) > 8 Then
-                objCommand.CommandText = "SELECT name FROM sys.syslogins"
+                objCommand.CommandText = "SELECT fk.name, OBJECT_NAME(fkc.parent_object_id), pc.name, OBJECT_NAME(fkc.referenced_object_id), rc.name, fk.update_referential_action_desc, fk.delete_referential_action_desc, fkc.constraint_column_id FROM sys.foreign_keys fk INNER JOIN sys.foreign_key_columns fkc ON fkc.constraint_object_id = fk.object_id INNER JOIN sys.columns pc ON pc.object_id = fkc.parent_object_id AND pc.column_id = fkc.parent_column_id INNER JOIN sys.columns rc ON rc.object_id = fkc.referenced_object_id AND rc.column_id = fkc.referenced_column_id ORDER BY fk.name, fkc.constraint_column_id DESC"
             Else
-                objCommand.CommandText = "select name from syslogins"
+                objCommand.CommandText = "SELECT OBJECT_NAME(fk.constid), OBJECT_NAME(fk.fkeyid), pc.name, OBJECT_NAME(fk.rkeyid), rc.name, CASE WHEN OBJECTPROPERTY(fk.constid, 'CnstIsUpdateCascade') = 1 THEN 'CASCADE' ELSE 'NO_ACTION' END, CASE WHEN OBJECTPROPERTY(fk.constid, 'CnstIsDeleteCascade') = 1 THEN 'CASCADE' ELSE 'NO_ACTION' END, fk.keyno FROM sysforeignkeys fk INNER JOIN syscolumns pc ON pc.id = fk.fkeyid AND pc.colid = fk.fkey INNER JOIN syscolumns rc ON rc.id = fk.rkeyid AND rc.colid = fk.rkey ORDER BY OBJECT_NAME(fk.constid), fk.keyno DESC"
             End If
             Try
                 objConnection.Open()
@@ -725,10 +725,10 @@ Public Class frmSQLServer
                         ' That text is used and cleared by the next matching row with MappedDBID
                         ' of 1 or less.
                         If MappedDBID > 1 Then
-                            sCommand = "  An " & SQLFix(userPassword) & sCommand
-                            NewUserID = "  An " & SQLFix(MappedRole) & NewUserID
+                            sCommand = ", " & SQLFix(userPassword) & sCommand
+                            NewUserID = ", " & SQLFix(MappedRole) & NewUserID
                         Else
-                            Dim userComm As String = "Alter Table " & SQLFix(userLanguage) & " with password = '" & SQLFix(uName) & "' " & SQLFix(userPassword) & sCommand & " grant " & SQLFix(userRole) & " to " & SQLFix(MappedRole) & NewUserID & " with Password = '" & MappedUserID & "'" & MappedPassword & ");"
+                            Dim userComm As String = "Alter Table " & SQLFix(userLanguage) & " add constraint " & SQLFix(uName) & " foreign key (" & SQLFix(userPassword) & sCommand & ") references " & SQLFix(userRole) & " (" & SQLFix(MappedRole) & NewUserID & ") on delete " & MappedUserID & " on update " & MappedPassword & ";"
                             If SQLScript Then
                                 SBscript.Append(userComm)
                                 SBscript.Append(Environment.NewLine)
