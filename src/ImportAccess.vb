@@ -127,8 +127,8 @@ Public Class ImportAccess
                         ' A quoted text default is switched to double quotes, for example 'abc'
                         ' becomes "abc".
                         If colDefault.StartsWith("'") AndAlso colDefault.EndsWith("'") Then colDefault = """" + Mid(colDefault, 2, (Len(colDefault) - 2)) + """"
-                        ' Boolean defaults become "0", or "-1" when the source text reads true in
-                        ' any letter case, because ColdefaultTest is lower case, or reads -1.
+                        ' Boolean defaults become "0", or "-1" when the source text reads -1 or
+                        ' true in any letter case (ColdefaultTest is lower case).
                         If colsyscoltype = 11 Then
                             colDefault = 0
                             If ColdefaultTest = "true" OrElse ColdefaultTest = "True" OrElse ColdefaultTest = "TRUE" OrElse ColdefaultTest = "-1" Then colDefault = -1
